@@ -1,0 +1,40 @@
+Imports System
+Imports System.Drawing
+Imports System.Windows.Forms
+
+
+
+Public Class ImageCombobox
+    Inherits ComboBox
+    Private ListaImg1 As New ImageList
+    Public Property ImageList() As ImageList
+        Get
+            Return ListaImg1
+        End Get
+        Set(ByVal Value As ImageList)
+            ListaImg1 = Value
+        End Set
+    End Property
+    ''' <summary>
+    ''' Runs only when DrawMode is an owner-draw mode.
+    ''' </summary>
+    Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)
+        e.DrawBackground()
+        e.DrawFocusRectangle()
+        Dim BoundsForItem As New Rectangle
+        BoundsForItem = e.Bounds
+        Dim Stringa As String = CStr(Me.Items.Item(e.Index))
+        Try
+            ' Item i is drawn as image i. Text is drawn only when the list has no images or Draw
+            ' throws, for example when there are fewer images than items.
+            If ListaImg1.Images.Count = 0 Then
+                e.Graphics.DrawString(Stringa, e.Font, New SolidBrush(e.ForeColor), BoundsForItem.Left, BoundsForItem.Top)
+            Else
+                ListaImg1.Draw(e.Graphics, BoundsForItem.Left, BoundsForItem.Top, e.Index)
+            End If
+        Catch ex As Exception
+            e.Graphics.DrawString(Stringa, e.Font, New SolidBrush(e.ForeColor), BoundsForItem.Left, BoundsForItem.Top)
+        End Try
+        MyBase.OnDrawItem((e))
+    End Sub
+End Class

@@ -1,0 +1,6 @@
+Imports TBEditFF
+''' <summary>
+''' Declares nothing of its own; all behavior comes from iComboBox.
+''' </summary>
+Public Class chCombobox : Inherits iComboBox
+End Class

@@ -1,0 +1,16 @@
+Imports TelvaNia
+
+Public Class CorporateFooterRTL
+    Implements Translatable
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+    Public Sub setTranslator(ByVal translator As XliffTranslator) Implements Translatable.setTranslator
+        Me.label1.Text = translator.GetTranslation("copyright")
+        If translator.isRTL Then
+            Me.RightToLeft = Windows.Forms.RightToLeft.Yes
+        Else
+            Me.RightToLeft = Windows.Forms.RightToLeft.No
+        End If
+    End Sub
+End Class
