@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 
 
 
-Public Class ImageCombobox
+Public Class iComboBox
     Inherits ComboBox
     Private ListaImg1 As New ImageList
     Public Property ImageList() As ImageList
@@ -36,5 +36,17 @@ Public Class ImageCombobox
             e.Graphics.DrawString(Stringa, e.Font, New SolidBrush(e.ForeColor), BoundsForItem.Left, BoundsForItem.Top)
         End Try
         MyBase.OnDrawItem((e))
+    End Sub
+    ''' <summary>
+    ''' Widens the drop-down to the widest item text (callers name it so after assigning long labels).
+    ''' </summary>
+    Public Sub RefreshDropDownWith()
+        Dim w As Integer = Me.Width
+        Using g As Graphics = Me.CreateGraphics()
+            For Each it As Object In Me.Items
+                w = Math.Max(w, CInt(g.MeasureString(Me.GetItemText(it), Me.Font).Width) + SystemInformation.VerticalScrollBarWidth)
+            Next
+        End Using
+        Me.DropDownWidth = w
     End Sub
 End Class

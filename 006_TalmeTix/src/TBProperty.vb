@@ -25,11 +25,23 @@ Public Class TBProperty
     Private _MasterTemplate As String = ""
     Private _BvDefault As String = ""
 
-    ' Word Variables enum
+    ' Word Variables enum. Callers name the same three values differently: All = ALWAYS (every tag
+    ' in a variable), NamespaceOnly/large = YES (long tags only), the rest = NO (no variables, so
+    ' form field text keeps its length limit).
     Enum WVModes
         ALWAYS
         YES
         NO
+        All = ALWAYS
+        NamespaceOnly = YES
+        large = YES
+        None = NO
+        backcompatible = NO
+        off = NO
+        noworkaround = NO
+        ExtTemplate = NO
+        Word2007 = NO
+        FF_VARIABLE_REFERENCE = NO
     End Enum
 
     ''' <summary>

@@ -22,7 +22,7 @@ Partial Class FormXSDRoot
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.ComboBox_roots = New TBEditFF.iComboBox()
+        Me.ComboBox_roots = New TalmeTix.iComboBox()
         Me.Button_ok = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
@@ -57,6 +57,6 @@ Partial Class FormXSDRoot
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ComboBox_roots As TBEditFF.iComboBox
+    Friend WithEvents ComboBox_roots As TalmeTix.iComboBox
     Friend WithEvents Button_ok As System.Windows.Forms.Button
 End Class

@@ -92,7 +92,7 @@ Public Class TBXsd
         Dim node As TreeNode
         For Each node In _Tvw.Nodes("TOPKEY").Nodes
             If pKey = node.FullPath Then
-                _Tvw.Nodes.Remove(node)
+                node.Remove()
                 Exit Sub
             End If
         Next
@@ -149,7 +149,7 @@ Public Class TBXsd
     Private Sub removeST()
         For Each node As TreeNode In TBXsdCommon.getAllNodes(_Tvw.Nodes("TOPKEY").Nodes)
             If Left(node.Text, Len(preST)) = preST Then
-                _Tvw.Nodes.Remove(node)
+                node.Remove()
                 ' Removing a node also detaches descendants still in the collected list, so the
                 ' scan restarts after each removal.
                 removeST()
@@ -160,7 +160,7 @@ Public Class TBXsd
     Private Sub removeCPT()
         For Each node As TreeNode In TBXsdCommon.getAllNodes(_Tvw.Nodes("TOPKEY").Nodes)
             If Left(node.Text, Len(preCPT)) = preCPT Then
-                _Tvw.Nodes.Remove(node)
+                node.Remove()
                 removeCPT()
                 Exit Sub
             End If
@@ -376,7 +376,6 @@ Public Class TBXsd
 
             parentName = cNode.ParentNode.LocalName
 
-            keyStr = nodeName
 
             Dim textStr As String = ""
             Dim tag As String = ""

@@ -178,7 +178,7 @@ Public Class Tvw2DataXml
                     If ichnd = 1 And (nd.FirstNode.Nodes.Count > 0) Then Continue For
                     itm = New PATHINDEX
                     itm.path = nd.FullPath
-                    itm.index = CType(nd.Tag, XSDTreeNodeItem).index()
+                    itm.index = CType(nd.Tag, XSDTreeNodeItem).index
                     _PathArr.Add(itm)
                 End If
             End If
@@ -456,7 +456,7 @@ Public Class Tvw2DataXml
     Private Function getLength(ByVal ptag As XSDTreeNodeItem) As Integer
         ' Tagに入って  ReplacingNode (s) のString値
         Dim retStr As String
-        Dim ptyp As String = ptag.type()
+        Dim ptyp As String = ptag.type
         ' The trailing space ends the last token so its end can be found. Without a numeric
         ' "length=", the result is 99.
         retStr = getValueFromKey("length", ptyp & " ")

@@ -33,6 +33,7 @@ Public Class XSDStarter
             If Not v2Tvw.isOneTree() Then
                 Dim frRoot As New FormXSDRoot()
                 v2Tvw.setRoots(frRoot.ComboBox_roots)
+                frRoot.ShowDialog()
 
                 If frRoot._SelectedNodeName = "" Then
                     MessageBox.Show("Data XML was not created because of the XSD structure.")

@@ -22,8 +22,8 @@ Public Class Placeholder
         'activate the clear document (before swaping document) 
         tRange = doc.Range
         fc = doc.FormFields
-        For i = 0 To mPHCnt
-            For j = 1 To fc.COUNT - 1
+        For i = 0 To mPHCnt - 1
+            For j = 1 To fc.COUNT
                 ' Fields are matched by their default text. Once a field is overwritten it no
                 ' longer matches, so each pass takes the next field still holding the default,
                 ' paired with the next stored text.

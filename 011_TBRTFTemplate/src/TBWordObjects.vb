@@ -46,6 +46,16 @@ Public Class TBWordObjects
 	Protected Const wdAlignParagraphCenter = 1
 	Protected Const wdCellAlignVerticalCenter = 1
 	Protected Const wdLine = 5
+	' Word's built-in heading style ids (WdBuiltinStyle).
+	Protected Const wdStyleHeading1 As Int32 = -2
+	Protected Const wdStyleHeading2 As Int32 = -3
+	Protected Const wdStyleHeading3 As Int32 = -4
+	Protected Const wdStyleHeading4 As Int32 = -5
+	Protected Const wdStyleHeading5 As Int32 = -6
+	Protected Const wdStyleHeading6 As Int32 = -7
+	Protected Const wdStyleHeading7 As Int32 = -8
+	Protected Const wdStyleHeading8 As Int32 = -9
+	Protected Const wdStyleHeading9 As Int32 = -10
 	Private _openFlg As Boolean = False
 	
 	Private _listWVals As New Dictionary(Of String, String)

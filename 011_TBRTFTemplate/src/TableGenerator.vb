@@ -222,13 +222,13 @@ Public Class TableGenerator
                 Return True
             Else
                 If pMesFlg = True Then
-                    showError(mUIxliffClass.GetTranslation(id:=Message.MSG120))
+                    showError(mUIxliffClass.GetTranslation(key:=Message.MSG120))
                 End If
                 Return False
             End If
         Catch ex As Exception
             If pMesFlg = True Then
-                showError(mUIxliffClass.GetTranslation(id:=Message.MSG120))
+                showError(mUIxliffClass.GetTranslation(key:=Message.MSG120))
             End If
             Return False
         End Try
@@ -242,7 +242,7 @@ Public Class TableGenerator
             doc.Save()
         Else
             Dim rt As MsgBoxResult
-            rt = MsgBox(mUIxliffClass.GetTranslation(id:=Message.MSG118).Replace("\n", vbCrLf), MsgBoxStyle.OkCancel + MsgBoxStyle.Critical + MsgBoxStyle.Question)
+            rt = MsgBox(mUIxliffClass.GetTranslation(key:=Message.MSG118).Replace("\n", vbCrLf), MsgBoxStyle.OkCancel + MsgBoxStyle.Critical + MsgBoxStyle.Question)
             If rt = MsgBoxResult.Cancel Then
                 Return False
             End If
@@ -274,7 +274,7 @@ Public Class TableGenerator
             End If
             ' The comparison is case-sensitive, so a path ending in ".RTF" is rejected.
             If Right(path, 4) <> ".rtf" Then
-                MsgBox(mUIxliffClass.GetTranslation(id:=Message.MSG119).Replace("\n", vbCrLf), MsgBoxStyle.Exclamation)
+                MsgBox(mUIxliffClass.GetTranslation(key:=Message.MSG119).Replace("\n", vbCrLf), MsgBoxStyle.Exclamation)
                 Return False
             End If
             doc.SaveAs(filename:=path, FileFormat:=wdFormatRTF, LockComments:=False, Password:="", _
@@ -359,9 +359,9 @@ Public Class TableGenerator
             Dim Nodelist As Xml.XmlNodeList = _DomDoc.GetElementsByTagName("result")
             Dim mynode As Xml.XmlNode = Nodelist.Item(0)
             For Each Node In mynode
-                ' _bvFlg is only ever set, never cleared in this class. Once a node has bv="on",
+                ' _bvFlg is only ever set, never cleared in this class. Once a result has bv="on",
                 ' it stays on for later nodes and later runs.
-                If getAttributeValueByName(Node, ATTR_BV) = ATTR_ON Then
+                If getAttributeValueByName(mynode, ATTR_BV) = ATTR_ON Then
                     _bvFlg = True
                 End If
                 perseStructure(Node)
@@ -374,7 +374,7 @@ Public Class TableGenerator
             Next Node
             wordApp.ActiveWindow.View.ShowHiddenText = wdShowHiddenText
         Catch ex As TooManyColumnsException
-            Dim MSG129 As String = mUIxliffClass.GetTranslation(id:="message21")
+            Dim MSG129 As String = mUIxliffClass.GetTranslation(key:="message21")
             showError(MSG129)
         Catch ex As Exception
             Exit Sub

@@ -365,7 +365,7 @@ Public Class Translation
         For Each n In nodes
             source = n.SelectSingleNode("./source").InnerText
             target = n.SelectSingleNode("./target").InnerText
-            tokenstr = n.SelectSingleNode("note").Value
+            tokenstr = n.SelectSingleNode("note").InnerText
 
             source = source.Replace("[&0]", "")
             target = target.Replace("[&0]", "")

@@ -154,7 +154,7 @@ Public Class ChartDialog4
                 ' from hand-written code.
                 Dim ci As ChartImage = New ChartImage(fpath, mDataXMLPath, mLocale, isGauge)
                 ci.setJavahome(mJavaHome)
-                sts = ci.generate()
+                ci.generate()
             End If
         Catch ex As Exception
             mClicked_ok = False
@@ -1379,7 +1379,7 @@ Public Class ChartDialog4
             Dim ci As ChartImage = New ChartImage(strsqlXML, mDataXMLPath, mLocale, isGauge)
             ci.setJavahome(mJavaHome)
             ci.isPreview = True
-            sts = ci.generate()
+            ci.generate()
         Catch e As Exception
         End Try
         If File.Exists(dummyChart) Then

@@ -195,7 +195,7 @@ Partial Public Class ChartXMLGauge
     End Function
 
     ' Sets a single measure to get a simple Gauge, not a complex one
-    Public Function setMeasure(ByVal pStr As String, ByVal pStr2 As String, ByVal pStr3 As String, ByVal pStr4 As String, ByVal pStr5 As String) As Integer
+    Public Overrides Function setMeasure(ByVal pStr As String, ByVal pStr2 As String, ByVal pStr3 As String, ByVal pStr4 As String, ByVal pStr5 As String) As Integer
 
         ' Only the first argument is used and the other four are ignored. The function always
         ' returns 1, so the gauge gets a single measure.

@@ -203,7 +203,7 @@ Public Class ChartXML
     ''' index 0 without a gap: ("a","b","","d","") gives a count of 3 and a max index of 1. If slot
     ''' 0 is empty, mMeasureMaxIndex keeps its previous value.
     ''' </summary>
-    Public Function setMeasure(ByVal pStr As String, ByVal pStr2 As String, ByVal pStr3 As String, ByVal pStr4 As String, ByVal pStr5 As String) As Integer
+    Public Overridable Function setMeasure(ByVal pStr As String, ByVal pStr2 As String, ByVal pStr3 As String, ByVal pStr4 As String, ByVal pStr5 As String) As Integer
         Dim isZero As Boolean
         Dim c As Integer
         Dim i As Integer
@@ -710,7 +710,7 @@ Public Class ChartXML
     End Function
 
     ''' <summary>
-    ''' A nested style writes no stylePath at all. A style not listed still writes the bare
+    ''' The default style writes no stylePath at all. A style not listed still writes the bare
     ''' directory path.
     ''' </summary>
     Private Function getStyleAttributeString() As String
@@ -719,9 +719,9 @@ Public Class ChartXML
         s = "stylePath=""/oracle/dss/graph/styles/"
 
         Select Case mStyle
-            Case ChartStyle.sNESTED
+            Case ChartStyle.sDEFAULT
                 Return ""
-            Case ChartStyle.sAUTUMN_SIMPLE
+            Case ChartStyle.sAUTUMN
                 s = s + STYLE_FILE_AUTUMN
             Case ChartStyle.sBLACKWHITE
                 s = s + STYLE_FILE_BLACKWHITE
@@ -733,7 +733,7 @@ Public Class ChartXML
                 s = s + STYLE_FILE_FINANCIAL
             Case ChartStyle.sPROJECTION
                 s = s + STYLE_FILE_PROJECTION
-            Case ChartStyle.sREGATTA_SIMPLE
+            Case ChartStyle.sREGATTA
                 s = s + STYLE_FILE_REGATTA
             Case ChartStyle.sAPRIL
                 s = s + STYLE_FILE_APRIL
@@ -1060,8 +1060,8 @@ Public Class ChartXML
             ' aggregates the outer group ($G1) filtered to the inner key, so the layout matches
             ' colCount (mDimension1 groups) and rowCount (mDimension2 groups).
             Case ChartType.cTWO_DM_ONE_MEASURE
-                Dim str2 As Text.StringBuilder = New Text.StringBuilder
-                Dim str3 As Text.StringBuilder = New Text.StringBuilder
+                Dim str2 As System.Text.StringBuilder = New System.Text.StringBuilder
+                Dim str3 As System.Text.StringBuilder = New System.Text.StringBuilder
                 str2.Append(xslGroupVariable(1))
                 str2.Append(getRowDataElement())
                 ' On grouping, $G2 must be bound before the outer loop. getRowDataElement then

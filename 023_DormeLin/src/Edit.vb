@@ -9,20 +9,20 @@ Public Class ChartGaugeProperty : Inherits ChartProperties
     <System.ComponentModel.Browsable(True)> _
     Public Property Max() As String
         Get
-            Return _max
+            Return MyBase.Max
         End Get
         Set(ByVal value As String)
-            _max = value
+            MyBase.Max = value
         End Set
     End Property
     Private _min As String
     <System.ComponentModel.Browsable(True)> _
     Public Property Min() As String
         Get
-            Return _min
+            Return MyBase.Min
         End Get
         Set(ByVal value As String)
-            _min = value
+            MyBase.Min = value
         End Set
     End Property
     ''' <summary>
@@ -30,24 +30,24 @@ Public Class ChartGaugeProperty : Inherits ChartProperties
     ''' </summary>
     Private _bg_color As System.Drawing.Color
     <System.ComponentModel.Browsable(True)> _
-    <TalmeTix.TBCategory("Color")> _
+    <TBCategory("Color")> _
     Public Property BgColor() As System.Drawing.Color
         Get
-            Return _bg_color
+            Return MyBase.BgColor
         End Get
         Set(ByVal value As System.Drawing.Color)
-            _bg_color = value
+            MyBase.BgColor = value
         End Set
     End Property
     Private _plot_color As System.Drawing.Color
-    <TalmeTix.TBCategory("Color")> _
+    <TBCategory("Color")> _
     <System.ComponentModel.Browsable(True)> _
     Public Property PlotColor() As System.Drawing.Color
         Get
-            Return _plot_color
+            Return MyBase.PlotColor
         End Get
         Set(ByVal value As System.Drawing.Color)
-            _plot_color = value
+            MyBase.PlotColor = value
         End Set
     End Property
 End Class
@@ -65,10 +65,10 @@ Public Class ChartGaugePropertyDial : Inherits ChartGaugeProperty
      System.ComponentModel.Browsable(True)> _
     Public Property IndicatorType() As String
         Get
-            Return _indicator_type
+            Return MyBase.IndicatorType
         End Get
         Set(ByVal value As String)
-            _indicator_type = value
+            MyBase.IndicatorType = value
         End Set
     End Property
 End Class

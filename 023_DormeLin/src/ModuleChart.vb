@@ -74,6 +74,11 @@ Public Module ModuleChart
         TYPE_CHART3
         TYPE_CHART4
         TYPE_CHART5
+        cONE_DM_ONE_MEASURE = TYPE_CHART1
+        cTWO_DM_ONE_MEASURE = TYPE_CHART2
+        cONE_DM_MULTI_MEASURES = TYPE_CHART3
+        cMULTI_DM_ONE_MEASURE = TYPE_CHART4
+        cNO_DM_MULTI_MEASURES = TYPE_CHART5
     End Enum
 
     Friend Enum ChartPropertyType

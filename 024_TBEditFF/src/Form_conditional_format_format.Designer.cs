@@ -1,3 +1,4 @@
+using TalmeTix;
 using System.ComponentModel;
 
 namespace TBEditFF {
@@ -32,7 +33,7 @@ namespace TBEditFF {
             this.button_cancel = new System.Windows.Forms.Button();
             this.button_ok = new System.Windows.Forms.Button();
             this.GroupBox_format = new System.Windows.Forms.GroupBox();
-            this.ComboBox_weight = new TBEditFF.iComboBox();
+            this.ComboBox_weight = new TalmeTix.iComboBox();
             this.Label_preview = new System.Windows.Forms.Label();
             this.Label_fc_color = new System.Windows.Forms.Label();
             this.Label_bg_color = new System.Windows.Forms.Label();

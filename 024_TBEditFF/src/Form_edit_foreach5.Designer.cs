@@ -1,3 +1,4 @@
+using TalmeTix;
 namespace TBEditFF {
     partial class Form_edit_foreach5 {
         private System.ComponentModel.IContainer components = null;

@@ -15,7 +15,9 @@ namespace TBEditFF
         {
             All,
             HasChild,
-            NoChild
+            NoChild,
+            Separator = HasChild,   // the for-each picker: nodes that group (separate) repeating data
+            NOATTR                  // every node except attributes (@name)
         }
         private bool mfullPath_flg = true;
         private ComboBox mCB;
@@ -201,6 +203,8 @@ namespace TBEditFF
                 if (mAddType == AddTypes.HasChild && ptn.Nodes.Count == 0)
                     return addStr;
                 if (mAddType == AddTypes.NoChild && ptn.Nodes.Count > 0)
+                    return addStr;
+                if (mAddType == AddTypes.NOATTR && tni.OriginalName.StartsWith("@"))
                     return addStr;
 
                 ComboItem ci = new ComboItem(0, addStr);

@@ -430,7 +430,7 @@ namespace TBPropertyEditor
                             case "type":
                                 if (a.InnerText == "truefalse")
                                 {
-                                    pr.val = new TBEditFF.iComboBox();
+                                    pr.val = new TalmeTix.iComboBox();
                                     ((ComboBox)pr.val).DropDownStyle = ComboBoxStyle.DropDownList;
                                     TalmeTix.ComboItem[] cis = { new TalmeTix.ComboItem(0, getTranslationString("true")), new TalmeTix.ComboItem(1, getTranslationString("false")) };
       

@@ -70,7 +70,7 @@ namespace TBTableForm {
 			this.checkbox_bv = new System.Windows.Forms.CheckBox();
 			this.TreeView_all = new TalmeTix.dTreeView();
 			this.dWBpreview = new TalmeTix.dWB();
-			this.ComboBox_addmethod = new TBEditFF.iComboBox();
+			this.ComboBox_addmethod = new TalmeTix.iComboBox();
 			this.TreeView_selected = new TalmeTix.dTreeView();
 			this.SuspendLayout();
 			// 

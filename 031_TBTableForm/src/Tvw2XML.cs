@@ -109,8 +109,8 @@ namespace TBTableForm {
 						}
 						EnumBool fl = ((PropertyItem)((TreeNodeItem)tn.Tag).ObjectItem).ForceLTR;
 						if(fl == EnumBool.YES) {
-							// A YES in Force LTR is written as direction="rtf".
-							addAttribute(curInfo,"direction","rtf");
+							// A YES in Force LTR is written as direction="ltr".
+							addAttribute(curInfo,"direction","ltr");
 						}
 					}
 					xlm.AppendChild(curInfo);

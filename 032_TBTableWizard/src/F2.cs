@@ -128,13 +128,13 @@ namespace TBTableWizard
 
 		#region Windows Form Designer generated code
 		private System.ComponentModel.IContainer components = null;
-		private TBEditFF.iComboBox comboBox_foreach;
+		private TalmeTix.iComboBox comboBox_foreach;
 		private System.Windows.Forms.Label label_foreach;
 		#endregion
 
 		private void InitializeComponent()
 		{
-			this.comboBox_foreach = new TBEditFF.iComboBox();
+			this.comboBox_foreach = new TalmeTix.iComboBox();
 			this.label_foreach = new System.Windows.Forms.Label();
 			this.SuspendLayout();
 			// 

@@ -379,7 +379,7 @@ namespace TBTableWizard
         private Panel panel11;
         private RadioButton radio_number4;
         private RadioButton radio_datetext4;
-        private iComboBox ComboBox_sort4;
+        private TalmeTix.iComboBox ComboBox_sort4;
         private Panel panel12;
         private RadioButton radio_descending4;
         private RadioButton radio_ascending4;
@@ -387,7 +387,7 @@ namespace TBTableWizard
         private Panel panel9;
         private RadioButton radio_number3;
         private RadioButton radio_datetext3;
-        private iComboBox ComboBox_sort3;
+        private TalmeTix.iComboBox ComboBox_sort3;
         private Panel panel10;
         private RadioButton radio_descending3;
         private RadioButton radio_ascending3;
@@ -398,7 +398,7 @@ namespace TBTableWizard
         private Panel panel7;
         private RadioButton radio_number2;
         private RadioButton radio_datetext2;
-        private iComboBox ComboBox_sort2;
+        private TalmeTix.iComboBox ComboBox_sort2;
         private Panel panel1;
         private Panel panel6;
         private RadioButton radio_number1;
@@ -406,7 +406,7 @@ namespace TBTableWizard
         private Panel panel5;
         private RadioButton radio_descending1;
         private RadioButton radio_ascending1;
-        private iComboBox ComboBox_sort1;
+        private TalmeTix.iComboBox ComboBox_sort1;
         private Label label_line_then_by4;
         private Label label_then_by3;
         private Label label_line_then_by2;
@@ -438,7 +438,7 @@ namespace TBTableWizard
             this.panel11 = new System.Windows.Forms.Panel();
             this.radio_number4 = new System.Windows.Forms.RadioButton();
             this.radio_datetext4 = new System.Windows.Forms.RadioButton();
-            this.ComboBox_sort4 = new TBEditFF.iComboBox();
+            this.ComboBox_sort4 = new TalmeTix.iComboBox();
             this.panel12 = new System.Windows.Forms.Panel();
             this.radio_descending4 = new System.Windows.Forms.RadioButton();
             this.radio_ascending4 = new System.Windows.Forms.RadioButton();
@@ -446,7 +446,7 @@ namespace TBTableWizard
             this.panel9 = new System.Windows.Forms.Panel();
             this.radio_number3 = new System.Windows.Forms.RadioButton();
             this.radio_datetext3 = new System.Windows.Forms.RadioButton();
-            this.ComboBox_sort3 = new TBEditFF.iComboBox();
+            this.ComboBox_sort3 = new TalmeTix.iComboBox();
             this.panel10 = new System.Windows.Forms.Panel();
             this.radio_descending3 = new System.Windows.Forms.RadioButton();
             this.radio_ascending3 = new System.Windows.Forms.RadioButton();
@@ -457,7 +457,7 @@ namespace TBTableWizard
             this.panel7 = new System.Windows.Forms.Panel();
             this.radio_number2 = new System.Windows.Forms.RadioButton();
             this.radio_datetext2 = new System.Windows.Forms.RadioButton();
-            this.ComboBox_sort2 = new TBEditFF.iComboBox();
+            this.ComboBox_sort2 = new TalmeTix.iComboBox();
             this.panel1 = new System.Windows.Forms.Panel();
             this.panel6 = new System.Windows.Forms.Panel();
             this.radio_number1 = new System.Windows.Forms.RadioButton();
@@ -465,7 +465,7 @@ namespace TBTableWizard
             this.panel5 = new System.Windows.Forms.Panel();
             this.radio_descending1 = new System.Windows.Forms.RadioButton();
             this.radio_ascending1 = new System.Windows.Forms.RadioButton();
-            this.ComboBox_sort1 = new TBEditFF.iComboBox();
+            this.ComboBox_sort1 = new TalmeTix.iComboBox();
             this.label_line_then_by4 = new System.Windows.Forms.Label();
             this.label_then_by3 = new System.Windows.Forms.Label();
             this.label_line_then_by2 = new System.Windows.Forms.Label();

@@ -68,9 +68,9 @@ namespace TBTableWizard
 
         private void InitializeComponent()
         {
-            this.ComboBox_rt1 = new TBEditFF.iComboBox();
-            this.ComboBox_calc1 = new TBEditFF.iComboBox();
-            this.ComboBox_val1 = new TBEditFF.iComboBox();
+            this.ComboBox_rt1 = new TalmeTix.iComboBox();
+            this.ComboBox_calc1 = new TalmeTix.iComboBox();
+            this.ComboBox_val1 = new TalmeTix.iComboBox();
             this.label_rt1 = new System.Windows.Forms.Label();
             this.SuspendLayout();
             // 

@@ -24,8 +24,8 @@ namespace TBTableWizard
 
         private System.ComponentModel.IContainer components;
         private Label label_rt1;
-        private iComboBox ComboBox_val1;
-        private iComboBox ComboBox_calc1;
+        private TalmeTix.iComboBox ComboBox_val1;
+        private TalmeTix.iComboBox ComboBox_calc1;
         private Button button_ok;
         private Button button_cancel;
 
@@ -282,8 +282,8 @@ namespace TBTableWizard
         private void InitializeComponent()
         {
             this.label_rt1 = new Label();
-            this.ComboBox_val1 = new iComboBox();
-            this.ComboBox_calc1 = new iComboBox();
+            this.ComboBox_val1 = new TalmeTix.iComboBox();
+            this.ComboBox_calc1 = new TalmeTix.iComboBox();
             this.button_ok = new Button();
             this.button_cancel = new Button();
             this.SuspendLayout();

@@ -21,8 +21,8 @@ namespace TBTableWizard
             this.label_field_label = new System.Windows.Forms.Label();
             this.checkBox_runningtotal = new System.Windows.Forms.CheckBox();
             this.checkBox_formula = new System.Windows.Forms.CheckBox();
-            this.ComboBox_val = new TBEditFF.iComboBox();
-            this.ComboBox_calc = new TBEditFF.iComboBox();
+            this.ComboBox_val = new TalmeTix.iComboBox();
+            this.ComboBox_calc = new TalmeTix.iComboBox();
             this.SuspendLayout();
             // 
             // button_ok
@@ -138,7 +138,7 @@ namespace TBTableWizard
         private System.Windows.Forms.Label label_field_label;
         private System.Windows.Forms.CheckBox checkBox_runningtotal;
         private System.Windows.Forms.CheckBox checkBox_formula;
-        private TBEditFF.iComboBox ComboBox_calc;
-        private TBEditFF.iComboBox ComboBox_val;
+        private TalmeTix.iComboBox ComboBox_calc;
+        private TalmeTix.iComboBox ComboBox_val;
     }
 }

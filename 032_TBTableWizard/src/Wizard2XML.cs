@@ -310,7 +310,7 @@ namespace TBTableWizard
                     addAttribute(xold, "rtv", sb.ToString());
                 }
 
-                if (_fitems[i].Break != Breaks.NON)
+                if (_fitems[i].Break != Breaks.NONE)
                 {
                     string bbr = "";
                     if (_fitems[i].Break == Breaks.PAGE)

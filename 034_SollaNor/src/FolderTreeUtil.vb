@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports System.IO
 Imports System.Collections.Generic
-Imports ZALDEVIAServiceGateway
+Imports TBXDOServiceGateway
 Imports TelvaNia
 Imports FenvoNix
 

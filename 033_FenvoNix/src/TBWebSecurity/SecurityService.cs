@@ -106,4 +106,21 @@ namespace FenvoNix.TBWebSecurity {
     /// <remarks/>
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.1")]
     public delegate void validateLoginCompletedEventHandler(object sender, validateLoginCompletedEventArgs e);
+
+    /// <remarks/>
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    [System.ComponentModel.DesignerCategoryAttribute("code")]
+    [System.Web.Services.WebServiceBindingAttribute(Name="SecurityServiceSoapBinding", Namespace="http://xmlns.oracle.com/oxp/service/v2")]
+    public partial class SecurityService : System.Web.Services.Protocols.SoapHttpClientProtocol {
+
+        /// <remarks/>
+        [return: System.Xml.Serialization.XmlElementAttribute("isReportDeveloperReturn")]
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", RequestNamespace="http://xmlns.oracle.com/oxp/service/v2", ResponseNamespace="http://xmlns.oracle.com/oxp/service/v2", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        public bool isReportDeveloper(string userID, string password) {
+            object[] results = this.Invoke("isReportDeveloper", new object[] {
+                        userID,
+                        password});
+            return ((bool)(results[0]));
+        }
+    }
 }

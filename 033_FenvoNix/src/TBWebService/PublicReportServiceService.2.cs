@@ -1,5 +1,31 @@
 namespace FenvoNix.TBWebService {
     public partial class PublicReportServiceService : System.Web.Services.Protocols.SoapHttpClientProtocol {
+        private getFolderContentsInSessionCompletedEventHandler s;
+        private getDeliveryServiceDefinitionCompletedEventHandler t;
+        private getDeliveryServiceDefinitionInSessionCompletedEventHandler u;
+        private deliveryServiceCompletedEventHandler v;
+        private deliveryServiceInSessionCompletedEventHandler w;
+        private scheduleReportCompletedEventHandler x;
+        private scheduleReportInSessionCompletedEventHandler y;
+        private hasReportAccessCompletedEventHandler z;
+        private hasReportAccessInSessionCompletedEventHandler aa;
+        private isReportExistCompletedEventHandler ab;
+        private isReportExistInSessionCompletedEventHandler ac;
+        private isFolderExistCompletedEventHandler ad;
+        private isFolderExistInSessionCompletedEventHandler ae;
+        private getScheduledReportStatusCompletedEventHandler af;
+        private getScheduledReportStatusInSessionCompletedEventHandler ag;
+        private getListOfScheduledReportsStatusCompletedEventHandler ah;
+        private getListOfScheduledReportsStatusInSessionCompletedEventHandler ai;
+        private getScheduledReportInfoCompletedEventHandler aj;
+        private getScheduledReportInfoInSessionCompletedEventHandler ak;
+        private getScheduledReportHistoryInfoCompletedEventHandler al;
+        private getScheduledReportHistoryInfoInSessionCompletedEventHandler am;
+        private suspendScheduledReportCompletedEventHandler an;
+        private suspendScheduledReportInSessionCompletedEventHandler ao;
+        private resumeScheduledReportCompletedEventHandler ap;
+        private resumeScheduledReportInSessionCompletedEventHandler aq;
+        private deleteScheduledReportCompletedEventHandler ar;
 
         /// <remarks/>
         public event getFolderContentsInSessionCompletedEventHandler getFolderContentsInSessionCompleted {
@@ -165,8 +191,6 @@ namespace FenvoNix.TBWebService {
         
         /// <remarks/>
         public event deleteScheduledReportCompletedEventHandler deleteScheduledReportCompleted {
-            // Unlike the other scheduled-report operations, delete has only a plain form here and
-            // no "InSession" event.
             add { ar += value; }
             remove { ar -= value; }
         }

@@ -3,6 +3,33 @@ namespace FenvoNix.TBWebService {
     using System.Web.Services.Protocols;
     
     public partial class PublicReportServiceService : System.Web.Services.Protocols.SoapHttpClientProtocol {
+        private deleteScheduledReportInSessionCompletedEventHandler at;
+        private deleteScheduledReportHistoryCompletedEventHandler au;
+        private deleteScheduledReportHistoryInSessionCompletedEventHandler av;
+        private createReportInSessionCompletedEventHandler aw;
+        private updateReportDefinitionCompletedEventHandler ax;
+        private updateReportDefinitionInSessionCompletedEventHandler ay;
+        private createReportFolderCompletedEventHandler az;
+        private createReportFolderInSessionCompletedEventHandler ba;
+        private uploadTemplateForReportCompletedEventHandler bb;
+        private uploadTemplateForReportInSessionCompletedEventHandler bc;
+        private removeTemplateForReportCompletedEventHandler bd;
+        private removeTemplateForReportInSessionCompletedEventHandler be;
+        private uploadReportDataChunkCompletedEventHandler bf;
+        private downloadReportDataChunkCompletedEventHandler bg;
+        private uploadReportCompletedEventHandler bh;
+        private uploadReportInSessionCompletedEventHandler bi;
+        private deleteReportInSessionCompletedEventHandler bj;
+        private deleteFolderCompletedEventHandler bk;
+        private deleteFolderInSessionCompletedEventHandler bl;
+        private getTemplateCompletedEventHandler bm;
+        private getReportSampleDataCompletedEventHandler bn;
+        private getReportSampleDataInSessionCompletedEventHandler bo;
+        private getXDOSchemaCompletedEventHandler bp;
+        private getXDOSchemaInSessionCompletedEventHandler bq;
+        private getTemplateInSessionCompletedEventHandler br;
+        private createReportWithDataModelCompletedEventHandler bs;
+        private createReportWithDataModelInSessionCompletedEventHandler bt;
 
         /// <remarks/>
         public event deleteScheduledReportInSessionCompletedEventHandler deleteScheduledReportInSessionCompleted {

@@ -415,5 +415,27 @@ namespace FenvoNix.TBWebService {
                         bipSessionToken});
             return ((ReportResponse)(results[0]));
         }
+        
+        /// <remarks/>
+        [return: System.Xml.Serialization.XmlElementAttribute("getReportDefinitionReturn")]
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", RequestNamespace="http://xmlns.oracle.com/oxp/service/PublicReportService", ResponseNamespace="http://xmlns.oracle.com/oxp/service/PublicReportService", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        public ReportDefinition getReportDefinition(string reportAbsolutePath, string userID, string password) {
+            object[] results = this.Invoke("getReportDefinition", new object[] {
+                        reportAbsolutePath,
+                        userID,
+                        password});
+            return ((ReportDefinition)(results[0]));
+        }
+        
+        /// <remarks/>
+        [return: System.Xml.Serialization.XmlElementAttribute("getFolderContentsReturn")]
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", RequestNamespace="http://xmlns.oracle.com/oxp/service/PublicReportService", ResponseNamespace="http://xmlns.oracle.com/oxp/service/PublicReportService", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        public CatalogContents getFolderContents(string folderAbsolutePath, string userID, string password) {
+            object[] results = this.Invoke("getFolderContents", new object[] {
+                        folderAbsolutePath,
+                        userID,
+                        password});
+            return ((CatalogContents)(results[0]));
+        }
     }
 }
