@@ -444,7 +444,7 @@ namespace SELNORIAForeachCreator
             {
                 TalmeTix.XML2Treeview xml2t = new TalmeTix.XML2Treeview();
                 xml2t.draw(mDataPath, treeView, true);
-                new TBCommon2.Treeview2Combobox2();
+                new TBEditFF.Treeview2Combobox();
             }
             if (parentTag.IndexOf("/") >= 0)
             {
@@ -471,7 +471,7 @@ namespace SELNORIAForeachCreator
                     _xml2t.BVFile = _bvFile;
                     _xml2t.draw(mDataPath, mTvw, true);
                     _log.write("edit_foreach6 setup 2");
-                    TBCommon2.Treeview2Combobox2 t2c = new TBCommon2.Treeview2Combobox2();
+                    TBEditFF.Treeview2Combobox t2c = new TBEditFF.Treeview2Combobox();
                     _log.write("edit_foreach6 setup 3");
                     // Absolute names are shown only when editing an existing tag whose selected
                     // path contains "/". Inserting always starts with relative names.
@@ -783,7 +783,9 @@ namespace SELNORIAForeachCreator
         {
             if (checkbox_ongrouping.Checked)
             {
-                ComboBox_fullpath.Items.Insert(0, mOnGroupingStr);
+                // setup already put the on-group item first; each later refresh keeps that one.
+                if (!ComboBox_fullpath.Items.Contains(mOnGroupingStr))
+                    ComboBox_fullpath.Items.Insert(0, mOnGroupingStr);
                 ComboBox_fullpath.SelectedIndex = 0;
                 ComboBox_fullpath.Enabled = false;
                 checkBox_fullpath.Enabled = false;
@@ -955,7 +957,7 @@ namespace SELNORIAForeachCreator
             // The combo is refilled with absolute or relative names. The old selection is restored
             // by position, which assumes both fillings list items in the same order.
             int selectedIndex = ComboBox_fullpath.SelectedIndex;
-            TBCommon2.Treeview2Combobox2 t2c = new TBCommon2.Treeview2Combobox2();
+            TBEditFF.Treeview2Combobox t2c = new TBEditFF.Treeview2Combobox();
             bool fullPath = true;
             if (checkBox_fullpath.Checked)
             {
@@ -965,7 +967,7 @@ namespace SELNORIAForeachCreator
             {
                 fullPath = false;
             }
-            t2c.AddType = TBCommon2.Treeview2Combobox2.AddTypes.Element;
+            t2c.AddType = TBEditFF.Treeview2Combobox.AddTypes.HasChild;
             t2c.setSelectedValue(mSelectedStr);
             t2c.setCombobox(mTvw, ComboBox_fullpath, fullPath);
             ComboBox_fullpath.SelectedIndex = selectedIndex;

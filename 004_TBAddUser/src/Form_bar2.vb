@@ -23,4 +23,10 @@ Public Class Form_bar2
     Private Sub Button_cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_cancel.Click
         Me.Hide()
     End Sub
+
+    ' Mono brings this reused form (ShowDialog, Hide, Show, Hide, ShowDialog) up disabled in its
+    ' last ShowDialog, so OK could not be clicked.
+    Private Sub Form_bar2_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        Me.Enabled = True
+    End Sub
 End Class

@@ -194,14 +194,15 @@ Public Class TreeViewCommon
 
     End Sub
     ''' <summary>
-    ''' Image.FromFile throws when a bitmap is missing, so constructing any derived class fails
-    ''' without them; the files stay locked while the images live.
+    ''' Reading throws when a bitmap is missing, so constructing any derived class fails
+    ''' without them; the files stay locked while the images live. Read through a FileStream,
+    ''' which follows MONO_IOMAP for the "" paths (GDI+ loading from a file name does not).
     ''' </summary>
     Protected Sub setImageList()
         Dim vtbp As New TalmeTix.TBPath()
-        mImgL.Images.Add(IMAGE_FOLDER_OPEN, System.Drawing.Image.FromFile(vtbp.getIMGPath & "\" & "open.bmp"))
-        mImgL.Images.Add(IMAGE_FOLDER_CLOSE, System.Drawing.Image.FromFile(vtbp.getIMGPath & "\" & "closed.bmp"))
-        mImgL.Images.Add(IMAGE_DATA, System.Drawing.Image.FromFile(vtbp.getIMGPath & "\" & "data.bmp"))
+        mImgL.Images.Add(IMAGE_FOLDER_OPEN, System.Drawing.Image.FromStream(IO.File.OpenRead(vtbp.getIMGPath & "\" & "open.bmp")))
+        mImgL.Images.Add(IMAGE_FOLDER_CLOSE, System.Drawing.Image.FromStream(IO.File.OpenRead(vtbp.getIMGPath & "\" & "closed.bmp")))
+        mImgL.Images.Add(IMAGE_DATA, System.Drawing.Image.FromStream(IO.File.OpenRead(vtbp.getIMGPath & "\" & "data.bmp")))
     End Sub
     Public Function selectSingleNodeByName(pOrgName As String, Optional rootnode As TreeNode = Nothing) As TreeNode
         ''''''''''''''''''' it selects orginal name 

@@ -166,5 +166,54 @@ Partial Public Class TableWizard
         Return result
     End Function
 
+    ''' <summary>
+    ''' Shows the page at _pos (where the last one was left) and returns its button, as the
+    ''' wizard's FormHandler.OpenForm does; a page that throws gives R_ERROR.
+    ''' </summary>
+    Function OpenForm() As BResult
+        _f = _fs(_pos - 1)
+        Dim br As BResult = BResult.R_ERROR
+        Try
+            If _x <> 0 Then
+                _f.StartPosition = FormStartPosition.Manual
+                _f.Location = New Point(_x, _y)
+            Else
+                _f.StartPosition = FormStartPosition.CenterScreen
+            End If
+            If TypeOf _f Is F1 Then
+                CType(_f, F1).enableFinish = _items.Count > 0
+                CType(_f, F1).ShowDlg()
+                _tabletype = CType(_f, F1).TableType
+            ElseIf TypeOf _f Is F2 Then
+                CType(_f, F2).enableFinish = _items.Count > 0
+                CType(_f, F2).ShowDlg()
+                _foreachPath = CType(_f, F2).ForeachNodePath
+            ElseIf TypeOf _f Is F3 Then
+                Dim old As List(Of WzListItem) = _items
+                CType(_f, F3).ForeachPath = _foreachPath
+                CType(_f, F3).ShowDlg()
+                _items = CType(_f, F3).Items
+                If Not TBTableWizard.ParentForm.isListEqual(old, _items) Then
+                    _gitems.Clear()
+                    _sitems.Clear()
+                End If
+            ElseIf TypeOf _f Is F4 Then
+                Dim old As List(Of WzListItem) = _gitems
+                CType(_f, F4).Items = _items
+                CType(_f, F4).TableType = _tabletype
+                CType(_f, F4).ShowDlg()
+                _gitems = CType(_f, F4).GroupItems
+                If Not TBTableWizard.ParentForm.isListEqual(old, _gitems) Then _sitems.Clear()
+            ElseIf TypeOf _f Is F5 Then
+                CType(_f, F5).Items = _items
+                CType(_f, F5).GroupItems = _gitems
+                CType(_f, F5).ShowDlg()
+                _sitems = CType(_f, F5).SortItems
+            End If
+            br = CType(CInt(_f.button_res), BResult)
+        Catch ex As Exception
+        End Try
+        Return br
+    End Function
 
 End Class

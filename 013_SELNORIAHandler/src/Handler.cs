@@ -23,17 +23,26 @@ namespace SELNORIAHandler
 
 		/// <summary>
 		/// Swapping the application unhooks the old instance before hooking the new one. This keeps
-		/// a single double-click handler, which opens the field editor.
+		/// a single set of handlers: the double-click opens the field editor, and a workbook
+		/// switch refreshes the data file and online state and raises WBChanged.
 		/// </summary>
 		private Microsoft.Office.Interop.Excel.Application _excelapp {
 			get { return __excelapp; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				if (__excelapp != null)
+				if (__excelapp != null) {
 					__excelapp.SheetBeforeDoubleClick -= _excelapp_SheetBeforeDoubleClick;
+					__excelapp.SheetChange -= _excelapp_SheetChange;
+					__excelapp.SheetSelectionChange -= _excelapp_SheetSelectionChange;
+					__excelapp.WorkbookActivate -= _excelapp_WorkbookActivate;
+				}
 				__excelapp = value;
-				if (__excelapp != null)
+				if (__excelapp != null) {
 					__excelapp.SheetBeforeDoubleClick += _excelapp_SheetBeforeDoubleClick;
+					__excelapp.SheetChange += _excelapp_SheetChange;
+					__excelapp.SheetSelectionChange += _excelapp_SheetSelectionChange;
+					__excelapp.WorkbookActivate += _excelapp_WorkbookActivate;
+				}
 			}
 		}
 
@@ -58,6 +67,7 @@ namespace SELNORIAHandler
 		private string _datafile;
 		private string _loaded_datafile;
 		private string _bvfile;
+		private TBOnline.Manager4SELNORIA _online;
 
 		public Handler()
 		{

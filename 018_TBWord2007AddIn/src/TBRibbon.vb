@@ -493,6 +493,20 @@ Partial Public Class TBRibbon
            ButtonAdd(pp, pCap, pFunc, pTag, 0)
        End Sub
 
+       ''' <summary>
+       ''' Adds a button (caption, tag, macro name as OnAction, face) to the popup and routes its
+       ''' Click to button_clicked; the list keeps the button objects, and with them the handlers, alive.
+       ''' </summary>
+       Private Sub ButtonAdd(ByVal pp As Office.CommandBarPopup, ByVal pCap As String, ByVal pFunc As String, ByVal pTag As String, ByVal pFaceId As Integer)
+           Dim btn As Office.CommandBarButton = pp.Controls.Add(Type:=Office.MsoControlType.msoControlButton, Temporary:=True)
+           btn.Caption = pCap
+           btn.Tag = pTag
+           btn.OnAction = pFunc
+           btn.FaceId = pFaceId
+           AddHandler btn.Click, AddressOf button_clicked
+           _buttons.Add(btn)
+       End Sub
+
        Private Sub button_clicked(ByVal Ctrl As Office.CommandBarButton, ByRef CancelDefault As Boolean)
            Dim strParent As String
            ' Dropping the last character of the tag turns a right-click button's tag back into

@@ -95,6 +95,20 @@ Partial Public Class SELNORIARibbon
         Return popupItem
     End Function
 
+    ''' <summary>
+    ''' Adds a button (caption, tag, macro name as OnAction, face) to the popup and routes its
+    ''' Click to button_clicked; the list keeps the button objects, and with them the handlers, alive.
+    ''' </summary>
+    Private Sub ButtonAdd(ByVal pp As CommandBarPopup, ByVal pCap As String, ByVal pFunc As String, ByVal pTag As String, ByVal pFaceId As Integer)
+        Dim btn As CommandBarButton = pp.Controls.Add(Type:=MsoControlType.msoControlButton, Temporary:=True)
+        btn.Caption = pCap
+        btn.Tag = pTag
+        btn.OnAction = pFunc
+        btn.FaceId = pFaceId
+        AddHandler btn.Click, AddressOf button_clicked
+        _buttons.Add(btn)
+    End Sub
+
     Private Sub button_clicked(ByVal Ctrl As CommandBarButton, ByRef CancelDefault As Boolean)
         ' The last character of the tag is dropped, so "tb_r_edit_ff1" reaches the handler as
         ' "tb_r_edit_ff". A tag must have at least one character, because an empty tag makes

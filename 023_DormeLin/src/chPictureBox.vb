@@ -122,11 +122,11 @@ Public Class chPictureBox
             Dim GG As Graphics
             ' Drawn through CreateGraphics at 0,0 rather than set as Image, so SizeMode does not
             ' center it.
-            lm = Image.FromFile(pFile)
+            lm = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(pFile)))
             GG = Me.CreateGraphics()
             GG.DrawImage(lm, 0, 0)
             Application.DoEvents()
-            ' Disposing releases the file lock that Image.FromFile holds.
+            ' Disposing releases the image; the file itself is not held open.
             lm.Dispose()
             GG.Dispose()
         End If

@@ -849,7 +849,7 @@ namespace TBEditFF
                         Tag tg1 = mTm[i, j];
                         try
                         {
-                            TreeNode tn = this._xml2t.selectSingleNodeByName(tg1.InsideText, null);
+                            TreeNode tn = xml2t.selectSingleNodeByName(tg1.InsideText, null);
                             if (tn.Text.Length < 1)
                             {
                                 continue;
@@ -859,7 +859,7 @@ namespace TBEditFF
                             {
                                 pStr = ((TalmeTix.TreeNodeItem)tn.Tag).OriginalFullPath ;
                             }
-                            tn = this._xml2t.getCommonParentNode(pStr, ((TalmeTix.TreeNodeItem)tn.Tag).OriginalFullPath); 
+                            tn = xml2t.getCommonParentNode(pStr, ((TalmeTix.TreeNodeItem)tn.Tag).OriginalFullPath); 
                             pStr = ((TalmeTix.TreeNodeItem)tn.Tag).OriginalFullPath ;
                         }
                         catch

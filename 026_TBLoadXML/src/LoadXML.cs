@@ -80,7 +80,7 @@ namespace TBLoadXML
 
         public enum opensaveFileType
         {
-            XML, XSD, XLIFF, RTF
+            XML, XSD, XLIFF, RTF, RTFFILE = RTF
         }
 
       

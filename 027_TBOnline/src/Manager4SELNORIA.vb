@@ -471,7 +471,6 @@ Public Class Manager4SELNORIA
     Public Sub showLogout()
         _appInfo = Nothing
         _translator = Nothing
-        _tbtranslator = Nothing
         _loginInfo.clean()
         gatewayProxy = Nothing
         If cTm IsNot Nothing Then
@@ -516,7 +515,7 @@ Public Class Manager4SELNORIA
     ''' </summary>
     Public Function showLogin() As Boolean
         If _app.Sheets.Count <= 0 Then
-            Return ""
+            Return False
         End If
 
 
@@ -1081,7 +1080,7 @@ Public Class Manager4SELNORIA
 
         Try
 
-            Dim runner As New Runner
+            Dim runner As New TBRunner.Runner
             runner.translator = _translator
             Dim outputFilepath As Object = runner.runSELNORIAPreview(_datafile, _app.ActiveWorkbook.FullName)
 
@@ -1091,8 +1090,8 @@ Public Class Manager4SELNORIA
                     _app.Workbooks.Open(outputFilepath)
                     _app.ActiveWorkbook.Sheets(1).Select()
                 Catch ex As Exception
-                    ' If Workbooks.Open throws, the output is handed to openExcel instead.
-                    _app.openExcel(outputFilepath)
+                    ' If Workbooks.Open throws, the runner opens the output with its own viewer instead.
+                    runner.openPreviewFile(outputFilepath)
                 End Try
             End If
 
@@ -1165,7 +1164,7 @@ Public Class Manager4SELNORIA
     End Function
 
 
-    Private Sub _app_WindowActivate(ByVal Doc As Microsoft.Office.Interop.Word.Document, ByVal Wn As Microsoft.Office.Interop.Word.Window) Handles _app.WindowActivate
+    Private Sub _app_WindowActivate(ByVal Wb As Microsoft.Office.Interop.Excel.Workbook, ByVal Wn As Microsoft.Office.Interop.Excel.Window) Handles _app.WindowActivate
 
     End Sub
 

@@ -19,6 +19,24 @@ Partial Public Class MenuUpdate
     Private _xmlpmenu As CommandBarPopup = Nothing
 
     ''' <summary>
+    ''' Finds the Normal template (mTemplateFileName) among Word's loaded templates: the menu
+    ''' changes land in it, so callers mark it saved. It stays Nothing when no loaded template
+    ''' has that name, or the host has no Templates collection.
+    ''' </summary>
+    Public Sub setTemplate()
+        Dim app As Object = _app
+        Try
+            For Each t As Object In app.Templates
+                If String.Compare(t.Name, mTemplateFileName, True) = 0 Then
+                    mTEMPLATE = t
+                    Exit For
+                End If
+            Next
+        Catch ex As MissingMemberException
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Sets Enabled on a menu control, skipping a Nothing control, and optionally renames it. The
     ''' template is then marked as saved so the menu change does not count as an unsaved edit.
     ''' </summary>

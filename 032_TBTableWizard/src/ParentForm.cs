@@ -69,7 +69,7 @@ namespace TBTableWizard
             set
             {
                 if (!string.IsNullOrEmpty(value) && File.Exists(value))
-                    picture_image.Image = Image.FromFile(value);
+                    picture_image.Image = Image.FromStream(new MemoryStream(File.ReadAllBytes(value)));
             }
         }
 

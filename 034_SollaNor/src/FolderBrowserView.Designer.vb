@@ -43,7 +43,7 @@ Partial Class FolderBrowserView
         '
         'SmallFolderImages
         '
-        Me.SmallFolderImages.ImageStream = CType(resources.GetObject("SmallFolderImages.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ImageListFill.fill(Me.SmallFolderImages, resources, "SmallFolderImages")
         Me.SmallFolderImages.TransparentColor = System.Drawing.Color.Transparent
         Me.SmallFolderImages.Images.SetKeyName(0, "xml_folder_small.gif")
         Me.SmallFolderImages.Images.SetKeyName(1, "smallreport.gif")

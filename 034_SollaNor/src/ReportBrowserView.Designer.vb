@@ -125,7 +125,7 @@ Partial Class ReportBrowserView
         '
         'SmallFolderImages
         '
-        Me.SmallFolderImages.ImageStream = CType(resources.GetObject("SmallFolderImages.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ImageListFill.fill(Me.SmallFolderImages, resources, "SmallFolderImages")
         Me.SmallFolderImages.TransparentColor = System.Drawing.Color.Transparent
         Me.SmallFolderImages.Images.SetKeyName(0, "xml_folder_small.gif")
         Me.SmallFolderImages.Images.SetKeyName(1, "smallreport.gif")
@@ -247,7 +247,7 @@ Partial Class ReportBrowserView
         '
         'LargeFolderImages
         '
-        Me.LargeFolderImages.ImageStream = CType(resources.GetObject("LargeFolderImages.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ImageListFill.fill(Me.LargeFolderImages, resources, "LargeFolderImages")
         Me.LargeFolderImages.TransparentColor = System.Drawing.Color.Transparent
         Me.LargeFolderImages.Images.SetKeyName(0, "tree_folder2.gif")
         Me.LargeFolderImages.Images.SetKeyName(1, "report.gif")
@@ -293,7 +293,7 @@ Partial Class ReportBrowserView
         '
         'LargeDetailImages
         '
-        Me.LargeDetailImages.ImageStream = CType(resources.GetObject("LargeDetailImages.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ImageListFill.fill(Me.LargeDetailImages, resources, "LargeDetailImages")
         Me.LargeDetailImages.TransparentColor = System.Drawing.Color.Transparent
         Me.LargeDetailImages.Images.SetKeyName(0, "layout_template_large.gif")
         Me.LargeDetailImages.Images.SetKeyName(1, "excel_large.gif")

@@ -163,7 +163,7 @@ Public Class ReportBrowserView
         Return location
     End Function
 
-    Public Sub setTranslator(ByVal translator As XliffTranslator)
+    Public Sub setTranslator(ByVal translator As XliffTranslator) Implements Translatable.setTranslator
         Me.cachedTranslator = translator
         Me.workspaceLabel.Text = translator.GetTranslation("workspace")
         Me.workspaceTypeComboBox.Items.Add(translator.GetTranslation("xml_publisher"))
@@ -845,12 +845,16 @@ ErrorHandler:
         Application.DoEvents()
         ' ReadyState 4 is WebBrowserReadyState.Complete. The loop has no upper bound and returns
         ' only once the control reports complete. Each pass pumps messages, so other handlers of
-        ' this control can run while a navigation is pending.
-        While Not Me.WebBrowser1.ActiveXInstance.ReadyState = 4
-            Logger.log("ready state is: " & Me.WebBrowser1.ActiveXInstance.ReadyState)
-            Application.DoEvents()
-            System.Threading.Thread.Sleep(100)
-        End While
+        ' this control can run while a navigation is pending. A browser without an ActiveX
+        ' instance (Mono) throws NotSupportedException: there is nothing to wait for.
+        Try
+            While Not Me.WebBrowser1.ActiveXInstance.ReadyState = 4
+                Logger.log("ready state is: " & Me.WebBrowser1.ActiveXInstance.ReadyState)
+                Application.DoEvents()
+                System.Threading.Thread.Sleep(100)
+            End While
+        Catch ex As NotSupportedException
+        End Try
 
         If Not Me.reportModel Is Nothing Then
             If (url = "about:blank") Then

@@ -94,33 +94,33 @@ namespace Microsoft.Office.Interop.Excel
         /// SheetBeforeDoubleClick and returns whether a handler cancelled cell editing.</summary>
         public bool DoubleClick(Range Target)
         {
-            bool cancel = false;
-            SheetBeforeDoubleClick?.Invoke(Target.Worksheet, Target, ref cancel);
-            return cancel;
+            return Raise(SheetBeforeDoubleClick, Target.Worksheet, Target, false);
         }
 
-        internal void OnSheetChange(Range target) { SheetChange?.Invoke(target.Worksheet, target); }
-        internal void OnSelectionChange(Range target) { SheetSelectionChange?.Invoke(target.Worksheet, target); }
+        /// <summary>Calls each handler in turn; as with the host's event sinks, a handler's
+        /// exception goes no further. Returns the last argument (Cancel) as the handlers left it.</summary>
+        private static bool Raise(Delegate d, params object[] args)
+        {
+            if (d == null) return false;
+            foreach (Delegate h in d.GetInvocationList())
+            {
+                try { h.DynamicInvoke(args); }
+                catch (System.Reflection.TargetInvocationException) { }
+            }
+            return args[args.Length - 1] is bool b && b;
+        }
+
+        internal void OnSheetChange(Range target) { Raise(SheetChange, target.Worksheet, target); }
+        internal void OnSelectionChange(Range target) { Raise(SheetSelectionChange, target.Worksheet, target); }
 
         internal void OnActivate(Workbook wb)
         {
-            WorkbookActivate?.Invoke(wb);
-            WindowActivate?.Invoke(wb, wb.Window);
+            Raise(WorkbookActivate, wb);
+            Raise(WindowActivate, wb, wb.Window);
         }
 
-        internal bool OnBeforeClose(Workbook wb)
-        {
-            bool cancel = false;
-            WorkbookBeforeClose?.Invoke(wb, ref cancel);
-            return cancel;
-        }
-
-        internal bool OnBeforeSave(Workbook wb, bool saveAsUI)
-        {
-            bool cancel = false;
-            WorkbookBeforeSave?.Invoke(wb, saveAsUI, ref cancel);
-            return cancel;
-        }
+        internal bool OnBeforeClose(Workbook wb) { return Raise(WorkbookBeforeClose, wb, false); }
+        internal bool OnBeforeSave(Workbook wb, bool saveAsUI) { return Raise(WorkbookBeforeSave, wb, saveAsUI, false); }
     }
 
     public class Workbooks : IEnumerable
@@ -226,6 +226,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public void Activate()
         {
+            if (_app.Workbooks._active == this) return;
             _app.Workbooks._active = this;
             _app.OnActivate(this);
         }

@@ -17,8 +17,6 @@ namespace ReportServer
 {
     public class Server
     {
-        const string NsV1 = "http://xmlns.oracle.com/oxp/service/PublicReportService";
-        const string NsV2 = "http://xmlns.oracle.com/oxp/service/v2";
         const string NsSoap = "http://schemas.xmlsoap.org/soap/envelope/";
 
         readonly HttpListener _listener = new HttpListener();
@@ -79,8 +77,7 @@ namespace ReportServer
                     XDocument req;
                     using (var r = new StreamReader(ctx.Request.InputStream, Encoding.UTF8)) req = XDocument.Parse(r.ReadToEnd());
                     XElement op = req.Root.Element(XName.Get("Body", NsSoap)).Elements().First();
-                    string service = path.Substring(Math.Min(path.Length, _webdir.Length));
-                    if (!path.StartsWith(_webdir + "/")) service = "";
+                    string service = path.StartsWith(_webdir + "/") ? path.Substring(_webdir.Length) : path;
                     object result = Dispatch(service, op.Name.LocalName, op);
                     var resp = new XElement(XName.Get(op.Name.LocalName + "Response", op.Name.NamespaceName),
                         new XElement(XName.Get(op.Name.LocalName + "Return", op.Name.NamespaceName), Content(result, op.Name.Namespace)));
@@ -134,12 +131,15 @@ namespace ReportServer
 
         object Dispatch(string service, string op, XElement a)
         {
-            if (op == "login") { string user = CheckUser(a); string token = Guid.NewGuid().ToString("N"); lock (_sessions) _sessions[token] = user; return token; }
-            if (op == "logout") { lock (_sessions) return _sessions.Remove(Arg(a, "bipSessionToken")); }
-            CheckUser(a);
+            if (service + ":" + op == "/services/PublicReportService:logout") { lock (_sessions) return _sessions.Remove(Arg(a, "bipSessionToken")); }
+            string user = CheckUser(a);
             switch (service + ":" + op)
             {
-                case "/services/v2/SecurityService:isReportDeveloper": return UserRole(Arg(a, "userID")) == "developer";
+                case "/services/PublicReportService:login":
+                    string token = Guid.NewGuid().ToString("N");
+                    lock (_sessions) _sessions[token] = user;
+                    return token;
+                case "/services/v2/SecurityService:isReportDeveloper": return UserRole(user) == "developer";
                 case "/services/PublicReportService:getFolderContents": return FolderContents(PathArg(a));
                 case "/services/PublicReportService:getReportDefinition":
                 case "/services/v2/ReportService:getReportDefinition": return Definition(PathArg(a));

@@ -139,6 +139,13 @@ namespace Microsoft.Office.Interop.Word
             return v;
         }
 
+        /// <summary>The end-of-row position takes no text: it goes to the end of the row's last cell.</summary>
+        internal int Fix(int p)
+        {
+            if (p > 0 && T[p - 1] == '\a' && Tables.Any(t => t.Rows.Any(r => r.Mark == p && r.Cells.Count > 0))) return p - 1;
+            return p;
+        }
+
         internal CharFmt FmtAt(int p)
         {
             if (p > 0 && p - 1 < F.Count) return F[p - 1];
@@ -177,7 +184,7 @@ namespace Microsoft.Office.Interop.Word
         internal void Delete(int p, int n)
         {
             if (p < 0) { n += p; p = 0; }
-            if (p + n > T.Length) n = T.Length - p;
+            if (p + n > T.Length - 1) n = T.Length - 1 - p;   // the story's last paragraph mark stays
             if (n <= 0) return;
             T.Remove(p, n);
             F.RemoveRange(p, n);
@@ -239,6 +246,7 @@ namespace Microsoft.Office.Interop.Word
         internal FieldData AddField(int s, int e, int type)
         {
             if (e > s) Delete(s, e - s);
+            s = Fix(s);
             Insert(s, "\u0013\u2002\u2002\u2002\u2002\u2002\u0015", null);
             FieldData f = new FieldData { Start = s, End = s + 7, Type = type };
             Fields.Add(f);
@@ -282,7 +290,7 @@ namespace Microsoft.Office.Interop.Word
         internal TableData AddTable(int s, int e, int rows, int cols)
         {
             if (e > s) Delete(s, e - s);
-            int p = s;
+            int p = Fix(s);
             if (p > 0 && T[p - 1] != '\r' && T[p - 1] != '\a') { Insert(p, "\r", null); p++; }
             CellData parent = CellAt(p);
             rows = Math.Max(1, rows); cols = Math.Max(1, cols);
@@ -355,6 +363,7 @@ namespace Microsoft.Office.Interop.Word
 
         internal ShapeData AddShape(int p, string file)
         {
+            p = Fix(p);
             Insert(p, "\u0001", null);
             ShapeData s = new ShapeData { Pos = p, FileName = file ?? "" };
             try

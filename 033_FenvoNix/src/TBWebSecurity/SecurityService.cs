@@ -115,7 +115,7 @@ namespace FenvoNix.TBWebSecurity {
 
         /// <remarks/>
         [return: System.Xml.Serialization.XmlElementAttribute("isReportDeveloperReturn")]
-        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", RequestNamespace="http://xmlns.oracle.com/oxp/service/v2", ResponseNamespace="http://xmlns.oracle.com/oxp/service/v2", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
         public bool isReportDeveloper(string userID, string password) {
             object[] results = this.Invoke("isReportDeveloper", new object[] {
                         userID,

@@ -418,7 +418,7 @@ namespace FenvoNix.TBWebService {
         
         /// <remarks/>
         [return: System.Xml.Serialization.XmlElementAttribute("getReportDefinitionReturn")]
-        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", RequestNamespace="http://xmlns.oracle.com/oxp/service/PublicReportService", ResponseNamespace="http://xmlns.oracle.com/oxp/service/PublicReportService", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
         public ReportDefinition getReportDefinition(string reportAbsolutePath, string userID, string password) {
             object[] results = this.Invoke("getReportDefinition", new object[] {
                         reportAbsolutePath,
@@ -429,7 +429,7 @@ namespace FenvoNix.TBWebService {
         
         /// <remarks/>
         [return: System.Xml.Serialization.XmlElementAttribute("getFolderContentsReturn")]
-        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", RequestNamespace="http://xmlns.oracle.com/oxp/service/PublicReportService", ResponseNamespace="http://xmlns.oracle.com/oxp/service/PublicReportService", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
         public CatalogContents getFolderContents(string folderAbsolutePath, string userID, string password) {
             object[] results = this.Invoke("getFolderContents", new object[] {
                         folderAbsolutePath,

@@ -2,20 +2,17 @@ namespace FenvoNix.TBWebService {
     using System.Xml.Serialization;
 
     // Data types of the PublicReportService messages that the other files name but do not hold.
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class ReportResponse {
         [XmlElement(DataType = "base64Binary", IsNullable = true)]
         public byte[] reportBytes;
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class ParamNameValues {
         [XmlArray(IsNullable = true)]
         [XmlArrayItem("item", IsNullable = false)]
         public ParamNameValue[] listOfParamNameValues;
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class ReportDefinition {
         public string defaultOutputFormat;
         public string defaultTemplateId;
@@ -29,7 +26,6 @@ namespace FenvoNix.TBWebService {
         public ParamNameValue[] reportParameterNameValues;
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class TemplateFormatsLabelValues {
         [XmlArray(IsNullable = true)]
         [XmlArrayItem("item", IsNullable = false)]
@@ -42,20 +38,17 @@ namespace FenvoNix.TBWebService {
         public string templateURL;
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class TemplateFormatLabelValue {
         public string templateFormatLabel;
         public string templateFormatValue;
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class CatalogContents {
         [XmlArray(IsNullable = true)]
         [XmlArrayItem("item", IsNullable = false)]
         public ItemData[] catalogContents;
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class ItemData {
         public string absolutePath;
         public string displayName;
@@ -64,19 +57,15 @@ namespace FenvoNix.TBWebService {
     }
 
     // Named by the chunk, data source and job operations, which nothing in the suite calls.
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class ReportDataChunk {
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class JDBCDataSource {
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class FileDataSource {
     }
 
-    [XmlType(Namespace = "http://xmlns.oracle.com/oxp/service/PublicReportService")]
     public class JobInfo {
     }
 }

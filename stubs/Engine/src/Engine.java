@@ -55,7 +55,8 @@ public class Engine {
         List<String> l = new ArrayList<>();
         if (!rtf.contains("{\\title")) l.add("The document has no title.");
         if (rtf.contains("\\trowd") && !rtf.contains("\\trhdr")) l.add("A table has no header row.");
-        int pics = count(rtf, "{\\pict"), alts = count(rtf, "wzDescription");
+        int pics = count(rtf, "{\\pict"), alts = 0;
+        for (Matcher m = Pattern.compile("\\{\\\\sn wzDescription\\}\\{\\\\sv [^}]+\\}").matcher(rtf); m.find(); ) alts++;
         if (pics > alts) l.add((pics - alts) + " image(s) without alternative text.");
         return l;
     }
@@ -101,7 +102,7 @@ public class Engine {
         for (Tags.Part c : p.body) {
             if (c.tag != null) { translate(c, map); continue; }
             StringBuilder b = new StringBuilder();
-            for (String s : c.text.split("(?<=[\n\t])|(?=[\n\t])")) b.append(map.getOrDefault(s.trim(), s));
+            for (String s : c.text.split("(?<=[\n\t])|(?=[\n\t])")) b.append(map.containsKey(s.trim()) && !s.trim().isEmpty() ? s.replace(s.trim(), map.get(s.trim())) : s);
             c.text = b.toString();
         }
     }

@@ -11,7 +11,8 @@ class Out {
         String[] lines = text.split("\r?\n", -1);
         byte[] b;
         switch (type) {
-            case "HTML": case "PPT": case "PPT2007": b = utf8(html(lines, f.getName())); break;
+            case "HTML": b = utf8(html(lines, f.getName())); break;
+            case "PPT": case "PPT2007": b = pptx(lines); break;
             case "MHTML": b = utf8("MIME-Version: 1.0\r\nContent-Type: multipart/related; boundary=\"part\"\r\n\r\n--part\r\n"
                 + "Content-Type: text/html; charset=utf-8\r\nContent-Location: file:///report.html\r\n\r\n"
                 + html(lines, f.getName()) + "\r\n--part--\r\n"); break;
@@ -143,15 +144,71 @@ class Out {
             "xl/worksheets/sheet1.xml", s.toString() });
     }
 
+    static final String NS = " xmlns:a=\"http://schemas.openxmlformats.org/drawingml/2006/main\" xmlns:r=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships\""
+        + " xmlns:p=\"http://schemas.openxmlformats.org/presentationml/2006/main\"";
+    static final String REL = "http://schemas.openxmlformats.org/officeDocument/2006/relationships/";
+    static final String PML = "application/vnd.openxmlformats-officedocument.presentationml.";
+    static final String TREE = "<p:nvGrpSpPr><p:cNvPr id=\"1\" name=\"\"/><p:cNvGrpSpPr/><p:nvPr/></p:nvGrpSpPr><p:grpSpPr/>";
+
+    /** A presentation package (also for PPT): one slide per 20 lines, with the plain master, layout and theme it needs. */
+    static byte[] pptx(String[] lines) throws IOException {
+        int slides = Math.max(1, (lines.length + 19) / 20);
+        String fill = "<a:solidFill><a:schemeClr val=\"phClr\"/></a:solidFill>", font = "<a:latin typeface=\"Arial\"/><a:ea typeface=\"\"/><a:cs typeface=\"\"/>";
+        StringBuilder clr = new StringBuilder();
+        String[] names = { "dk1", "lt1", "dk2", "lt2", "accent1", "accent2", "accent3", "accent4", "accent5", "accent6", "hlink", "folHlink" };
+        String[] vals = { "000000", "FFFFFF", "1F497D", "EEECE1", "4F81BD", "C0504D", "9BBB59", "8064A2", "4BACC6", "F79646", "0000FF", "800080" };
+        for (int k = 0; k < names.length; k++) clr.append("<a:").append(names[k]).append("><a:srgbClr val=\"").append(vals[k]).append("\"/></a:").append(names[k]).append('>');
+        String three = fill + fill + fill;
+        String theme = "<a:theme xmlns:a=\"http://schemas.openxmlformats.org/drawingml/2006/main\" name=\"Plain\"><a:themeElements><a:clrScheme name=\"Plain\">" + clr
+            + "</a:clrScheme><a:fontScheme name=\"Plain\"><a:majorFont>" + font + "</a:majorFont><a:minorFont>" + font + "</a:minorFont></a:fontScheme>"
+            + "<a:fmtScheme name=\"Plain\"><a:fillStyleLst>" + three + "</a:fillStyleLst><a:lnStyleLst>" + "<a:ln>" + fill + "</a:ln><a:ln>" + fill + "</a:ln><a:ln>" + fill + "</a:ln>"
+            + "</a:lnStyleLst><a:effectStyleLst><a:effectStyle><a:effectLst/></a:effectStyle><a:effectStyle><a:effectLst/></a:effectStyle><a:effectStyle><a:effectLst/></a:effectStyle>"
+            + "</a:effectStyleLst><a:bgFillStyleLst>" + three + "</a:bgFillStyleLst></a:fmtScheme></a:themeElements></a:theme>";
+        List<String> parts = new ArrayList<>(Arrays.asList(
+            "ppt/theme/theme1.xml", theme,
+            "ppt/slideMasters/slideMaster1.xml", "<p:sldMaster" + NS + "><p:cSld><p:spTree>" + TREE + "</p:spTree></p:cSld><p:clrMap bg1=\"lt1\" tx1=\"dk1\" bg2=\"lt2\" tx2=\"dk2\""
+                + " accent1=\"accent1\" accent2=\"accent2\" accent3=\"accent3\" accent4=\"accent4\" accent5=\"accent5\" accent6=\"accent6\" hlink=\"hlink\" folHlink=\"folHlink\"/>"
+                + "<p:sldLayoutIdLst><p:sldLayoutId id=\"2147483649\" r:id=\"rId1\"/></p:sldLayoutIdLst></p:sldMaster>",
+            "ppt/slideMasters/_rels/slideMaster1.xml.rels", rels("rId1", REL + "slideLayout", "../slideLayouts/slideLayout1.xml", "rId2", REL + "theme", "../theme/theme1.xml"),
+            "ppt/slideLayouts/slideLayout1.xml", "<p:sldLayout" + NS + "><p:cSld><p:spTree>" + TREE + "</p:spTree></p:cSld><p:clrMapOvr><a:masterClrMapping/></p:clrMapOvr></p:sldLayout>",
+            "ppt/slideLayouts/_rels/slideLayout1.xml.rels", rels("rId1", REL + "slideMaster", "../slideMasters/slideMaster1.xml")));
+        StringBuilder ids = new StringBuilder(), types = new StringBuilder();
+        List<String> presRels = new ArrayList<>(Arrays.asList("rId1", REL + "slideMaster", "slideMasters/slideMaster1.xml", "rId2", REL + "theme", "theme/theme1.xml"));
+        for (int n = 1; n <= slides; n++) {
+            StringBuilder t = new StringBuilder();
+            for (int k = (n - 1) * 20; k < Math.min(lines.length, n * 20); k++)
+                t.append("<a:p><a:r><a:rPr lang=\"en-US\" sz=\"1400\"/><a:t>").append(esc(lines[k].replace("\t", "    "))).append("</a:t></a:r></a:p>");
+            if (t.length() == 0) t.append("<a:p/>");
+            parts.addAll(Arrays.asList("ppt/slides/slide" + n + ".xml", "<p:sld" + NS + "><p:cSld><p:spTree>" + TREE + "<p:sp><p:nvSpPr><p:cNvPr id=\"2\" name=\"Text\"/>"
+                + "<p:cNvSpPr txBox=\"1\"/><p:nvPr/></p:nvSpPr><p:spPr><a:xfrm><a:off x=\"457200\" y=\"457200\"/><a:ext cx=\"8229600\" cy=\"5943600\"/></a:xfrm>"
+                + "<a:prstGeom prst=\"rect\"><a:avLst/></a:prstGeom></p:spPr><p:txBody><a:bodyPr/><a:lstStyle/>" + t + "</p:txBody></p:sp></p:spTree></p:cSld></p:sld>",
+                "ppt/slides/_rels/slide" + n + ".xml.rels", rels("rId1", REL + "slideLayout", "../slideLayouts/slideLayout1.xml")));
+            ids.append("<p:sldId id=\"").append(255 + n).append("\" r:id=\"rId").append(n + 2).append("\"/>");
+            presRels.addAll(Arrays.asList("rId" + (n + 2), REL + "slide", "slides/slide" + n + ".xml"));
+            types.append("<Override PartName=\"/ppt/slides/slide").append(n).append(".xml\" ContentType=\"").append(PML).append("slide+xml\"/>");
+        }
+        parts.addAll(Arrays.asList("ppt/presentation.xml", "<p:presentation" + NS + "><p:sldMasterIdLst><p:sldMasterId id=\"2147483648\" r:id=\"rId1\"/></p:sldMasterIdLst>"
+                + "<p:sldIdLst>" + ids + "</p:sldIdLst><p:sldSz cx=\"9144000\" cy=\"6858000\"/><p:notesSz cx=\"6858000\" cy=\"9144000\"/></p:presentation>",
+            "ppt/_rels/presentation.xml.rels", rels(presRels.toArray(new String[0])),
+            "_rels/.rels", rels("rId1", REL + "officeDocument", "ppt/presentation.xml"),
+            "[Content_Types].xml", types("ppt/presentation.xml", PML + "presentation.main+xml").replace("</Types>", types
+                + "<Override PartName=\"/ppt/slideMasters/slideMaster1.xml\" ContentType=\"" + PML + "slideMaster+xml\"/>"
+                + "<Override PartName=\"/ppt/slideLayouts/slideLayout1.xml\" ContentType=\"" + PML + "slideLayout+xml\"/>"
+                + "<Override PartName=\"/ppt/theme/theme1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.theme+xml\"/></Types>")));
+        return zip(parts.toArray(new String[0]));
+    }
+
     static String types(String part, String type) {
         return "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?>\n<Types xmlns=\"http://schemas.openxmlformats.org/package/2006/content-types\">"
             + "<Default Extension=\"rels\" ContentType=\"application/vnd.openxmlformats-package.relationships+xml\"/>"
             + "<Default Extension=\"xml\" ContentType=\"application/xml\"/><Override PartName=\"/" + part + "\" ContentType=\"" + type + "\"/></Types>";
     }
 
-    static String rels(String id, String type, String target) {
-        return "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?>\n<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\">"
-            + "<Relationship Id=\"" + id + "\" Type=\"" + type + "\" Target=\"" + target + "\"/></Relationships>";
+    /** Relationships given as id, type, target triples. */
+    static String rels(String... r) {
+        StringBuilder b = new StringBuilder("<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?>\n<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\">");
+        for (int k = 0; k < r.length; k += 3) b.append("<Relationship Id=\"").append(r[k]).append("\" Type=\"").append(r[k + 1]).append("\" Target=\"").append(r[k + 2]).append("\"/>");
+        return b.append("</Relationships>").toString();
     }
 
     static byte[] zip(String[] entries) throws IOException {

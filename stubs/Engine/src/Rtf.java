@@ -1,13 +1,15 @@
 // Stand-in for the report engine (jars in TB_HOME\jlib): reads an RTF template as plain text.
 // Paragraphs and rows end lines, table cells end with a tab, and a text form field gives its tag
-// text (help or status text holding "<?...?>") in place of the text it displays.
+// text (help or status text holding "<?...?>") in place of the text it displays; a tag
+// <?ref:NAME?> stands for the tag kept in the document variable NAME.
 import java.util.*;
 import java.util.regex.*;
 
 class Rtf {
     private static final Set<String> SKIP = new HashSet<>(Arrays.asList("fonttbl", "colortbl", "stylesheet",
         "info", "pict", "listtable", "listoverridetable", "rsidtbl", "generator", "xmlnstbl", "themedata",
-        "colorschememapping", "latentstyles", "datastore", "nonshppict", "object", "mmathPr"));
+        "colorschememapping", "latentstyles", "datastore", "nonshppict", "nonesttables", "object", "mmathPr"));
+    private static final Pattern DOCVAR = Pattern.compile("\\\\\\*\\\\docvar\\s*\\{((?:[^{}\\\\]|\\\\.)*)\\}\\{((?:[^{}\\\\]|\\\\.)*)\\}");
     private static final Pattern TAGTEXT = Pattern.compile("\\\\ff(?:helptext|stattext)\\s?((?:[^{}\\\\]|\\\\.)*)");
     private final String s;
     private int i;
@@ -17,7 +19,10 @@ class Rtf {
     static String text(String rtf) {
         StringBuilder b = new StringBuilder();
         new Rtf(rtf).content(b);
-        return b.toString().replace("\t\n", "\n");
+        String t = b.toString().replace("\t\n", "\n");
+        Matcher v = DOCVAR.matcher(rtf);
+        while (v.find()) t = t.replace("<?ref:" + text(v.group(1)) + "?>", text(v.group(2)));
+        return t;
     }
 
     private void content(StringBuilder out) {
@@ -89,7 +94,7 @@ class Rtf {
         if (i < s.length() && s.charAt(i) == ' ') i++;
         switch (word) {
             case "par": case "line": case "row": case "sect": case "page": out.append('\n'); break;
-            case "cell": case "tab": out.append('\t'); break;
+            case "cell": case "nestcell": case "tab": out.append('\t'); break;
             case "u":
                 out.append((char) (Integer.parseInt(num) & 0xFFFF));
                 if (i < s.length() && s.charAt(i) == '\\' && i + 1 < s.length() && s.charAt(i + 1) == '\'') i += 4;
