@@ -16,8 +16,8 @@ namespace TBEditFF
             All,
             HasChild,
             NoChild,
-            Separator = HasChild,   // the for-each picker: nodes that group (separate) repeating data
-            NOATTR                  // every node except attributes (@name)
+            NOATTR,                 // every node except attributes (@name)
+            Separator = HasChild    // the for-each picker: nodes that group (separate) repeating data
         }
         private bool mfullPath_flg = true;
         private ComboBox mCB;

@@ -100,7 +100,14 @@ namespace ExcelHost
                     {
                         Button btn = new Button { AutoSize = true, Name = (string)b.Attribute("id") };
                         XElement def = b;
-                        btn.Click += (s, e) => { Call(_ribbon, (string)def.Attribute("onAction"), new Control4Ribbon(def)); Redraw(); };
+                        btn.Click += (s, e) =>
+                        {
+                            Call(_ribbon, (string)def.Attribute("onAction"), new Control4Ribbon(def));
+                            // A dialog that disposes itself inside its own ShowDialog (the log-on
+                            // screen does) leaves its owner disabled on Mono; the window is usable again.
+                            Enabled = true;
+                            Redraw();
+                        };
                         flow.Controls.Add(btn);
                         _controls.Add(new KeyValuePair<XElement, Control>(b, btn));
                     }

@@ -27,6 +27,10 @@ Public Class Installer
             props.SetValue(DEFAULTS(i), DEFAULTS(i + 1))
         Next
         props.Close()
+        ' The add-in installed is the ribbon one (Word 2007 and later): the online menus follow it.
+        Dim inst As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(homeKey().Replace("PATH_INFO", "INSTALLATION"))
+        inst.SetValue("Word2007", "1")
+        inst.Close()
     End Sub
 
     Public Shared Sub Main(ByVal args As String())

@@ -318,4 +318,28 @@ public class ExcelJobTests : IDisposable
         main.Invoke(null, new object[] { new[] { "c", "same", dump, dump, row } });
         Assert.Contains("<TD>OK", File.ReadAllText(row));
     }
+    [Fact]
+    public void LogOnToTheReportServerAndLogOff()
+    {
+        // The user's add-in key that TBAddUser writes when the add-in is turned on.
+        new TBAddUser.SELNORIARegistry().setWorkPath(_dir);
+        var l = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+        l.Start();
+        int port = ((System.Net.IPEndPoint)l.LocalEndpoint).Port;
+        l.Stop();
+        string stand = Path.Combine(Repo, "stubs", "ReportServer");
+        ReportServer.Server server = new ReportServer.Server(port, "/xmlpserver", Path.Combine(stand, "catalog"), Path.Combine(stand, "users.txt"));
+        server.Start();
+        try
+        {
+            _excel.Workbooks.Add();
+            // The log-on button's work runs after the timer tick, as a click would.
+            Run(() => _handler.runSELNORIA("tb_o_login"), Dialog<SollaNor.LoginScreen>(d => d.BeginInvoke(new Action(() =>
+                ((SollaNor.LoginScreenCommon)Field(d, "loginProxy")).userLogin("admin", "admin", "http://127.0.0.1:" + port + "/xmlpserver")))));
+            Assert.Equal(1, _handler.onlineStatus);
+            _handler.runSELNORIA("tb_o_logout");
+            Assert.Equal(0, _handler.onlineStatus);
+        }
+        finally { server.Stop(); }
+    }
 }
