@@ -158,8 +158,10 @@ namespace Microsoft.Office.Interop.Excel
         /// is already open is only activated.</summary>
         public Workbook Open(string Filename)
         {
-            string full = Workbook.HostPath(System.IO.Path.GetFullPath(Workbook.LocalPath(Filename)));
-            Workbook wb = _items.Find(w => string.Equals(w.FullName, full, StringComparison.OrdinalIgnoreCase));
+            string full = Workbook.HostPath(Filename);
+            Workbook wb = _items.Find(w => string.Equals(w.FullName.Replace('/', '\\'), full.Replace('/', '\\'), StringComparison.OrdinalIgnoreCase));
+            // as in Excel, an untouched new workbook that is the only one open gives way to the opened file
+            if (wb == null && _items.Count == 1 && _items[0].Path == "" && _items[0].Saved) Remove(_items[0]);
             if (wb == null)
             {
                 wb = new Workbook(_app, null);
@@ -207,14 +209,19 @@ namespace Microsoft.Office.Interop.Excel
             Saved = true;
         }
 
-        /// <summary>Excel reports paths with "\" separators; the code built for it relies on that.</summary>
-        internal static string HostPath(string p) { return p.Replace('/', '\\'); }
+        /// <summary>Excel reports a full path as it was given (the code finds its workbooks by the paths it built);
+        /// a relative one is made full, with "\" separators.</summary>
+        internal static string HostPath(string p)
+        {
+            bool rooted = p.StartsWith("/") || p.StartsWith("\\") || (p.Length > 1 && p[1] == ':');
+            return rooted ? p : System.IO.Path.GetFullPath(LocalPath(p)).Replace('/', '\\');
+        }
         internal static string LocalPath(string p) { return p.Replace('\\', System.IO.Path.DirectorySeparatorChar); }
 
         public Application Application { get { return _app; } }
         public string FullName { get { return _fullName; } }
-        public string Name { get { return _fullName.Substring(_fullName.LastIndexOf('\\') + 1); } }
-        public string Path { get { int i = _fullName.LastIndexOf('\\'); return i < 0 ? "" : _fullName.Substring(0, i); } }
+        public string Name { get { return _fullName.Substring(_fullName.LastIndexOfAny(new[] { '\\', '/' }) + 1); } }
+        public string Path { get { int i = _fullName.LastIndexOfAny(new[] { '\\', '/' }); return i < 0 ? "" : _fullName.Substring(0, i); } }
         public bool Saved { get; set; }
         public Sheets Worksheets { get { return new Sheets(this); } }
         public Sheets Sheets { get { return Worksheets; } }
@@ -238,7 +245,7 @@ namespace Microsoft.Office.Interop.Excel
             if (_app.OnBeforeSave(this, false)) return;
             string local = System.IO.Path.GetFullPath(LocalPath(Filename.ToString()));
             WorkbookFile.Write(this, local);
-            _fullName = HostPath(local);
+            _fullName = HostPath(Filename.ToString());
             Saved = true;
         }
 
@@ -248,7 +255,7 @@ namespace Microsoft.Office.Interop.Excel
             if (_app.OnBeforeSave(this, false)) return;
             string local = System.IO.Path.GetFullPath(LocalPath(_fullName));
             WorkbookFile.Write(this, local);
-            _fullName = HostPath(local);
+            _fullName = HostPath(_fullName);
             Saved = true;
         }
 

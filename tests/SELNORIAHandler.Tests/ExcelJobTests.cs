@@ -11,12 +11,12 @@ using Xunit;
 
 // The Excel add-in's jobs as the ribbon starts them: SELNORIAHandler.Handler.runSELNORIA(id) against
 // the Excel stand-in, with the dialogs answered from a timer (or closed after a while, so nothing hangs).
-public class ExcelJobTests : IDisposable
+public partial class ExcelJobTests : IDisposable
 {
     static readonly string Repo = FindRepo();
     readonly string _dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
     readonly ApplicationClass _excel = new ApplicationClass();
-    readonly SELNORIAHandler.Handler _handler = new SELNORIAHandler.Handler();
+    readonly SELNORIAHandler.Handler _handler;
     readonly string _data;
 
     static string FindRepo()
@@ -38,12 +38,15 @@ public class ExcelJobTests : IDisposable
         XliffTranslator t = new XliffTranslator();
         t.addTranslationAgent(new FileTranslationAgent());
         t.setCurrentLocale("en_US");
+        // Made after the home is registered: its settings (labels in the report display mode) come from there.
+        _handler = new SELNORIAHandler.Handler();
         _handler.setup(_excel, t);
     }
 
     public void Dispose()
     {
         _excel.Quit();
+        if (_server != null) _server.Stop();
     }
 
     Worksheet Sheet { get { return (Worksheet)_excel.ActiveSheet; } }
@@ -85,7 +88,17 @@ public class ExcelJobTests : IDisposable
             finally { busy = false; }
         };
         t.Start();
-        try { job(); } finally { t.Stop(); }
+        try
+        {
+            job();
+            // A modeless form (the parameter form) is answered after the job has returned.
+            while (next < answers.Length && ticks <= 120 && error == null)
+            {
+                System.Windows.Forms.Application.DoEvents();
+                System.Threading.Thread.Sleep(50);
+            }
+        }
+        finally { t.Stop(); }
         if (error != null) throw error;
         Assert.Equal(answers.Length, next);
     }
@@ -162,7 +175,7 @@ public class ExcelJobTests : IDisposable
         Assert.Equal(XlSheetVisibility.xlSheetHidden, meta.Visible);
         List<SELNORIAField> fields = Fields();
         Assert.Equal(new[] { "XDO_?XDOFIELD1?", "XDO_GROUP_?XDOG1?", "XDO_?XDOFIELD2?" }, fields.Select(f => f.name));
-        Assert.Equal("NAME", Sheet.Range("B7").Value);
+        Assert.Equal(" Name", Sheet.Range("B7").Value);
         Assert.Equal("<?AMOUNT?>", fields[2].tag);
         Assert.Equal("=Sheet1!$B$7:$C$7", fields[1].value);
         Assert.Equal("<xsl:for-each select=\".//ROW\">", fields[1].tag);
