@@ -174,6 +174,8 @@ namespace Microsoft.Office.Interop.Word
             string path = Document.Full(Convert.ToString(FileName));
             Document d = _app.Docs.FirstOrDefault(x => x.Path.Length > 0 && Document.Same(x.FullName, path));
             if (d != null && !Arg.Bool(Revert, false)) { _app.Activate(d); return d; }
+            // as in Word, an untouched new document that is the only one open gives way to the opened file
+            if (d == null && _app.Docs.Count == 1 && _app.Docs[0].Path.Length == 0 && _app.Docs[0].Saved) _app.Docs.RemoveAt(0);
             if (d == null) { d = new Document(_app, path); _app.Docs.Add(d); }
             d.Load(path);
             // the opened document is active while DocumentOpen runs; the window switch follows

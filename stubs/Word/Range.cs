@@ -5,6 +5,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
 using System.Runtime.CompilerServices;
+using System.Text;
 
 namespace Microsoft.Office.Interop.Word
 {
@@ -166,7 +167,15 @@ namespace Microsoft.Office.Interop.Word
             Text = what;
             Found = false;
             if (what.Length == 0) return false;
-            string all = _r.St.T.ToString();
+            // as Range.Text, the text searched leaves out the form fields' own marks; pos maps it back
+            string raw = _r.St.T.ToString();
+            StringBuilder sb = new StringBuilder();
+            List<int> pos = new List<int>();
+            for (int i = 0; i < raw.Length; i++)
+                if (raw[i] != '\u0013' && raw[i] != '\u0015') { sb.Append(raw[i]); pos.Add(i); }
+            pos.Add(raw.Length);
+            string all = sb.ToString();
+            Func<int, int> at0 = p => { int k = pos.BinarySearch(p); return k >= 0 ? k : ~k; };
             bool again = _r.S == _r.LastMatchS && _r.E == _r.LastMatchE;
             int from, to;
             if (fwd)
@@ -179,13 +188,14 @@ namespace Microsoft.Office.Interop.Word
                 from = again || _r.S == _r.E ? 0 : _r.S;
                 to = _r.S == _r.E || again ? _r.S : _r.E;
             }
+            from = at0(from); to = at0(to);
             StringComparison cmp = mc ? StringComparison.Ordinal : StringComparison.OrdinalIgnoreCase;
             int at = -1;
             if (to - from >= what.Length)
                 at = fwd ? all.IndexOf(what, from, to - from, cmp)
                          : all.LastIndexOf(what, to - 1, to - from, cmp);
             if (at < 0) return false;
-            _r.S = at; _r.E = at + what.Length;
+            _r.S = pos[at]; _r.E = pos[at + what.Length - 1] + 1;
             _r.LastMatchS = _r.S; _r.LastMatchE = _r.E;
             Found = true;
             return true;

@@ -236,7 +236,7 @@ namespace WordHost
                 {
                     Item it = Add("[" + f.Result.Replace('\u2002', ' ') + "]", Color.DarkRed, p, f.Range.End);
                     it.Field = f;
-                    Add("{" + f.StatusText + f.HelpText + "}", Color.Blue, p, f.Range.End).Field = f;
+                    Add("{" + f.StatusText + "}", Color.Blue, p, f.Range.End).Field = f;
                     p = f.Range.End;
                     continue;
                 }
@@ -285,7 +285,10 @@ namespace WordHost
         {
             Word.Selection sel = _app.Selection;
             int a = DispOf(sel.Start), b = sel.End > sel.Start ? DispOf(sel.End) : a;
+            bool drawing = _drawing;
+            _drawing = true;
             _view.Select(a, b - a);
+            _drawing = drawing;
             ShowStatus();
         }
 
@@ -293,7 +296,7 @@ namespace WordHost
         {
             Word.Selection sel = _app.Selection;
             string s = _app.ActiveDocument.FullName + "   position " + sel.Start + "-" + sel.End;
-            if (sel.FormFields.Count > 0) s += "   field tag: " + sel.FormFields[1].StatusText + sel.FormFields[1].HelpText;
+            if (sel.FormFields.Count > 0) s += "   field tag: " + sel.FormFields[1].StatusText;
             _status.Text = s;
         }
 

@@ -61,6 +61,8 @@ Public Class CrosstabTranslationTests
         tr.changeText()
         Dim body As String = doc.Range().Text
         Assert.StartsWith("Bonjour le monde" & vbCr, body)
+        ' the paragraph holding the field is found too (the code trims the text pieces around it)
+        Assert.Matches("\rTotal :\s*TOTAL\s*articles\r", body)
         ' the typed placeholder, made a field while translating, is text again
         Assert.Contains(vbCr & "Hello again <?NAME?>", body)
         Assert.Equal(1, doc.FormFields.Count)
