@@ -95,22 +95,25 @@ Public Class ChartDialogTests
         Return doc.SelectSingleNode("//" & root).OuterXml
     End Function
 
-    ' The layout follows the slots: one measure grouped by the labels gives one data row, two
-    ' measures give two rows, a series field groups the rows by it. Each reopens in the builder.
+    ' The layout follows the slots: ungrouped, one column per data row; grouped by the labels, one
+    ' measure gives one data row, two measures two rows, a series field groups the rows by it.
+    ' Each reopens in the builder with the same slots.
     <Theory>
-    <InlineData("SALES", "", "", "rowCount=""1""")>
-    <InlineData("SALES", "COST", "", "rowCount=""2""")>
-    <InlineData("SALES", "", "PRODUCT", "rowCount=""{count(xdoxslt:group(.//ROW,  'PRODUCT'))}""")>
-    Public Sub GroupedBarChartLayoutRoundTrips(ByVal m1 As String, ByVal m2 As String, ByVal series As String, ByVal rows As String)
+    <InlineData("SALES", "", "", False, "colCount=""{count(.//ROW)}""")>
+    <InlineData("SALES", "", "", True, "rowCount=""1""")>
+    <InlineData("SALES", "COST", "", True, "rowCount=""2""")>
+    <InlineData("SALES", "", "PRODUCT", True, "rowCount=""{count(xdoxslt:group(.//ROW,  'PRODUCT'))}""")>
+    Public Sub BarChartLayoutRoundTrips(ByVal m1 As String, ByVal m2 As String, ByVal series As String, ByVal grouped As Boolean, ByVal rows As String)
         Dim xml As String = Nothing
         runDialog("", Sub(d)
                           drop(d, m1, "Panel_measure")
                           If m2 <> "" Then drop(d, m2, "Panel_measure2")
                           drop(d, "REGION", "Panel_dimension1")
                           If series <> "" Then drop(d, series, "Panel_dimension2")
+                          CType(ctl(d, "CheckBox_grouping"), CheckBox).Checked = grouped
                           xml = okAndRead(d, "Graph")
                       End Sub)
-        Assert.Contains("for-each-group", xml)
+        Assert.Equal(grouped, xml.Contains("for-each-group"))
         Assert.Contains(rows, xml)
         Dim restoredTab As Integer = -1
         Dim restored As String = Nothing
