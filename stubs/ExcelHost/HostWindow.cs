@@ -8,22 +8,17 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.IO;
-using System.Reflection;
 using System.Windows.Forms;
-using System.Xml.Linq;
 using Microsoft.Office.Core;
 using Excel = Microsoft.Office.Interop.Excel;
 
 namespace ExcelHost
 {
-    public class HostWindow : Form, IRibbonUI
+    public class HostWindow : Form
     {
         private const int ROWS = 60, COLS = 16;
-        private static readonly XNamespace CUI = "http://schemas.microsoft.com/office/2006/01/customui";
         private readonly Excel.ApplicationClass _app = new Excel.ApplicationClass();
-        private object _ribbon;
-        private readonly FlowLayoutPanel _ribbonPanel = new FlowLayoutPanel { Dock = DockStyle.Top, AutoSize = true, Name = "ribbon" };
-        private readonly List<KeyValuePair<XElement, Control>> _controls = new List<KeyValuePair<XElement, Control>>();
+        private readonly RibbonHost _ribbonPanel = new RibbonHost();
         private readonly DataGridView _grid = new DataGridView { Dock = DockStyle.Fill, Name = "grid" };
         private readonly TextBox _nameBox = new TextBox { Width = 200, ReadOnly = true, Name = "namebox" };
         private readonly ComboBox _sheets = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Width = 160, Name = "sheets" };
@@ -74,84 +69,11 @@ namespace ExcelHost
             MainMenuStrip = _menu;
 
             if (workbook != null) _app.Workbooks.Open(Path.GetFullPath(workbook)); else _app.Workbooks.Add();
-            LoadAddIn();
+            // A dialog that disposes itself inside its own ShowDialog (the log-on screen does) leaves
+            // its owner disabled on Mono; after each command the window is usable again.
+            _ribbonPanel.Acted += (s, e) => { Enabled = true; Redraw(); };
+            _ribbonPanel.LoadAddIn("SELNORIAAddIn", _app, "Microsoft.Excel.Workbook");
             Redraw();
-        }
-
-        // ---- the add-in loader and the ribbon ----
-
-        /// <summary>Loads SELNORIAAddIn.dll from beside the host: ThisAddIn gets the application, then
-        /// the ribbon object's markup is drawn and its onLoad callback gets this window as the ribbon.</summary>
-        private void LoadAddIn()
-        {
-            Assembly asm = Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SELNORIAAddIn.dll"));
-            object addIn = Activator.CreateInstance(asm.GetType("SELNORIAAddIn.ThisAddIn"));
-            Call(addIn, "Startup", _app);
-            _ribbon = Call(addIn, "CreateRibbonExtensibilityObject");
-            XElement ui = XElement.Parse(((IRibbonExtensibility)_ribbon).GetCustomUI("Microsoft.Excel.Workbook"));
-            foreach (XElement tab in ui.Descendants(CUI + "tab"))
-                foreach (XElement group in tab.Elements(CUI + "group"))
-                {
-                    GroupBox box = new GroupBox { AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, Name = (string)group.Attribute("id") };
-                    FlowLayoutPanel flow = new FlowLayoutPanel { AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, Location = new Point(3, 16), WrapContents = false };
-                    box.Controls.Add(flow);
-                    _controls.Add(new KeyValuePair<XElement, Control>(group, box));
-                    foreach (XElement b in group.Elements(CUI + "button"))
-                    {
-                        Button btn = new Button { AutoSize = true, Name = (string)b.Attribute("id") };
-                        XElement def = b;
-                        btn.Click += (s, e) =>
-                        {
-                            Call(_ribbon, (string)def.Attribute("onAction"), new Control4Ribbon(def));
-                            // A dialog that disposes itself inside its own ShowDialog (the log-on
-                            // screen does) leaves its owner disabled on Mono; the window is usable again.
-                            Enabled = true;
-                            Redraw();
-                        };
-                        flow.Controls.Add(btn);
-                        _controls.Add(new KeyValuePair<XElement, Control>(b, btn));
-                    }
-                    _ribbonPanel.Controls.Add(box);
-                }
-            string onLoad = (string)ui.Attribute("onLoad");
-            if (onLoad != null) Call(_ribbon, onLoad, this);
-            Invalidate();
-        }
-
-        private static object Call(object target, string method, params object[] args)
-        {
-            try { return target.GetType().GetMethod(method).Invoke(target, args); }
-            catch (TargetInvocationException ex) { throw ex.InnerException; }
-        }
-
-        /// <summary>IRibbonUI.Invalidate: every label and enabled state is asked for again.</summary>
-        public new void Invalidate()
-        {
-            foreach (KeyValuePair<XElement, Control> p in _controls) InvalidateControl(p.Key, p.Value);
-            base.Invalidate();
-        }
-
-        public void InvalidateControl(string ControlID)
-        {
-            foreach (KeyValuePair<XElement, Control> p in _controls)
-                if ((string)p.Key.Attribute("id") == ControlID) InvalidateControl(p.Key, p.Value);
-        }
-
-        private void InvalidateControl(XElement def, Control c)
-        {
-            Control4Ribbon rc = new Control4Ribbon(def);
-            string getLabel = (string)def.Attribute("getLabel"), getEnabled = (string)def.Attribute("getEnabled");
-            c.Text = getLabel != null ? (string)Call(_ribbon, getLabel, rc) : (string)def.Attribute("label");
-            if (getEnabled != null) c.Enabled = (bool)Call(_ribbon, getEnabled, rc);
-        }
-
-        private class Control4Ribbon : IRibbonControl
-        {
-            private readonly XElement _def;
-            public Control4Ribbon(XElement def) { _def = def; }
-            public string Id { get { return (string)_def.Attribute("id"); } }
-            public object Context { get { return null; } }
-            public string Tag { get { return (string)_def.Attribute("tag"); } }
         }
 
         // ---- workbooks ----

@@ -10,22 +10,16 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.IO;
-using System.Reflection;
 using System.Windows.Forms;
-using System.Xml.Linq;
 using Microsoft.Office.Core;
 using Word = Microsoft.Office.Interop.Word;
 
 namespace WordHost
 {
-    public class HostWindow : Form, IRibbonUI
+    public class HostWindow : Form
     {
-        private static readonly XNamespace CUI = "http://schemas.microsoft.com/office/2006/01/customui";
         private readonly Word.Application _app = new Word.Application();
-        private object _ribbon;
-        private string _loadImage;
-        private readonly FlowLayoutPanel _ribbonPanel = new FlowLayoutPanel { Dock = DockStyle.Top, AutoSize = true, Name = "ribbon" };
-        private readonly List<KeyValuePair<XElement, object>> _controls = new List<KeyValuePair<XElement, object>>();
+        private readonly RibbonHost _ribbonPanel = new RibbonHost();
         private readonly RichTextBox _view = new RichTextBox { Dock = DockStyle.Fill, Name = "document", HideSelection = false, Font = new Font(FontFamily.GenericSansSerif, 10) };
         private readonly Label _status = new Label { Dock = DockStyle.Bottom, Height = 22, Name = "status" };
         private readonly MenuStrip _menu = new MenuStrip();
@@ -70,108 +64,10 @@ namespace WordHost
             MainMenuStrip = _menu;
 
             _app.DocumentChange += () => Redraw();
-            LoadAddIn();
+            _ribbonPanel.Acted += (s, e) => Redraw();
+            _ribbonPanel.LoadAddIn("TBWord2007AddIn", _app, "Microsoft.Word.Document");
             if (document != null) _app.Documents.Open(Path.GetFullPath(document)); else _app.Documents.Add();
             Redraw();
-        }
-
-        // ---- the add-in loader and the ribbon ----
-
-        /// <summary>Loads TBWord2007AddIn.dll from beside the host: ThisAddIn gets the application, then
-        /// the ribbon object's markup is drawn and its onLoad callback gets this window as the ribbon.</summary>
-        private void LoadAddIn()
-        {
-            Assembly asm = Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TBWord2007AddIn.dll"));
-            object addIn = Activator.CreateInstance(asm.GetType("TBWord2007AddIn.ThisAddIn"));
-            Call(addIn, "Startup", _app);
-            _ribbon = Call(addIn, "CreateRibbonExtensibilityObject");
-            XElement ui = XElement.Parse(((IRibbonExtensibility)_ribbon).GetCustomUI("Microsoft.Word.Document"));
-            _loadImage = (string)ui.Attribute("loadImage");
-            foreach (XElement tab in ui.Descendants(CUI + "tab"))
-                foreach (XElement group in tab.Elements(CUI + "group"))
-                {
-                    GroupBox box = new GroupBox { AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, Name = (string)group.Attribute("id") };
-                    FlowLayoutPanel flow = new FlowLayoutPanel { AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, Location = new Point(3, 16), WrapContents = false };
-                    box.Controls.Add(flow);
-                    _controls.Add(new KeyValuePair<XElement, object>(group, box));
-                    foreach (XElement b in group.Elements())
-                    {
-                        Button btn = new Button { AutoSize = true, Name = (string)b.Attribute("id"), TextImageRelation = TextImageRelation.ImageAboveText };
-                        XElement def = b;
-                        if (b.Name == CUI + "menu")
-                        {
-                            ContextMenuStrip drop = new ContextMenuStrip();
-                            foreach (XElement mb in b.Elements(CUI + "button"))
-                            {
-                                XElement mdef = mb;
-                                ToolStripMenuItem item = new ToolStripMenuItem { Name = (string)mb.Attribute("id") };
-                                item.Click += (s, e) => Action(mdef);
-                                drop.Items.Add(item);
-                                _controls.Add(new KeyValuePair<XElement, object>(mb, item));
-                            }
-                            btn.Click += (s, e) => drop.Show(btn, new Point(0, btn.Height));
-                        }
-                        else btn.Click += (s, e) => Action(def);
-                        btn.Image = LoadImage((string)b.Attribute("image"));
-                        flow.Controls.Add(btn);
-                        _controls.Add(new KeyValuePair<XElement, object>(b, btn));
-                    }
-                    _ribbonPanel.Controls.Add(box);
-                }
-            string onLoad = (string)ui.Attribute("onLoad");
-            if (onLoad != null) Call(_ribbon, onLoad, this);
-            Invalidate();
-        }
-
-        private void Action(XElement def)
-        {
-            Call(_ribbon, (string)def.Attribute("onAction"), new Control4Ribbon(def));
-            Redraw();
-        }
-
-        /// <summary>The picture the loadImage callback gives, when it is one this window can draw.</summary>
-        private Image LoadImage(string name)
-        {
-            if (name == null || _loadImage == null) return null;
-            return Call(_ribbon, _loadImage, name) as Image;
-        }
-
-        private static object Call(object target, string method, params object[] args)
-        {
-            try { return target.GetType().GetMethod(method).Invoke(target, args); }
-            catch (TargetInvocationException ex) { throw ex.InnerException; }
-        }
-
-        /// <summary>IRibbonUI.Invalidate: every label and enabled state is asked for again.</summary>
-        public new void Invalidate()
-        {
-            foreach (KeyValuePair<XElement, object> p in _controls) InvalidateControl(p.Key, p.Value);
-            base.Invalidate();
-        }
-
-        public void InvalidateControl(string ControlID)
-        {
-            foreach (KeyValuePair<XElement, object> p in _controls)
-                if ((string)p.Key.Attribute("id") == ControlID) InvalidateControl(p.Key, p.Value);
-        }
-
-        private void InvalidateControl(XElement def, object c)
-        {
-            Control4Ribbon rc = new Control4Ribbon(def);
-            string getLabel = (string)def.Attribute("getLabel"), getEnabled = (string)def.Attribute("getEnabled");
-            string text = getLabel != null ? (string)Call(_ribbon, getLabel, rc) : (string)def.Attribute("label");
-            bool enabled = getEnabled == null || (bool)Call(_ribbon, getEnabled, rc);
-            if (c is Control) { ((Control)c).Text = text; ((Control)c).Enabled = enabled; }
-            else { ((ToolStripItem)c).Text = text; ((ToolStripItem)c).Enabled = enabled; }
-        }
-
-        private class Control4Ribbon : IRibbonControl
-        {
-            private readonly XElement _def;
-            public Control4Ribbon(XElement def) { _def = def; }
-            public string Id { get { return (string)_def.Attribute("id"); } }
-            public object Context { get { return null; } }
-            public string Tag { get { return (string)_def.Attribute("tag"); } }
         }
 
         // ---- documents ----
