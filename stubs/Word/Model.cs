@@ -174,8 +174,9 @@ namespace Microsoft.Office.Interop.Word
             foreach (Range r in LiveRanges())
             {
                 if (ReferenceEquals(r, self)) continue;
-                bool collapsed = r.S == r.E;
-                r.S = Shift(r.S, p, n, true);
+                // a range over the whole story (the document's own range) stays over the whole story
+                bool collapsed = r.S == r.E, whole = r.S == 0 && r.E == T.Length - n;
+                r.S = whole ? 0 : Shift(r.S, p, n, true);
                 r.E = Shift(r.E, p, n, collapsed);
             }
             Doc.Touch();

@@ -208,20 +208,21 @@ Public Class StarterTests
         Assert.Equal({"<?NAME?>", "<?DEPT?>", "<?AMT?>"}, t.Where(Function(x) x = "<?NAME?>" Or x = "<?DEPT?>" Or x = "<?AMT?>").ToArray())
     End Sub
 
-    ' W21: a plain field opens the field editor; OK writes the new tag back to the field.
+    ' W21: a plain field opens the field editor; OK writes the new tag back to that field, also
+    ' when it stands at the start of the document.
     <Fact>
     Public Sub EditFieldWritesTheEditedTagBack()
         Dim doc As Object = newDoc("", 0, 0)
-        addField(doc, "<?NAME?>", "NAME")
         addField(doc, "<?AMT?>", "AMT")
-        doc.FormFields(2).Select()
+        addField(doc, "<?NAME?>", "NAME")
+        doc.FormFields(1).Select()
         Dim s As New TBStarter.EditStarter()
         s.setDataPath(data)
         s.setbvFile("")
         Dim r As Integer = drive(Of Form_edit_formfield)(ok(Of Form_edit_formfield)(
             Sub(f) pick(ctl(Of ComboBox)(f, "ComboBox_function"), "Sum")), AddressOf s.startModule)
         Assert.Equal(0, r)
-        Assert.Equal({"<?NAME?>", "<?sum(AMT)?>"}, tags())
+        Assert.Equal({"<?sum(AMT)?>", "<?NAME?>"}, tags())
     End Sub
 
     ' W21: EditStarter chooses the editor from the selected field's tag.
