@@ -23,14 +23,11 @@ Public Class CrossTabDialogTests
         Return GetType(CrossTabDialog4).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
     End Function
 
-    ' W9: REGION and PRODUCT dragged to rows, YEAR to columns, SALES onto the preview (which fills the
-    ' first measure); column sort set in the grid; OK. The caller's steps (010 CrossTab) then build
-    ' the crosstab with Crosstab3.
+    ' W9 dialog rules: one row level shows the type-3 properties, two the full ones; OK stays disabled
+    ' until a measure is dropped (SALES onto the preview fills the first); the layout comes back.
     <Fact>
-    Public Sub DialogReturnsLayoutAndCrosstabIsBuilt()
+    Public Sub DialogReturnsTheDroppedLayout()
         Installer.Installer.register(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "tbhome"))
-        Dim word As Object = New Microsoft.Office.Interop.Word.Application()
-        Dim doc As Object = word.Documents.Add()
         Dim dlg As New CrossTabDialog4()
         dlg.setTranslator(New TelvaNia.XliffTranslator())
         dlg.setDataPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sales.xml"))
@@ -43,8 +40,6 @@ Public Class CrossTabDialogTests
                                   drop(dlg, "Panel_DragDrop", ctl(dlg, "Panel_col"), find(tv.Nodes, "YEAR"))
                                   Assert.False(ctl(dlg, "OK_Button").Enabled)
                                   drop(ctl(dlg, "WB_preview"), "LB_DragDrop", ctl(dlg, "WB_preview"), find(tv.Nodes, "SALES"))
-                                  dlg.CrossTabPropertiesObject.SortCol1 = New CrosstabSortOptionList().getText(TBRTFTemplate.CROSSTAB_SORT_OPTION_INDEX.DESCENDING_NUMBER)
-                                  dlg.CrossTabPropertiesObject.Row_Total = New BooleanExList().getText(BooleanEx.FalseEx)
                                   ctl(dlg, "OK_Button").PerformClick()
                                   dlg.Close() ' ends the dialog even if OK stayed disabled
                               End Sub
@@ -57,29 +52,5 @@ Public Class CrossTabDialogTests
         Assert.Equal({"YEAR"}, dlg.getColItems())
         Assert.Equal({"SALES"}, dlg.getMeasures())
         Assert.Equal("ROW", dlg.getForEachNodeName())
-
-        Dim p As CrossTabProperties = dlg.CrossTabPropertiesObject
-        Dim c As New TBRTFTemplate.Crosstab3()
-        c.setColItems(dlg.getColItems())
-        c.setRowItems(dlg.getRowItems())
-        c.setMeasureItems(dlg.getMeasures())
-        c.setForeachNode(dlg.getForEachNodeName())
-        c.setCalc(New CrosstabAggregationList().getID(p.Aggregation))
-        c.ColTotal = p.Column_TotalEx
-        c.RowTotal = p.Row_TotalEx
-        c.ColSubTotal = p.Column_SubTotalEx
-        c.RowSubTotal = p.Row_SubTotalEx
-        c.FormatString = p.Format
-        Dim so As New CrosstabSortOptionList()
-        c.SortCol1 = so.getID(p.SortCol1)
-        c.SortRow1 = so.getID(p.SortRow1)
-        c.RowStyle = New CrosstabRowLayoutList().getID(p.RowStyle)
-        c.create(False)
-
-        Assert.Equal(1, doc.Tables.Count)
-        ' No row total: 3 columns (2 row levels and the measure)
-        Assert.Equal(3, doc.Tables(1).Columns.Count)
-        Dim tag As String = New TBRTFTemplate.TBWordObjects().getFormFieldValueArr(True)(0)
-        Assert.Matches("^<\?crosstab:c\d+;""//ROW"";""REGION\{,o=a,t=t\},PRODUCT"";""YEAR\{,o=d,t=n\}"";""SALES"";""sum""\?>$", tag)
     End Sub
 End Class

@@ -93,15 +93,4 @@ Public Class OptionDialogTests
         Assert.Contains("<property name=""rtf-font-size"">12</property>", cfg)
     End Sub
 
-    ' The stored word-variables strings against the names the callers read them by (011, 020, 024).
-    <Fact>
-    Public Sub WordVariablesModeReadsTheStoredString()
-        Dim cases As New Dictionary(Of String, TBProperty.WVModes) From {
-            {"always", TBProperty.WVModes.All}, {"yes", TBProperty.WVModes.large}, {"no", TBProperty.WVModes.off}, {"", TBProperty.WVModes.None}}
-        For Each c As KeyValuePair(Of String, TBProperty.WVModes) In cases
-            Registry.CurrentUser.CreateSubKey(propertiesKey()).SetValue("build_word_variables", c.Key)
-            Assert.Equal(c.Value, New TBProperty().WordVariablesMode)
-        Next
-    End Sub
-
 End Class

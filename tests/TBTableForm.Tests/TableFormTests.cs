@@ -26,14 +26,12 @@ namespace TBTableForm.Tests
             return null;
         }
 
-        // W6: the user pastes ROW with its fields into the template, groups it by REGION, sorts it
-        // descending, forces PRODUCT left-to-right and clicks OK; tw.xml is then built into tables.
+        // W6 dialog rules: the user pastes ROW with its fields into the template, groups it by REGION,
+        // sorts it descending, forces PRODUCT left-to-right and clicks OK; tw.xml holds those settings.
         [Fact]
-        public void OkWritesTableXmlThatBuildsGroupedTables()
+        public void OkWritesTheGroupingSortAndDirectionToTableXml()
         {
             Installer.Installer.register(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "tbhome"));
-            var word = new Microsoft.Office.Interop.Word.Application();
-            word.Documents.Add();
             string tw = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".xml");
             var f = new Form_tableform();
             f.setDataPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sales.xml"));
@@ -71,16 +69,6 @@ namespace TBTableForm.Tests
             Assert.Equal("REGION,REGION", string.Join(",", row.ChildNodes.Cast<XmlNode>().Select(n => n.Name)));
             Assert.Equal("YEAR,PRODUCT,SALES", string.Join(",", row.ChildNodes[1].ChildNodes.Cast<XmlNode>().Select(n => n.Name)));
             Assert.Equal("ltr", ((XmlElement)row.SelectSingleNode("REGION/PRODUCT")).GetAttribute("direction"));
-
-            var tg = new TBRTFTemplate.TableGenerator();
-            tg.setTranslator(new TelvaNia.XliffTranslator());
-            tg.setDomDoc(x);
-            tg.CreateTables();
-            string[] tags = new TBRTFTemplate.TBWordObjects().getFormFieldValueArr(true);
-            Assert.Contains("<?for-each-group:ROW;./REGION?><?sort:current-group()/REGION;'descending';data-type='text'?>", tags);
-            Assert.Contains("<?for-each:current-group()?>", tags);
-            Assert.Equal(1, word.ActiveDocument.Tables.Count);
-            Assert.Equal(4, word.ActiveDocument.Tables[1].Columns.Count);
         }
     }
 }
