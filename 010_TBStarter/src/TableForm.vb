@@ -21,6 +21,7 @@ Public Class TableForm
 
         Try
             Dim p As New TBPath()
+            p.createTmpDirectory()
             ' This is the same temp-folder tw.xml file that TableWizard generates.
             Dim xmlPath As String = p.getTMPPath() + "\tw.xml"
 

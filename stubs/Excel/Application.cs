@@ -209,12 +209,12 @@ namespace Microsoft.Office.Interop.Excel
             Saved = true;
         }
 
-        /// <summary>Excel reports a full path as it was given (the code finds its workbooks by the paths it built);
-        /// a relative one is made full, with "\" separators.</summary>
+        /// <summary>Excel reports a full path with "\" separators; one the code built with "\" is kept as it was
+        /// given (the code finds its workbooks by the paths it built).</summary>
         internal static string HostPath(string p)
         {
             bool rooted = p.StartsWith("/") || p.StartsWith("\\") || (p.Length > 1 && p[1] == ':');
-            return rooted ? p : System.IO.Path.GetFullPath(LocalPath(p)).Replace('/', '\\');
+            return rooted && p.Contains("\\") ? p : System.IO.Path.GetFullPath(LocalPath(p)).Replace('/', '\\');
         }
         internal static string LocalPath(string p) { return p.Replace('\\', System.IO.Path.DirectorySeparatorChar); }
 

@@ -69,9 +69,7 @@ namespace ExcelHost
             MainMenuStrip = _menu;
 
             if (workbook != null) _app.Workbooks.Open(Path.GetFullPath(workbook)); else _app.Workbooks.Add();
-            // A dialog that disposes itself inside its own ShowDialog (the log-on screen does) leaves
-            // its owner disabled on Mono; after each command the window is usable again.
-            _ribbonPanel.Acted += (s, e) => { Enabled = true; Redraw(); };
+            _ribbonPanel.Acted += (s, e) => Redraw();
             _ribbonPanel.LoadAddIn("SELNORIAAddIn", _app, "Microsoft.Excel.Workbook");
             Redraw();
         }
@@ -176,18 +174,19 @@ namespace ExcelHost
         {
             if (e.RowIndex < 0 || e.ColumnIndex < 0) return;
             bool cancel = _app.DoubleClick(SheetRange(e.RowIndex, e.ColumnIndex, e.RowIndex, e.ColumnIndex));
-            Redraw();
+            _ribbonPanel.AfterCommand();
             if (!cancel) { _grid.CurrentCell = _grid[e.ColumnIndex, e.RowIndex]; _grid.BeginEdit(true); }
         }
 
-        /// <summary>A right-click shows the "Cell" command bar as a context menu.</summary>
+        /// <summary>A right-click on a cell outside the selection selects that cell, as in Excel, then
+        /// shows the "Cell" command bar as a context menu.</summary>
         private void GridMouseDown(object sender, DataGridViewCellMouseEventArgs e)
         {
             if (e.Button != MouseButtons.Right || e.RowIndex < 0 || e.ColumnIndex < 0) return;
             if (!_grid[e.ColumnIndex, e.RowIndex].Selected)
             {
-                _grid.ClearSelection();
-                _grid[e.ColumnIndex, e.RowIndex].Selected = true;
+                SheetRange(e.RowIndex, e.ColumnIndex, e.RowIndex, e.ColumnIndex).Select();
+                Redraw();
             }
             ContextMenuStrip menu = new ContextMenuStrip();
             AddControls(menu.Items, _app.CommandBars["Cell"].Controls);
@@ -201,7 +200,7 @@ namespace ExcelHost
                 if (!c.Visible) continue;
                 ToolStripMenuItem item = new ToolStripMenuItem(c.Caption) { Enabled = c.Enabled };
                 if (c is CommandBarPopup) AddControls(item.DropDownItems, ((CommandBarPopup)c).Controls);
-                else { CommandBarControl cc = c; item.Click += (s, e) => { cc.Execute(); Redraw(); }; }
+                else { CommandBarControl cc = c; item.Click += (s, e) => { cc.Execute(); _ribbonPanel.AfterCommand(); }; }
                 items.Add(item);
             }
         }

@@ -1,13 +1,21 @@
 ' STAND-IN: the product's installer step that registered the installed home.
 ' It writes TB_HOME (HKLM, the PATH_INFO key the code reads) pointing at this checkout's tbhome/,
-' and the machine-wide default settings under the Properties key beside it.
-' The key is taken from the code itself (TBAddUser.TBPath.TBSUBKEY), not written here again.
+' the machine-wide default settings under the Properties key beside it, and the product key with
+' the install folder and this installer's version (INSTALL_DIR, CURRENT_VERSION).
+' The keys are taken from the code itself (TBAddUser.TBPath.TBSUBKEY, TBAddUser.TBRegistry.TBSUBKEY),
+' not written here again.
 Imports System.Reflection
+
+<Assembly: AssemblyVersion("1.0.0.0")>
 
 Public Class Installer
 
     Public Shared Function homeKey() As String
         Return GetType(TBAddUser.TBPath).GetField("TBSUBKEY", BindingFlags.NonPublic Or BindingFlags.Static).GetRawConstantValue()
+    End Function
+
+    Private Shared Function productKey() As String
+        Return GetType(TBAddUser.TBRegistry).GetField("TBSUBKEY", BindingFlags.NonPublic Or BindingFlags.Static).GetRawConstantValue()
     End Function
 
     ' The same values TBAddUser's TBRegistry.createProperties writes when the machine has none.
@@ -31,6 +39,11 @@ Public Class Installer
         Dim inst As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(homeKey().Replace("PATH_INFO", "INSTALLATION"))
         inst.SetValue("Word2007", "1")
         inst.Close()
+        ' The product key: where it is installed (TBAddUser copies it to the user) and which version (About shows it).
+        Dim product As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(productKey())
+        product.SetValue("INSTALL_DIR", IO.Path.GetFullPath(tbhome))
+        product.SetValue("CURRENT_VERSION", GetType(Installer).Assembly.GetName().Version.ToString())
+        product.Close()
     End Sub
 
     Public Shared Sub Main(ByVal args As String())

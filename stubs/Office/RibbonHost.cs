@@ -19,7 +19,7 @@ namespace Microsoft.Office.Core
         private string _loadImage;
         private readonly List<KeyValuePair<XElement, object>> _controls = new List<KeyValuePair<XElement, object>>();
 
-        /// <summary>Raised after each onAction callback, so the host can redraw what the command changed.</summary>
+        /// <summary>Raised after each command (AfterCommand), so the host can redraw what the command changed.</summary>
         public event EventHandler Acted;
 
         public RibbonHost()
@@ -78,6 +78,16 @@ namespace Microsoft.Office.Core
         private void Action(XElement def)
         {
             Call(_ribbon, (string)def.Attribute("onAction"), new Control4Ribbon(def));
+            AfterCommand();
+        }
+
+        /// <summary>After a ribbon command, double-click or right-click action: a dialog that ends its modal
+        /// loop with Hide or Dispose leaves its owner disabled on Mono, so the host window is enabled
+        /// again; then Acted is raised.</summary>
+        public void AfterCommand()
+        {
+            Form host = FindForm();
+            if (host != null) host.Enabled = true;
             if (Acted != null) Acted(this, EventArgs.Empty);
         }
 

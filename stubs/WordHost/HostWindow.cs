@@ -225,7 +225,7 @@ namespace WordHost
             if (it.Field != null) it.Field.Select();
             else if (it.Shape != null) it.Shape.Select();
             _app.DoubleClick();
-            Redraw();
+            _ribbonPanel.AfterCommand();
         }
 
         /// <summary>A right-click shows the command bar Word would show there as a context menu.</summary>
@@ -262,7 +262,7 @@ namespace WordHost
                 if (c.BeginGroup && items.Count > 0) items.Add(new ToolStripSeparator());
                 ToolStripMenuItem item = new ToolStripMenuItem(c.Caption) { Enabled = c.Enabled };
                 if (c is CommandBarPopup) AddControls(item.DropDownItems, ((CommandBarPopup)c).Controls);
-                else { CommandBarControl cc = c; item.Click += (s, e) => { cc.Execute(); Redraw(); }; }
+                else { CommandBarControl cc = c; item.Click += (s, e) => { cc.Execute(); _ribbonPanel.AfterCommand(); }; }
                 items.Add(item);
             }
         }

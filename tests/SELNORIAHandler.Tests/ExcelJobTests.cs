@@ -280,8 +280,11 @@ public partial class ExcelJobTests : IDisposable
     public void AboutShowsTheAboutBox()
     {
         _excel.Workbooks.Add();
-        // The build number's registry key is not here: its message comes first.
-        Run(() => _handler.runSELNORIA("tb_op_about"), MessageOk, Dialog<TBAbout.FormAbout>(d => d.Close()));
+        Run(() => _handler.runSELNORIA("tb_op_about"), Dialog<TBAbout.FormAbout>(d =>
+        {
+            Assert.Matches(@"^Build \d", ((Label)Field(d, "label_build")).Text);
+            d.Close();
+        }));
     }
 
     [Fact]

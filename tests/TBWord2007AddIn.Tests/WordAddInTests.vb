@@ -282,7 +282,11 @@ Public Class RibbonTests
 
     <Fact>
     Public Sub AboutShowsTheAboutBox()
-        run(Sub() ribbon.RunTB(New Ctl("tb_op_about")), message(), dialog(Of TBAbout.FormAbout)(Sub(d) d.Close()))
+        run(Sub() ribbon.RunTB(New Ctl("tb_op_about")), dialog(Of TBAbout.FormAbout)(
+            Sub(d)
+                Assert.Matches("^Build \d", CType(fld(d, "label_build"), Label).Text)
+                d.Close()
+            End Sub))
     End Sub
 End Class
 
