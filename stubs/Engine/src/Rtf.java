@@ -1,7 +1,10 @@
 // Stand-in for the report engine (jars in TB_HOME\jlib): reads an RTF template as plain text.
-// Paragraphs and rows end lines, table cells end with a tab, and a text form field gives its tag
-// text (help or status text holding "<?...?>") in place of the text it displays; a tag
-// <?ref:NAME?> stands for the tag kept in the document variable NAME.
+// Paragraphs, rows, header and footer end lines, table cells are separated by a tab, and a text
+// form field gives its tag text (help or status text holding "<?...?>") in place of the text it
+// displays; a tag <?ref:NAME?> stands for the tag kept base64-encoded in the document variable
+// NAME. A row that starts blocks (for-each, if) and ends them in its last cell is part of them, so
+// a for-each over a row gives one row per data row.
+import java.nio.charset.StandardCharsets;
 import java.util.*;
 import java.util.regex.*;
 
@@ -11,18 +14,40 @@ class Rtf {
         "colorschememapping", "latentstyles", "datastore", "nonshppict", "nonesttables", "object", "mmathPr"));
     private static final Pattern DOCVAR = Pattern.compile("\\\\\\*\\\\docvar\\s*\\{((?:[^{}\\\\]|\\\\.)*)\\}\\{((?:[^{}\\\\]|\\\\.)*)\\}");
     private static final Pattern TAGTEXT = Pattern.compile("\\\\ff(?:helptext|stattext)\\s?((?:[^{}\\\\]|\\\\.)*)");
+    private static final Pattern REF = Pattern.compile("<\\?ref:([\\w.-]+)\\?>");
+    private static final char ROW = '\u001e';
+    private static final Pattern BLOCKROW = Pattern.compile("(?<![^\n" + ROW + "])((?:<\\?(?:for-each|if)[^?]*\\?>)+[^\n" + ROW + "]*?)((?:<\\?end [^?]*\\?>)+)\t?" + ROW);
     private final String s;
+    private final Map<String, String> vars = new HashMap<>();
     private int i;
 
-    private Rtf(String s) { this.s = s; }
+    private Rtf(String s) {
+        this.s = s;
+        Matcher v = DOCVAR.matcher(s);
+        while (v.find()) {
+            try { vars.put(text(v.group(1)), new String(Base64.getDecoder().decode(text(v.group(2)).trim()), StandardCharsets.UTF_8)); }
+            catch (IllegalArgumentException e) { }
+        }
+    }
 
     static String text(String rtf) {
         StringBuilder b = new StringBuilder();
         new Rtf(rtf).content(b);
-        String t = b.toString().replace("\t\n", "\n");
-        Matcher v = DOCVAR.matcher(rtf);
-        while (v.find()) t = t.replace("<?ref:" + text(v.group(1)) + "?>", text(v.group(2)));
-        return t;
+        return rows(b.toString());
+    }
+
+    /** A row that starts blocks (for-each, if) and ends them in its last cell is part of them: its end goes inside as many. */
+    private static String rows(String t) {
+        Matcher m = BLOCKROW.matcher(t);
+        StringBuffer b = new StringBuffer();
+        while (m.find()) {
+            int starts = m.group(1).replaceAll("^((?:<\\?(?:for-each|if)[^?]*\\?>)+).*", "$1").split("<\\?").length - 1;
+            String[] ends = m.group(2).split("(?=<\\?)");
+            int keep = Math.max(0, ends.length - starts);
+            m.appendReplacement(b, Matcher.quoteReplacement(m.group(1) + String.join("", Arrays.copyOf(ends, keep)) + ROW
+                + String.join("", Arrays.copyOfRange(ends, keep, ends.length))));
+        }
+        return m.appendTail(b).toString().replace(ROW, '\n').replace("\t\n", "\n");
     }
 
     private void content(StringBuilder out) {
@@ -40,6 +65,11 @@ class Rtf {
         Matcher m = Pattern.compile("\\\\(\\*|[a-zA-Z]+)").matcher(s).region(i, s.length());
         String word = m.lookingAt() ? m.group(1) : "";
         if (word.equals("*") || SKIP.contains(word)) { i = end(i); return; }
+        if (word.matches("(header|footer)[lrf]?")) {
+            content(out);
+            out.append('\n');
+            return;
+        }
         if (!word.equals("field")) { content(out); return; }
         int e = end(i);
         String raw = s.substring(i, e - 1);
@@ -49,7 +79,11 @@ class Rtf {
             Matcher t = TAGTEXT.matcher(raw.substring(inst, end(raw, inst + 1)));
             while (t.find()) {
                 String tag = text(t.group(1));
-                if (tag.contains("<?")) { out.append(tag); return; }
+                if (!tag.contains("<?")) continue;
+                Matcher r = REF.matcher(tag.trim());
+                if (r.matches() && vars.containsKey(r.group(1))) tag = vars.get(r.group(1));
+                out.append(tag);
+                return;
             }
         }
         if (rslt >= 0) out.append(text(raw.substring(rslt + 1, end(raw, rslt + 1) - 1)));
@@ -93,7 +127,8 @@ class Rtf {
         String num = s.substring(ns, i);
         if (i < s.length() && s.charAt(i) == ' ') i++;
         switch (word) {
-            case "par": case "line": case "row": case "sect": case "page": out.append('\n'); break;
+            case "par": case "line": case "sect": case "page": out.append('\n'); break;
+            case "row": out.append(ROW); break;
             case "cell": case "nestcell": case "tab": out.append('\t'); break;
             case "u":
                 out.append((char) (Integer.parseInt(num) & 0xFFFF));
