@@ -1,7 +1,8 @@
 // Stand-in for the report engine (TB_HOME\jlib\TBENGINE.jar, started by TBRunner.Runner with
 // tb_param.xml): previews and exports an RTF template with the data in the asked format, extracts
-// its texts to XLIFF, applies an XLIFF, fills Excel templates, and validates the template or checks
-// its accessibility. Errors and findings go to tmp\log\XDOPreview.log.
+// its texts to XLIFF (fields inside a text as [&n], a note saying where the text is and what its
+// fields show), applies an XLIFF, fills Excel templates, and validates the template or checks its
+// accessibility. Errors and findings go to tmp\log\XDOPreview.log.
 import java.io.File;
 import java.nio.charset.StandardCharsets;
 import java.nio.file.Files;
@@ -25,7 +26,9 @@ public class Engine {
         File template = p.file("template");
         if (type.equals("Excel") && ExcelTemplate.isWorkbook(template)) { ExcelTemplate.fill(p); return; }
         String raw = Param.read(template);
-        Tags tags = new Tags(Rtf.text(raw));
+        String text = Rtf.text(raw);
+        if (type.equals("PDFWITHXLIFF")) text = translate(text, p.file("xlifffile"));
+        Tags tags = new Tags(text);
         switch (type) {
             case "VALIDATION": report(p, "Template validation", tags.problems); return;
             case "ACCESSIBILITY": report(p, "Accessibility check", accessibility(raw)); return;
@@ -37,9 +40,9 @@ public class Engine {
         }
         File out = p.file("out");
         switch (type) {
-            case "XLIFF": write(out, xliff(tags, template.getName(), p.get("locale"))); break;
+            case "XLIFF": write(out, xliff(raw, template.getName(), p.get("locale"))); break;
             case "XSL": write(out, xsl(tags.root)); break;
-            case "PDFWITHXLIFF": translate(tags.root, p.file("xlifffile")); Out.write("PDF", tags.apply(p.data()), out); break;
+            case "PDFWITHXLIFF": Out.write("PDF", tags.apply(p.data()), out); break;
             default: Out.write(type, tags.apply(p.data()), out); break;
         }
     }
@@ -67,27 +70,47 @@ public class Engine {
         return n;
     }
 
-    /** The template's texts, each once, as translation units with the text as source and target. */
-    static String xliff(Tags tags, String name, String locale) {
-        Set<String> texts = new LinkedHashSet<>();
-        collect(tags.root, texts);
+    static final Pattern TAG = Pattern.compile("<\\?.*?\\?>", Pattern.DOTALL);
+    static final Pattern BLOCK = Pattern.compile("<\\?\\s*(?:for-each|end )[^?]*\\?>");
+    static final Pattern LEAD = Pattern.compile("(?:\\s|" + BLOCK.pattern() + ")*");
+
+    /** The template's texts, each once per place, as translation units: the n-th field inside a text as [&n] in source and
+     *  target, the note telling where the text is (header, footer, body) and what its fields show. */
+    static String xliff(String rtf, String name, String locale) {
+        Map<String, String> shown = new HashMap<>();
+        Set<String> seen = new HashSet<>();
         StringBuilder b = new StringBuilder("<?xml version=\"1.0\" encoding=\"UTF-8\"?>\n<xliff version=\"1.0\">\n<file source-language=\""
             + locale + "\" target-language=\"" + locale + "\" datatype=\"XDO\" original=\"" + Out.esc(name) + "\">\n<body>\n");
         int id = 0;
-        for (String t : texts)
-            b.append("<trans-unit id=\"").append(++id).append("\" translate=\"yes\"><source>").append(Out.esc(t))
-             .append("</source><target>").append(Out.esc(t)).append("</target></trans-unit>\n");
+        for (Map.Entry<String, String> story : Rtf.stories(rtf, shown).entrySet())
+            for (String seg : story.getValue().split("[\n\t]")) {
+                List<String> fields = new ArrayList<>();
+                String src = source(seg, fields);
+                if (!src.replaceAll("\\[&\\d+\\]", "").matches("(?s).*\\p{L}.*")) continue;
+                StringBuilder note = new StringBuilder("Text located: " + story.getKey());
+                for (int k = 0; k < fields.size(); k++) note.append(k == 0 ? ", token " : ", ").append("&").append(k + 1);
+                for (int k = 0; k < fields.size(); k++) note.append(k == 0 ? ": " : ", ").append(shown.getOrDefault(fields.get(k), ""));
+                if (!seen.add(src + "\n" + note)) continue;
+                b.append("<trans-unit id=\"").append(++id).append("\" translate=\"yes\"><source>").append(Out.esc(src))
+                 .append("</source><target>").append(Out.esc(src)).append("</target><note>").append(Out.esc(note.toString())).append("</note></trans-unit>\n");
+            }
         return b.append("</body>\n</file>\n</xliff>\n").toString();
     }
 
-    static void collect(Tags.Part p, Set<String> texts) {
-        for (Tags.Part c : p.body) {
-            if (c.tag == null) { for (String s : c.text.split("[\n\t]")) if (s.trim().matches(".*\\p{L}.*")) texts.add(s.trim()); }
-            else collect(c, texts);
+    /** A line or table cell as translation source: its n-th field as [&n] (fields gets their tags), block tags left out. */
+    static String source(String seg, List<String> fields) {
+        StringBuffer b = new StringBuffer();
+        Matcher m = TAG.matcher(seg);
+        while (m.find()) {
+            boolean block = BLOCK.matcher(m.group()).matches();
+            if (!block) fields.add(m.group());
+            m.appendReplacement(b, block ? "" : "[&" + fields.size() + "]");
         }
+        return m.appendTail(b).toString().trim();
     }
 
-    static void translate(Tags.Part p, File xliff) throws Exception {
+    /** The template text with each text whose source the XLIFF holds replaced by its target, fields and block tags kept. */
+    static String translate(String text, File xliff) throws Exception {
         Map<String, String> map = new HashMap<>();
         NodeList units = DocumentBuilderFactory.newInstance().newDocumentBuilder().parse(xliff).getElementsByTagName("trans-unit");
         for (int k = 0; k < units.getLength(); k++) {
@@ -95,16 +118,18 @@ public class Engine {
             NodeList s = u.getElementsByTagName("source"), t = u.getElementsByTagName("target");
             if (s.getLength() > 0 && t.getLength() > 0) map.put(s.item(0).getTextContent().trim(), t.item(0).getTextContent());
         }
-        translate(p, map);
-    }
-
-    static void translate(Tags.Part p, Map<String, String> map) {
-        for (Tags.Part c : p.body) {
-            if (c.tag != null) { translate(c, map); continue; }
-            StringBuilder b = new StringBuilder();
-            for (String s : c.text.split("(?<=[\n\t])|(?=[\n\t])")) b.append(map.containsKey(s.trim()) && !s.trim().isEmpty() ? s.replace(s.trim(), map.get(s.trim())) : s);
-            c.text = b.toString();
+        StringBuilder b = new StringBuilder();
+        for (String seg : text.split("(?<=[\n\t])|(?=[\n\t])")) {
+            List<String> fields = new ArrayList<>();
+            String t = map.get(source(seg, fields));
+            if (t == null || seg.trim().isEmpty()) { b.append(seg); continue; }
+            for (int k = fields.size(); k > 0; k--) t = t.replace("[&" + k + "]", fields.get(k - 1));
+            Matcher lead = LEAD.matcher(seg);
+            lead.lookingAt();
+            b.append(lead.group()).append(t);
+            for (Matcher m = BLOCK.matcher(seg.substring(lead.end())); m.find(); ) b.append(m.group());
         }
+        return b.toString();
     }
 
     /** The template as an XSL-FO stylesheet: texts as xsl:text, tags as XSLT instructions. */

@@ -19,6 +19,8 @@ class Rtf {
     private static final Pattern BLOCKROW = Pattern.compile("(?<![^\n" + ROW + "])((?:<\\?(?:for-each|if)[^?]*\\?>)+[^\n" + ROW + "]*?)((?:<\\?end [^?]*\\?>)+)\t?" + ROW);
     private final String s;
     private final Map<String, String> vars = new HashMap<>();
+    private final Map<String, String> shown = new HashMap<>();
+    private Map<String, StringBuilder> stories;
     private int i;
 
     private Rtf(String s) {
@@ -34,6 +36,19 @@ class Rtf {
         StringBuilder b = new StringBuilder();
         new Rtf(rtf).content(b);
         return rows(b.toString());
+    }
+
+    /** The texts of the body, header and footer apart (keys "body", "header", "footer"); shown gets the text each field shows, by its tag. */
+    static Map<String, String> stories(String rtf, Map<String, String> shown) {
+        Rtf r = new Rtf(rtf);
+        r.stories = new LinkedHashMap<>();
+        StringBuilder b = new StringBuilder();
+        r.content(b);
+        Map<String, String> m = new LinkedHashMap<>();
+        r.stories.forEach((k, v) -> m.put(k, rows(v.toString())));
+        m.put("body", rows(b.toString()));
+        shown.putAll(r.shown);
+        return m;
     }
 
     /** A row that starts blocks (for-each, if) and ends them in its last cell is part of them: its end goes inside as many. */
@@ -66,8 +81,9 @@ class Rtf {
         String word = m.lookingAt() ? m.group(1) : "";
         if (word.equals("*") || SKIP.contains(word)) { i = end(i); return; }
         if (word.matches("(header|footer)[lrf]?")) {
-            content(out);
-            out.append('\n');
+            StringBuilder story = stories == null ? out : stories.computeIfAbsent(word.substring(0, 6), k -> new StringBuilder());
+            content(story);
+            story.append('\n');
             return;
         }
         if (!word.equals("field")) { content(out); return; }
@@ -82,6 +98,7 @@ class Rtf {
                 if (!tag.contains("<?")) continue;
                 Matcher r = REF.matcher(tag.trim());
                 if (r.matches() && vars.containsKey(r.group(1))) tag = vars.get(r.group(1));
+                if (rslt >= 0) shown.put(tag, text(raw.substring(rslt + 1, end(raw, rslt + 1) - 1)));
                 out.append(tag);
                 return;
             }
