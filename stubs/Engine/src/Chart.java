@@ -1,14 +1,17 @@
 // Stand-in for the report engine's chart renderer (TB_HOME\jlib\DORMELIN.jar, started by DormeLin
 // ChartImage with chartimg_param.xml): draws the chart that chart.xml describes over the data as a
 // PNG of the asked width and height (out, in the tmp folder). A plain reading of the chart XML:
-// the row node and dimension from its group/count expressions, the first summed measure, the
-// graph type (bar, line, pie; gauge for type "gauge") and the title. Errors go to the log.
+// the row node and dimension from its group/count expressions, the first measure's expression
+// (its first data cell's value-of: per row, or per group of the dimension's value with
+// current-group() standing for the group's rows), the graph type (bar, line, pie; gauge for type
+// "gauge") and the title. Errors go to the log.
 import java.awt.*;
 import java.awt.image.BufferedImage;
 import java.util.*;
 import java.util.List;
 import java.util.regex.*;
 import javax.imageio.ImageIO;
+import javax.xml.xpath.*;
 import org.w3c.dom.Node;
 
 public class Chart {
@@ -31,17 +34,22 @@ public class Chart {
         String xml = Param.read(p.file("template"));
         String node = find(xml, "(?:count|group)\\(\\.//([\\w.-]+)", "");
         String dim = find(xml, "group\\(\\.//[\\w.-]+\\s*,\\s*'([\\w.-]+)'", "");
-        String measure = find(xml, "sum\\((?:current-group\\(\\)/)?([\\w.-]+)\\)", "");
+        String measure = find(xml, "<Cell>\\s*<xsl:value-of select=\"([^\"]+)\"", "");
         String graph = find(xml, "graphType=\\s*\"(\\w+)\"", "BAR");
         String title = find(xml, "<Title text=\"([^\"]*)\"", "");
         Tags t = new Tags("");
         LinkedHashMap<String, Double> values = new LinkedHashMap<>();
+        XPath xp = XPathFactory.newInstance().newXPath();
+        String[] group = { "" };
+        xp.setXPathVariableResolver(q -> group[0]);
         int k = 0;
         for (Node n : node.isEmpty() ? new ArrayList<Node>() : t.nodes(".//" + node, p.data())) {
             String label = dim.isEmpty() ? String.valueOf(++k) : t.value(dim, n);
-            double v;
-            try { v = measure.isEmpty() ? 1 : Double.parseDouble(t.value(measure, n).trim()); } catch (NumberFormatException e) { v = 0; }
-            values.merge(label, v, Double::sum);
+            if (values.containsKey(label) && !dim.isEmpty()) continue;
+            group[0] = label;
+            String expr = measure.replace("current-group()", dim.isEmpty() ? "." : "(//" + node + "[" + dim + "=$g])");
+            double v = measure.isEmpty() ? 1 : (Double) xp.evaluate(expr, n, XPathConstants.NUMBER);
+            values.merge(label, Double.isNaN(v) ? 0 : v, Double::sum);
         }
         int w = (int) Double.parseDouble(p.get("width").isEmpty() ? "288" : p.get("width"));
         int h = (int) Double.parseDouble(p.get("height").isEmpty() ? "216" : p.get("height"));
