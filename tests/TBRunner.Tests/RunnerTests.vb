@@ -39,10 +39,6 @@ Public Class RunnerTests
         Return f
     End Function
 
-    Private Shared Function salesTemplate() As String
-        Return template("sales.rtf", "Sales for |<?CUSTOMER?>", "<?for-each:ROW?>|<?NAME?>|\tab |<?AMOUNT?>|<?end for-each?>")
-    End Function
-
     ''' <summary>Runs the action with TB_HOME on the checkout's tbhome, closing any dialog it shows.</summary>
     Private Shared Sub run(ByVal action As Action)
         Installer.Installer.register(Path.Combine(repo, "tbhome"))
@@ -84,42 +80,6 @@ Public Class RunnerTests
         Return read(New TalmeTix.TBPath().getTMPPath() & "\log\XDOPreview.log")
     End Function
 
-    <Theory>
-    <InlineData("PDF", ".pdf", "%PDF")>
-    <InlineData("HTML", ".html", "<html")>
-    <InlineData("Excel2007", ".xlsx", "PK")>
-    <InlineData("XSL", ".xsl", "<?xml")>
-    <InlineData("RTF", ".rtf", "{\rtf1")>
-    Public Sub PreviewWritesParamsRunsEngineAndOpensOutput(ByVal format As String, ByVal ext As String, ByVal head As String)
-        Dim r As New TBRunner.Runner
-        Dim ok As Boolean
-        Dim handed As Boolean = preview(r, salesTemplate(), format, "", ok)
-        Assert.Equal("", logText())
-        Dim param As String = read(New TBRunner.TBParamXML().getFilePath())
-        Assert.Contains("<type>" & format & "</type>", param)
-        Assert.Contains("<data>" & data & "</data>", param)
-        Assert.Contains("<out>" & r.outfile & "</out>", param)
-        Assert.EndsWith(ext, r.outfile)
-        Assert.StartsWith(head, read(r.outfile))
-        ' RTF output is opened in Word by the caller, not handed to the viewer.
-        Assert.Equal(format <> "RTF", handed)
-        If format = "RTF" Then Assert.True(ok)
-        If format = "PDF" Or format = "RTF" Then Assert.Contains("Ink", read(r.outfile))
-    End Sub
-
-    <Fact>
-    Public Sub ExtractedTextTranslatesThePreview()
-        Dim xliff As String = Path.Combine(work, "sales.xlf")
-        Dim r As New TBRunner.Runner
-        Dim ok As Boolean
-        Assert.False(preview(r, salesTemplate(), "XLIFF", xliff, ok))
-        Assert.True(ok)
-        Assert.Contains("<source>Sales for</source>", read(xliff))
-        File.WriteAllText(xliff, read(xliff).Replace("<target>Sales for</target>", "<target>Ventes pour</target>"))
-        Assert.True(preview(r, salesTemplate(), "PDFWITHXLIFF", xliff, ok))
-        Assert.Contains("(Ventes pour Acme) Tj", read(r.outfile))
-    End Sub
-
     <Fact>
     Public Sub EngineErrorInLogFailsThePreview()
         Dim r As New TBRunner.Runner
@@ -131,10 +91,8 @@ Public Class RunnerTests
     End Sub
 
     <Fact>
-    Public Sub ValidationAndAccessibilityReportFindings()
+    Public Sub AccessibilityCheckReportsFindings()
         Dim rtf As String = template("check.rtf", "<?if:AMOUNT>1?>|big", "<?end for-each?>")
-        run(Sub() Call New TBRunner.Runner().runTBValidation(rtf))
-        Assert.Contains("2 problem(s) found", logText())
         run(Sub() Call New TBRunner.Runner().runRTFAccessibilityChecker(rtf))
         Assert.Contains("The document has no title.", logText())
     End Sub

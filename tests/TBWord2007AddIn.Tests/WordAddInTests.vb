@@ -441,3 +441,64 @@ Public Class OnlineTests
         Assert.Equal(2, handler.onlineStatus)
     End Sub
 End Class
+
+' W14, W15 with W17, W19: a template as the add-in writes it (fields kept in document variables, a
+' header text, a sentence with a field, Insert All Fields' table over the ORDER rows) run by the
+' ribbon's preview, extract text and validate commands through the engine stand-in.
+Public Class TemplateRunTests
+    Inherits AddInTestBase
+
+    Private ReadOnly rtf As String = Path.Combine(dir, "orders.rtf")
+
+    Public Sub New()
+        File.WriteAllText(data, "<ORDERS><CUSTOMER>Acme</CUSTOMER><ORDER><NO>1001</NO><AMOUNT>12.50</AMOUNT></ORDER>" &
+                                "<ORDER><NO>1002</NO><AMOUNT>7.25</AMOUNT></ORDER><ORDER><NO>1003</NO><AMOUNT>30.00</AMOUNT></ORDER></ORDERS>")
+        loadData()
+        app.ActiveDocument.Sections(1).Headers(1).Range.Text = "Order list"
+        app.Selection.TypeText("Orders for ")
+        run(Sub() ribbon.RunTB(New Ctl("tb_i_field")), dialog(Of TBFieldCreater.FieldCreaterDialog)(
+            Sub(d)
+                Dim tv As TreeView = fld(d, "treeView_data")
+                tv.SelectedNode = tv.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) CType(n.Tag, TalmeTix.TreeNodeItem).OriginalName = "CUSTOMER")
+                CType(fld(d, "button_insert"), Button).PerformClick()
+                CType(fld(d, "button_close"), Button).PerformClick()
+            End Sub))
+        app.Selection.TypeText("." & vbCr)
+        run(Sub() ribbon.RunTB(New Ctl("tb_i_insert_all_fields")))
+    End Sub
+
+    <Fact>
+    Public Sub PreviewShowsTheFieldAndOneRowPerOrder()
+        run(Sub() ribbon.RunTB(New Ctl("tb_p_rtf")), fileName(rtf))
+        Dim text As String = app.ActiveDocument.Content.Text
+        Assert.Contains("Orders for Acme.", text)
+        Assert.Contains("1001" & vbTab & "12.50" & vbCr & "1002" & vbTab & "7.25" & vbCr & "1003" & vbTab & "30.00" & vbCr, text)
+    End Sub
+
+    <Fact>
+    Public Sub ExtractedTextLocalizesTheTemplate()
+        Dim xlf As String = Path.Combine(dir, "orders.xlf")
+        run(Sub() ribbon.RunTB(New Ctl("tb_t_extract_text")), fileName(rtf), fileName(xlf))
+        Dim units As List(Of XElement) = XDocument.Load(xlf).Descendants("trans-unit").ToList()
+        Assert.Equal({"Order list|Text located: header", "Orders for [&1].|Text located: body, token &1: Customer", "No|Text located: body", "Amount|Text located: body"},
+                     units.Select(Function(u) u.Element("source").Value & "|" & u.Element("note").Value))
+        For Each u As XElement In units
+            u.Element("target").Value = u.Element("source").Value.Replace("Order list", "Liste").Replace("Orders for", "Commandes de").Replace("Amount", "Montant")
+        Next
+        units(0).Document.Save(xlf)
+        run(Sub() ribbon.RunTB(New Ctl("tb_t_localize_template")), message(), fileName(xlf))
+        Dim doc As Word.Document = app.ActiveDocument
+        Assert.Equal("Liste", doc.Sections(1).Headers(1).Range.Text.Trim())
+        Assert.StartsWith("Commandes de", doc.Content.Text)
+        Assert.Contains("No" & ChrW(7) & "Montant", doc.Content.Text)
+        Assert.Equal({"<?CUSTOMER?>", "<?for-each:ORDER?>", "<?NO?>", "<?AMOUNT?>", "<?end for-each?>"}, New TBRTFTemplate.TBWordObjects().getFormFieldValueArr(True).Where(Function(t) t <> ""))
+    End Sub
+
+    <Fact>
+    Public Sub ValidateReportsTheBadCode()
+        Call New TBRTFTemplate.TBWordObjects().addFF(app.Selection.Range, "<?ITEM[[?>")
+        Dim seen As New List(Of String)
+        run(Sub() ribbon.RunTB(New Ctl("tb_t_validate")), fileName(rtf), message(seen))
+        Assert.Equal({"Template validation: 1 problem(s) found." & vbLf & "Bad expression in <?ITEM[[?>"}, seen)
+    End Sub
+End Class
