@@ -697,7 +697,7 @@ Public Class Translation
                             sn(j).value = Trim(Mid(tstr, toknum, tokpos - toknum))
                             toknum = InStr(tokpos + 2, tstr, "]") + 1
                         Next j
-                        If Len(tstr) > toknum Then
+                        If Len(tstr) >= toknum Then
                             sn(j - 0).value = Trim(Right(tstr, Len(tstr) - toknum + 1))
                         End If
 

@@ -489,7 +489,7 @@ Public Class TemplateRunTests
         run(Sub() ribbon.RunTB(New Ctl("tb_t_localize_template")), message(), fileName(xlf))
         Dim doc As Word.Document = app.ActiveDocument
         Assert.Equal("Liste", doc.Sections(1).Headers(1).Range.Text.Trim())
-        Assert.StartsWith("Commandes de", doc.Content.Text)
+        Assert.Matches("^Commandes de[^\r]*\.\r", doc.Content.Text)
         Assert.Contains("No" & ChrW(7) & "Montant", doc.Content.Text)
         Assert.Equal({"<?CUSTOMER?>", "<?for-each:ORDER?>", "<?NO?>", "<?AMOUNT?>", "<?end for-each?>"}, New TBRTFTemplate.TBWordObjects().getFormFieldValueArr(True).Where(Function(t) t <> ""))
     End Sub
