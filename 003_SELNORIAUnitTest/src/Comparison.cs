@@ -64,7 +64,7 @@ namespace SELNORIAUnitTest
             {
                 List<string> list1 = getFileLineList(_in1);
                 List<string> list2 = getFileLineList(_in2);
-                // Only list1's length is walked: extra lines in the second file are ignored, and a
+                // Only list1's length is walked: extra lines in the second file fail the comparison, and a
                 // shorter second file throws, which the catch turns into a failure with an empty
                 // message.
                 for (int i = 0; i < list1.Count; i++)
@@ -78,7 +78,7 @@ namespace SELNORIAUnitTest
                     }
                 }
 
-                ret = true;
+                ret = list1.Count == list2.Count;
             }
             catch
             {
@@ -91,8 +91,8 @@ namespace SELNORIAUnitTest
             List<string> list = new List<string>();
             try
             {
-                // A missing or unreadable file yields an empty list instead of an error, so a
-                // missing first file compares as OK.
+                // A missing or unreadable file raises an error to the caller, so a
+                // missing first file fails the comparison.
                 FileStream fs = new FileStream(file, FileMode.Open);
                 StreamReader sr = new StreamReader(fs);
                 string line;
@@ -105,6 +105,7 @@ namespace SELNORIAUnitTest
             }
             catch
             {
+                throw;
             }
             return list;
         }
