@@ -144,14 +144,16 @@ namespace SELNORIAHandler
 
 					case "tb_i_field":
 						// checks for META-XML
-						checkMetatemplate();
+						if (!checkMetatemplate())
+							break;
 
 						_starter.openFieldCreator();
 						break;
 
 					case "tb_i_repeating_group":
 						// checks for META-XML
-						checkMetatemplate();
+						if (!checkMetatemplate())
+							break;
 
 						_starter.openForeachCreator();
 						break;
