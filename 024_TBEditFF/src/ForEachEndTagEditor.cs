@@ -98,6 +98,7 @@ namespace TBEditFF
                 }
 
                 ((TagEndForEach)mTm[mEndFieldIndex, mEndFieldInsideIndex]).IsGroup = mIsGroup;
+                ((TagEndForEach)mTm[mEndFieldIndex, mEndFieldInsideIndex]).IsXsl = _IsXsl;
             }
             catch
             {
