@@ -230,14 +230,14 @@ namespace TBEditFF {
                     for (int k = 0; mTm[i].Count > k; k++) {
                         Tag tag = mTm[i, k];
                         try {
-                            TreeNode tn = ((TreeViewCommon)_xml2t).selectSingleNodeByName(tag.InsideText, (TreeNode)null);
+                            TreeNode tn = ((TreeViewCommon)xml2).selectSingleNodeByName(tag.InsideText, (TreeNode)null);
                             if (tn.Text.Length < 1) {
                                 continue;
                             }
                             if (parentNode.Length < 1) {
                                 parentNode = ((TreeNodeItem)tn.Tag).OriginalFullPath;
                             }
-                            tn = ((TreeViewCommon)_xml2t).getCommonParentNode(parentNode, ((TreeNodeItem)tn.Tag).OriginalFullPath);
+                            tn = ((TreeViewCommon)xml2).getCommonParentNode(parentNode, ((TreeNodeItem)tn.Tag).OriginalFullPath);
                             parentNode = ((TreeNodeItem)tn.Tag).OriginalFullPath;
                         }
                         catch {
