@@ -413,10 +413,10 @@ namespace TBEditFF
 			// otherwise.
 			_Str = _Str.Replace(" ", "");
            
-			// The data field may hold only letters, digits, dots and hyphens (IgnoreCase);
+			// The data field may hold only letters, digits, dots, underscores and hyphens (IgnoreCase);
 			// anything else fails the match and leaves the builder controls disabled. a1 keeps the
 			// word characters in front so getXSL can put them back.
-			string regstr = @"(?<a1>\w*)<\?xdoxslt:set_variable\(\$_XDOCTX,\'(?<valstr>\w+)\',xdoxslt:get_variable\(\$_XDOCTX,\'" + @"\w+" + @"\'\)" + @"\+(?<datefield>[A-Z0-9.-]+)\)\?>";
+			string regstr = @"(?<a1>\w*)<\?xdoxslt:set_variable\(\$_XDOCTX,\'(?<valstr>\w+)\',xdoxslt:get_variable\(\$_XDOCTX,\'" + @"\w+" + @"\'\)" + @"\+(?<datefield>[A-Z0-9._-]+)\)\?>";
 			Regex regex = new Regex(regstr, RegexOptions.IgnoreCase);
 			Match match = regex.Match(_Str);
 			if (match.Success == true)
