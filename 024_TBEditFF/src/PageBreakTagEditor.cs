@@ -126,6 +126,7 @@ namespace TBEditFF
                             }
                             else
                             {
+                                mPbTag = new TagPageBreak("");
                                 mPbTag.FieldIndex = -1;
                             }
                         }
