@@ -165,7 +165,7 @@ namespace TBEditFF
         protected virtual void parse()
         {
             string s = mInsideStr;
-            s.TrimStart();
+            s = s.TrimStart();
             if (s == PB )
             {
                 mIsSet = true;
@@ -549,7 +549,7 @@ namespace TBEditFF
         protected virtual void parse()
         {
             string s = mInsideStr;
-            s.TrimStart();
+            s = s.TrimStart();
             if (s.StartsWith(TAGEND) )
             {
                 // Keeps what follows "end ", for example "if" from "end if".
