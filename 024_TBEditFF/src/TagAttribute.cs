@@ -64,11 +64,13 @@ namespace TBEditFF {
         protected void parse() {
             string str = mInsideStr;
 
-            str.Replace( " ", "" );
+            str = str.Replace( " ", "" );
 
             if ( str.StartsWith( ATTRIBUTES ) ) {
                 // Example: "attribute@block:width;'10'" gives the context "block" (between "@" and
                 // the first ":") and the remainder "width;'10'".
+                if ( str.IndexOf( ":" ) < 0 )
+                    return;
                 string ctxStr = str.Substring( str.IndexOf( "@" ) + 1,  str.IndexOf( ":" ) - ( str.IndexOf( "@" ) + 1) );
                 setCTX( ctxStr );
 
