@@ -126,8 +126,8 @@ namespace TBEditFF
         {
             String fn = mGroupByNode;
             String slash = "";
-            // A group node with no backslash is made relative with "./".
-            if (fn.IndexOf('\\') == -1)
+            // A group node with no backslash and no "./" prefix is made relative with "./".
+            if (fn.IndexOf('\\') == -1 && !fn.StartsWith("./"))
             {
                 slash = "./";
             }
