@@ -65,9 +65,10 @@ namespace TBEditFF
 
             int findex = 0;
             int findint = 0;
+            Tag temp = null;
             try
             {
-                Tag temp = getEndForEachTag(pForEachFieldIndex, 0);
+                temp = getEndForEachTag(pForEachFieldIndex, 0);
 
                 findex = temp.FieldIndex;
                 findint = temp.FieldInsideIndex;
@@ -80,7 +81,7 @@ namespace TBEditFF
             int findint2 = 0;
             foreach (Tag t in this.FieldList[findex])
             {
-                if (t is TagEndForEach && findint2 == findint)
+                if (t is TagEndForEach && object.ReferenceEquals(t, temp))
                 {
                     TagEndForEach tEFE = (TagEndForEach)t;
                     tEFE.IsGroup = mIsGroup;
@@ -120,9 +121,9 @@ namespace TBEditFF
                         else if (t is TagEndForEach)
                         {
                             Tag at = sf.Pop();
-                            // Tags are matched by field and inner position. If no for-each was
+                            // Tags are matched by reference. If no for-each was
                             // chosen, tf stays a blank tag that no real tag matches.
-                            if (at.FieldIndex == tf.FieldIndex && at.FieldInsideIndex == tf.FieldInsideIndex)
+                            if (object.ReferenceEquals(at, tf))
                             {
                                 return this.FieldList[findex][findint];
                             }
