@@ -43,7 +43,7 @@ namespace TBEditFF
                 if (mTagStr == null) return;
                 // Splits after every "?>" and adds the marker back to every piece except the last.
                 // Example: "<?a?><?b?>" gives "<?a?>", "<?b?>" and "".
-                mSAr = mTagStr.Replace("?>", "\n").Split('\n');
+                mSAr = mTagStr.Split(new string[] { "?>" }, StringSplitOptions.None);
                 
                 //restroe " ?>"
                 for (int i = 0; i < mSAr.Length - 1;i++)
