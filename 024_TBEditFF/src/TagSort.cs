@@ -131,6 +131,7 @@ namespace TBEditFF
                 {
                     // Drops the prefix plus the following slash before the last-segment cut below.
                     mElementName = mElementName.Substring(CG.Length + 1);
+                    mGrouping = true;
                 }
                 // Only the last path segment is kept, so "a/b/price" reads back as "price".
                 if (mElementName.IndexOf("/") >= 0)
