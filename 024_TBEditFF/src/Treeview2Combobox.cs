@@ -115,6 +115,10 @@ namespace TBEditFF
             {
                 _addstartflg = false; 
             }
+            else
+            {
+                _addstartflg = true;
+            }
 
             foreach (TreeNode tn in pTvw.Nodes)
             {
