@@ -302,6 +302,7 @@ namespace TBParameterPreview
             }
             catch
             {
+                paramchangeflg = false;
             }
         }
 
@@ -626,10 +627,6 @@ namespace TBParameterPreview
                 pr.nameText = pi.label;
                 pr.name = pi.name;
 
-                if (pr.showrefresh)
-                {
-                    button_refresh.Visible = true;
-                }
                 Logger.log("CreateRows  pi.value: "+pi.name + " / pi.label: "+pi.label);
                 Logger.log("CreateRows uitype: " + pi.uitype);
 
@@ -724,6 +721,11 @@ namespace TBParameterPreview
 
 
                 pr.set();
+
+                if (pr.showrefresh)
+                {
+                    button_refresh.Visible = true;
+                }
 
                 _lpa.Add(pr);
 
