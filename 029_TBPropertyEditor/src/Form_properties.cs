@@ -535,6 +535,11 @@ namespace TBPropertyEditor
                                 break;
                         }
                     }
+                    if (pr.val == null)
+                    {
+                        pr.val = new TextBox();
+                        pr.val.Text = getXdocValue(pr.keyText);
+                    }
                     pr.set();
                 }
             }
