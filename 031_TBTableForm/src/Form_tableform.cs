@@ -641,10 +641,18 @@ namespace TBTableForm {
 								_dNode = null;
 							}
 						}else {
-							drop_nodes( true);		
-							// Dragging within the template is a copy followed by removal of the
-							// original, which is a move.
-							_orgNode.Remove();	
+							bool canMove = _dNode != null && (ComboBox_addmethod.SelectedIndex == 0 || _dNode.Parent != null);
+							for (TreeNode p = _dNode; canMove && p != null; p = p.Parent) {
+								if (p == _orgNode) {
+									canMove = false;
+								}
+							}
+							if (canMove) {
+								drop_nodes( true);		
+								// Dragging within the template is a copy followed by removal of the
+								// original, which is a move.
+								_orgNode.Remove();	
+							}
 							_orgNode = null;
 							_dNode = null;
 						}
