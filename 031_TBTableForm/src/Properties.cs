@@ -366,13 +366,14 @@ namespace TBTableForm {
 				get { return _name.Text; }
 				set {
 					_name.Text = value;
-					// Creates a new ToolTip on every label change rather than reusing one.
+					// Updates the row's single ToolTip with the new label text.
 					setTip(ref _name,value);
 				}	
 			}
 			private int _margin;
 			public Label _name = new Label();
 			public ComboBox _value = new ComboBox();
+			private ToolTip _tip = new ToolTip();
 
 			public PropertyRow(int ind) {
 				_index = ind;
@@ -396,8 +397,7 @@ namespace TBTableForm {
 				return ((_index) * (_labelh + _margin));
 			}
 			protected void setTip(ref Label pl,string str){
-				ToolTip tt = new ToolTip();
-				tt.SetToolTip(pl,str);
+				_tip.SetToolTip(pl,str);
 			}
 		}
 	}
