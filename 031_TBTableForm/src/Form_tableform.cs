@@ -752,7 +752,13 @@ namespace TBTableForm {
 		}
 
 		private void button_ok_Click(object sender, EventArgs e) {
-			createTableXML();
+			// A failed save, such as an empty template, is reported and the dialog stays open.
+			try {
+				createTableXML();
+			} catch (Exception ex) {
+				MessageBox.Show(ex.Message);
+				return;
+			}
 			_clickedOK = true;
 			// Hiding ends ShowDialog without disposing the form, so the caller can still read
 			// clickedOK and xmlpath. Cancel leaves clickedOK unchanged.

@@ -20,8 +20,7 @@ namespace TBTableForm {
 			_file = filepath;
 		}
 		public void generate() {
-			// Any failure here is swallowed, so a failed save leaves no file and reports nothing.
-			try{
+			// Any failure here is passed on to the caller.
 			XmlElement doc = _doc.CreateElement("group");
 			_doc.AppendChild(doc);
 			XmlElement docp = _doc.CreateElement("result");
@@ -33,8 +32,6 @@ namespace TBTableForm {
 			// Only the first root node is written.
 			xmlcreate(_tv.Nodes[0],docp);
 			_doc.Save(_file);
-			}catch(Exception){
-			}
 		}
 		private void addAttribute(XmlElement pel,string pat,string pval) {
 			XmlAttribute attr = _doc.CreateAttribute(pat);
@@ -46,12 +43,12 @@ namespace TBTableForm {
 					// Element names cannot contain "@", so it is replaced by a marker string in
 					// the element name.
 					string u = (((TreeNodeItem)tn.Tag).OriginalName.Replace("@","AATTMMAARRKK"));
+					bool wasOng = _isOng;
 					XmlElement curInfo = _doc.CreateElement(u);
 					// Data
 					if (tn.Nodes.Count > 0) {
-						// _isOng becomes true once any group-by is written and is never reset, so
-						// later nodes in the same run, even outside that group, still count as
-						// grouped.
+						// _isOng is true while a group-by is written on one of this node's
+						// ancestors.
 						if( (int)((PropertyItem)((TreeNodeItem)tn.Tag).ObjectItem).ShowGroupingValue == (int)EnumBool.YES && _isOng){
 							string atr = ((TreeNodeItem)tn.Tag).OriginalName;
 							XmlElement nodename = _doc.CreateElement(atr);
@@ -73,8 +70,8 @@ namespace TBTableForm {
 						string gr = ((PropertyItem)((TreeNodeItem)tn.Tag).ObjectItem).Grouping;
 						if(gr.Length > 0){
 							addAttribute(curInfo,"group-by",gr);
-							// Also changes how getCalcXSL builds paths for every node written
-							// after this one.
+							// Also changes how getCalcXSL builds paths for the descendants of
+							// this node.
 							_isOng = true;
 						}
 						string sortByy = ((PropertyItem)((TreeNodeItem)tn.Tag).ObjectItem).Sortby;
@@ -119,6 +116,7 @@ namespace TBTableForm {
 					foreach(TreeNode cn in tn.Nodes) {
 						xmlcreate(cn,curInfo);
 					}
+					_isOng = wasOng;
 			}catch{}
 		}
 		/// <summary>
