@@ -15,7 +15,7 @@ namespace TBTableWizard
 			imagefilePath = pimage;
 			_pf = pf;
 			// Copies the flag at construction, while enableFinish is still false; a later
-			// enableFinish does not reach buttonFinish here.
+			// enableFinish updates buttonFinish as well.
 			buttonFinish = this._finishbutton;
 		}
 		public bool bvflg
@@ -30,7 +30,7 @@ namespace TBTableWizard
 		}
 		public bool enableFinish
 		{
-			set { _finishbutton = value; }
+			set { _finishbutton = value; buttonFinish = value; }
 		}
 		/// <summary>
 		/// Throws if nothing is selected, which happens when the data file yielded no nodes.
@@ -82,7 +82,7 @@ namespace TBTableWizard
 			if (comboBox_foreach.Items.Count>0)
 			{
 				// On first show the last node is preselected; afterwards the index the user picked
-				// is restored, which assumes the list keeps the same length and order.
+				// is restored, limited to the list length, which assumes the list keeps the same order.
 				if (_firstTime)
 					{
 					comboBox_foreach.SelectedIndex = comboBox_foreach.Items.Count - 1;
@@ -91,7 +91,7 @@ namespace TBTableWizard
 					}
 				else
 				{
-					comboBox_foreach.SelectedIndex = _selInd;
+					comboBox_foreach.SelectedIndex = Math.Min(_selInd, comboBox_foreach.Items.Count - 1);
 				}
 			}
 			// Cleared even when the list is empty, so a later call with nodes will not apply the
