@@ -291,6 +291,7 @@ namespace TBTableWizard
 
                 // 前回項目をクリア
                 this.listBox_left.Items.Clear();
+                this.listBox_right.Items.Clear();
                 // リストに項目を追加
                 foreach(ComboItem item in cb.Items) {
                     string tmpPath  = ((TreeNodeItem)item.Value).OriginalFullPath;
