@@ -72,9 +72,9 @@ namespace TBTableWizard
                 for (int i = 0; i < _cbs.Count; i++)
                 {
                     // Only levels with a selection and an enabled panel are returned, so a value
-                    // left in a locked level is ignored. Index 0 is the blank entry, which still
-                    // passes this test when its panel is enabled.
-                    if (_cbs[i].SelectedIndex > -1 && _pnls[i].Enabled)
+                    // left in a locked level is ignored. Index 0 is the blank entry, which does
+                    // not count as a selection.
+                    if (_cbs[i].SelectedIndex > 0 && _pnls[i].Enabled)
                     {
                         WzListItem newItem = (WzListItem)_cbs[i].SelectedItem;
                         // This writes into the same WzListItem object held by the combo box, so
