@@ -145,7 +145,7 @@ namespace TBTableWizard
                     string rtVarName = "rt" + this.getRundomStr();
                     // A combo with nothing selected is skipped, so the result may be shorter than
                     // _cbs or empty.
-                    if ( this._cbs[i].SelectedIndex > -1) {
+                    if ( this._cbs[i].SelectedIndex > 0) {
                         WzListItem wzItem = (WzListItem)this._cbs[i].SelectedItem;
                         // The expression first adds this row's field to the running variable, then
                         // prints the variable with the optional multiply or divide suffix
