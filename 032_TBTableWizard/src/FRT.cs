@@ -125,11 +125,11 @@ namespace TBTableWizard
             }
             else
             {
-                xx = tStr.IndexOf("div");
+                xx = tStr.IndexOf("') div ");
                 if (xx > 0)
                 {
                     ComboBox_calc1.SelectedIndex = 3;
-                    xx = xx + "div".Length;
+                    xx = xx + "') div".Length;
                 }
                 else
                 {
