@@ -120,17 +120,18 @@ namespace TBTableWizard
             }
             // Multiply is checked before divide. The indices match the order in which
             // setTranslator adds the entries.
-            int ri = str.IndexOf("*");
+            string tail = "'" + _item.RandomValueName + "')";
+            int ri = str.IndexOf(tail + " * ");
             if(ri > 0){
-                ri = ri + "*".Length;
+                ri = ri + (tail + " *").Length;
                 ComboBox_calc.SelectedIndex = 0;
                 checkBox_formula.Checked = true;
             }
             else{
-                ri = str.IndexOf("div");
+                ri = str.IndexOf(tail + " div ");
                 if (ri > 0)
                 {
-                    ri = ri + "div".Length;
+                    ri = ri + (tail + " div").Length;
                     ComboBox_calc.SelectedIndex = 1;
                     checkBox_formula.Checked = true;
                 }
