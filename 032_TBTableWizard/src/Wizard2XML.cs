@@ -62,8 +62,8 @@ namespace TBTableWizard
         }
         /// <summary>
         /// Writes a root "group" holding one "result" element, nests one element per group level
-        /// under it, then adds the data columns to the innermost level. Save runs even after a
-        /// caught exception, so a partial document can be written to the file.
+        /// under it, then adds the data columns to the innermost level. Save runs only when
+        /// building succeeds; an exception is passed on to the caller.
         /// </summary>
         public void generate()
         {
@@ -196,6 +196,7 @@ namespace TBTableWizard
             catch (Exception e0)
             {
                 System.Console.WriteLine(e0.Message);
+                throw;
             }
             _doc.Save(_file);
 
