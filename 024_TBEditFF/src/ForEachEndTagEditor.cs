@@ -97,8 +97,9 @@ namespace TBEditFF
                     setup();
                 }
 
-                ((TagEndForEach)mTm[mEndFieldIndex, mEndFieldInsideIndex]).IsGroup = mIsGroup;
-                ((TagEndForEach)mTm[mEndFieldIndex, mEndFieldInsideIndex]).IsXsl = _IsXsl;
+                TagEndForEach endTag = (TagEndForEach)mTm[mEndFieldIndex].Find(t => t is TagEndForEach && t.FieldInsideIndex == mEndFieldInsideIndex);
+                endTag.IsGroup = mIsGroup;
+                endTag.IsXsl = _IsXsl;
             }
             catch
             {
@@ -120,18 +121,16 @@ namespace TBEditFF
                     setup();
                 }
 
-                int index = 0;
                 // Only the field holding the end tag is regenerated; other tags in it are output
                 // unchanged.
                 foreach (Tag t in mTm[mEndFieldIndex])
                 {
-                    if (t is TagEndForEach && index == mEndFieldInsideIndex )
+                    if (t is TagEndForEach && t.FieldInsideIndex == mEndFieldInsideIndex )
                     {
                         ((TagEndForEach)t).IsGroup = mIsGroup;
                         ((TagEndForEach)t).IsXsl = _IsXsl;
                     }
                     tmpStr += t.generate();
-                    index++;
                 }
             }
             catch (EndTagNotFoundException)
@@ -175,8 +174,7 @@ namespace TBEditFF
                             // matched like brackets; an unbalanced end tag empties the stack and
                             // throws.
                             Tag tmp = s.Pop();
-                            if (tmp.FieldIndex == tS.FieldIndex &&
-                                tmp.FieldInsideIndex == tS.FieldInsideIndex)
+                            if (object.ReferenceEquals(tmp, tS))
                             {
                                 return mTm[i, j];
                             }

@@ -120,7 +120,7 @@ namespace TBEditFF
                         {
                             // Any other end-for-each tag closes an inner loop, so a page break
                             // found before it belongs to that loop and is cleared.
-                            if (findex == mEndFieldIndex && findint == mEndFieldInsideIndex)
+                            if (findex == mEndFieldIndex && t.FieldInsideIndex == mEndFieldInsideIndex)
                             {
                                 return;
                             }
