@@ -53,17 +53,20 @@ public class EditFFTests
             "<?if:number(AMT)>15?><?attribute@incontext:color;'red'?><?end if?>",
             "<?NAME?>",
             "<?end for-each-group?>",
-            "<?for-each:ROW?><?sort:NAME;'descending';data-type='number'?>" };
+            "<?for-each:ROW?><?sort:NAME;'descending';data-type='number'?>",
+            "<?NAME?>\n<?attribute@incontext : color; 'red'?>" };
         var tm = new TagManager(fields);
-        Assert.Equal(5, tm.Count);
+        Assert.Equal(6, tm.Count);
         Assert.Equal("for-each-group:ROW;./DEPT", tm[0, 0].InsideText);
         Assert.Equal(new[] { "TagForEach", "TagSort" }, tm[0].Select(t => t.GetType().Name));
         Assert.Equal(new[] { "TagIf", "TagAttribute", "TagEndIf" }, tm[1].Select(t => t.GetType().Name));
         Assert.Equal("TagEndForEach", tm[3, 0].GetType().Name);
         Assert.Equal(1, tm[1, 2].FieldIndex);
-        // Group tags are rebuilt by the for-each editor (see the dialog test); the rest regenerate as read.
-        for (int i = 1; i < fields.Length; i++)
+        for (int i = 0; i < fields.Length - 1; i++)
             Assert.Equal(fields[i], string.Concat(tm[i].Select(t => t.generate())));
+        // A line break between tags is text, not a tag end; spaces in an attribute tag are ignored.
+        Assert.Equal(new[] { "TagNormal", "TagAttribute" }, tm[5].Select(t => t.GetType().Name));
+        Assert.Equal("<?attribute@incontext:color;'red'?>", tm[5, 1].generate());
     }
 
     [Fact]
