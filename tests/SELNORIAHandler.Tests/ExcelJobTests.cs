@@ -333,6 +333,11 @@ public partial class ExcelJobTests : IDisposable
         Assert.EndsWith(" =Sheet1!$B$7 <?NAME?> ", first);
         main.Invoke(null, new object[] { new[] { "c", "same", dump, dump, row } });
         Assert.Contains("<TD>OK", File.ReadAllText(row));
+        // A second dump with an extra line at its end differs.
+        string longer = Path.Combine(_dir, "longer.txt");
+        File.WriteAllLines(longer, File.ReadAllLines(dump).Concat(new[] { "XDO_?XDOFIELD9?" }));
+        main.Invoke(null, new object[] { new[] { "c", "longer", dump, longer, row } });
+        Assert.Contains("<TD>Failed", File.ReadAllText(row));
     }
     [Fact]
     public void LogOnToTheReportServerAndLogOff()
