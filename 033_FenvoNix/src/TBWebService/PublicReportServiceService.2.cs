@@ -1,117 +1,117 @@
 namespace FenvoNix.TBWebService {
     public partial class PublicReportServiceService : System.Web.Services.Protocols.SoapHttpClientProtocol {
-        private getFolderContentsInSessionCompletedEventHandler s;
-        private getDeliveryServiceDefinitionCompletedEventHandler t;
-        private getDeliveryServiceDefinitionInSessionCompletedEventHandler u;
-        private deliveryServiceCompletedEventHandler v;
-        private deliveryServiceInSessionCompletedEventHandler w;
-        private scheduleReportCompletedEventHandler x;
-        private scheduleReportInSessionCompletedEventHandler y;
-        private hasReportAccessCompletedEventHandler z;
-        private hasReportAccessInSessionCompletedEventHandler aa;
-        private isReportExistCompletedEventHandler ab;
-        private isReportExistInSessionCompletedEventHandler ac;
-        private isFolderExistCompletedEventHandler ad;
-        private isFolderExistInSessionCompletedEventHandler ae;
-        private getScheduledReportStatusCompletedEventHandler af;
-        private getScheduledReportStatusInSessionCompletedEventHandler ag;
-        private getListOfScheduledReportsStatusCompletedEventHandler ah;
-        private getListOfScheduledReportsStatusInSessionCompletedEventHandler ai;
-        private getScheduledReportInfoCompletedEventHandler aj;
-        private getScheduledReportInfoInSessionCompletedEventHandler ak;
-        private getScheduledReportHistoryInfoCompletedEventHandler al;
-        private getScheduledReportHistoryInfoInSessionCompletedEventHandler am;
-        private suspendScheduledReportCompletedEventHandler an;
-        private suspendScheduledReportInSessionCompletedEventHandler ao;
-        private resumeScheduledReportCompletedEventHandler ap;
-        private resumeScheduledReportInSessionCompletedEventHandler aq;
-        private deleteScheduledReportCompletedEventHandler ar;
+        private getFolderContentsInSessionCompletedEventHandler getFolderContentsInSessionCompletedHandlers;
+        private getDeliveryServiceDefinitionCompletedEventHandler getDeliveryServiceDefinitionCompletedHandlers;
+        private getDeliveryServiceDefinitionInSessionCompletedEventHandler getDeliveryServiceDefinitionInSessionCompletedHandlers;
+        private deliveryServiceCompletedEventHandler deliveryServiceCompletedHandlers;
+        private deliveryServiceInSessionCompletedEventHandler deliveryServiceInSessionCompletedHandlers;
+        private scheduleReportCompletedEventHandler scheduleReportCompletedHandlers;
+        private scheduleReportInSessionCompletedEventHandler scheduleReportInSessionCompletedHandlers;
+        private hasReportAccessCompletedEventHandler hasReportAccessCompletedHandlers;
+        private hasReportAccessInSessionCompletedEventHandler hasReportAccessInSessionCompletedHandlers;
+        private isReportExistCompletedEventHandler isReportExistCompletedHandlers;
+        private isReportExistInSessionCompletedEventHandler isReportExistInSessionCompletedHandlers;
+        private isFolderExistCompletedEventHandler isFolderExistCompletedHandlers;
+        private isFolderExistInSessionCompletedEventHandler isFolderExistInSessionCompletedHandlers;
+        private getScheduledReportStatusCompletedEventHandler getScheduledReportStatusCompletedHandlers;
+        private getScheduledReportStatusInSessionCompletedEventHandler getScheduledReportStatusInSessionCompletedHandlers;
+        private getListOfScheduledReportsStatusCompletedEventHandler getListOfScheduledReportsStatusCompletedHandlers;
+        private getListOfScheduledReportsStatusInSessionCompletedEventHandler getListOfScheduledReportsStatusInSessionCompletedHandlers;
+        private getScheduledReportInfoCompletedEventHandler getScheduledReportInfoCompletedHandlers;
+        private getScheduledReportInfoInSessionCompletedEventHandler getScheduledReportInfoInSessionCompletedHandlers;
+        private getScheduledReportHistoryInfoCompletedEventHandler getScheduledReportHistoryInfoCompletedHandlers;
+        private getScheduledReportHistoryInfoInSessionCompletedEventHandler getScheduledReportHistoryInfoInSessionCompletedHandlers;
+        private suspendScheduledReportCompletedEventHandler suspendScheduledReportCompletedHandlers;
+        private suspendScheduledReportInSessionCompletedEventHandler suspendScheduledReportInSessionCompletedHandlers;
+        private resumeScheduledReportCompletedEventHandler resumeScheduledReportCompletedHandlers;
+        private resumeScheduledReportInSessionCompletedEventHandler resumeScheduledReportInSessionCompletedHandlers;
+        private deleteScheduledReportCompletedEventHandler deleteScheduledReportCompletedHandlers;
 
         /// <remarks/>
         public event getFolderContentsInSessionCompletedEventHandler getFolderContentsInSessionCompleted {
             // Each event stores its handlers in its own private delegate field, so adding or
             // removing a handler here never affects the subscribers of any other completion event.
-            add { s += value; }
+            add { getFolderContentsInSessionCompletedHandlers += value; }
             // Removing a handler that was never added leaves the field unchanged, and removing the
             // last handler sets the field back to null, so code that raises the event must check
             // for null first.
-            remove { s -= value; }
+            remove { getFolderContentsInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getDeliveryServiceDefinitionCompletedEventHandler getDeliveryServiceDefinitionCompleted {
             // The plain and "InSession" forms of a call have separate events, so a handler
             // subscribed to one is never told when the other completes.
-            add { t += value; }
-            remove { t -= value; }
+            add { getDeliveryServiceDefinitionCompletedHandlers += value; }
+            remove { getDeliveryServiceDefinitionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getDeliveryServiceDefinitionInSessionCompletedEventHandler getDeliveryServiceDefinitionInSessionCompleted {
-            add { u += value; }
-            remove { u -= value; }
+            add { getDeliveryServiceDefinitionInSessionCompletedHandlers += value; }
+            remove { getDeliveryServiceDefinitionInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event deliveryServiceCompletedEventHandler deliveryServiceCompleted {
             // A handler added twice is called twice when the call completes, and one removal takes
             // away only the most recently added copy.
-            add { v += value; }
-            remove { v -= value; }
+            add { deliveryServiceCompletedHandlers += value; }
+            remove { deliveryServiceCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event deliveryServiceInSessionCompletedEventHandler deliveryServiceInSessionCompleted {
-            add { w += value; }
-            remove { w -= value; }
+            add { deliveryServiceInSessionCompletedHandlers += value; }
+            remove { deliveryServiceInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event scheduleReportCompletedEventHandler scheduleReportCompleted {
-            add { x += value; }
-            remove { x -= value; }
+            add { scheduleReportCompletedHandlers += value; }
+            remove { scheduleReportCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event scheduleReportInSessionCompletedEventHandler scheduleReportInSessionCompleted {
-            add { y += value; }
-            remove { y -= value; }
+            add { scheduleReportInSessionCompletedHandlers += value; }
+            remove { scheduleReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event hasReportAccessCompletedEventHandler hasReportAccessCompleted {
-            add { z += value; }
-            remove { z -= value; }
+            add { hasReportAccessCompletedHandlers += value; }
+            remove { hasReportAccessCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event hasReportAccessInSessionCompletedEventHandler hasReportAccessInSessionCompleted {
-            add { aa += value; }
-            remove { aa -= value; }
+            add { hasReportAccessInSessionCompletedHandlers += value; }
+            remove { hasReportAccessInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event isReportExistCompletedEventHandler isReportExistCompleted {
-            add { ab += value; }
-            remove { ab -= value; }
+            add { isReportExistCompletedHandlers += value; }
+            remove { isReportExistCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event isReportExistInSessionCompletedEventHandler isReportExistInSessionCompleted {
-            add { ac += value; }
-            remove { ac -= value; }
+            add { isReportExistInSessionCompletedHandlers += value; }
+            remove { isReportExistInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event isFolderExistCompletedEventHandler isFolderExistCompleted {
-            add { ad += value; }
-            remove { ad -= value; }
+            add { isFolderExistCompletedHandlers += value; }
+            remove { isFolderExistCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event isFolderExistInSessionCompletedEventHandler isFolderExistInSessionCompleted {
-            add { ae += value; }
-            remove { ae -= value; }
+            add { isFolderExistInSessionCompletedHandlers += value; }
+            remove { isFolderExistInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
@@ -119,80 +119,80 @@ namespace FenvoNix.TBWebService {
             // Each completion event has one field and no per-call state, so every handler here
             // runs for every completed call of this kind, including calls the subscriber did not
             // start.
-            add { af += value; }
-            remove { af -= value; }
+            add { getScheduledReportStatusCompletedHandlers += value; }
+            remove { getScheduledReportStatusCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getScheduledReportStatusInSessionCompletedEventHandler getScheduledReportStatusInSessionCompleted {
-            add { ag += value; }
-            remove { ag -= value; }
+            add { getScheduledReportStatusInSessionCompletedHandlers += value; }
+            remove { getScheduledReportStatusInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getListOfScheduledReportsStatusCompletedEventHandler getListOfScheduledReportsStatusCompleted {
-            add { ah += value; }
-            remove { ah -= value; }
+            add { getListOfScheduledReportsStatusCompletedHandlers += value; }
+            remove { getListOfScheduledReportsStatusCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event getListOfScheduledReportsStatusInSessionCompletedEventHandler getListOfScheduledReportsStatusInSessionCompleted {
-            add { ai += value; }
-            remove { ai -= value; }
+            add { getListOfScheduledReportsStatusInSessionCompletedHandlers += value; }
+            remove { getListOfScheduledReportsStatusInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getScheduledReportInfoCompletedEventHandler getScheduledReportInfoCompleted {
-            add { aj += value; }
-            remove { aj -= value; }
+            add { getScheduledReportInfoCompletedHandlers += value; }
+            remove { getScheduledReportInfoCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getScheduledReportInfoInSessionCompletedEventHandler getScheduledReportInfoInSessionCompleted {
-            add { ak += value; }
-            remove { ak -= value; }
+            add { getScheduledReportInfoInSessionCompletedHandlers += value; }
+            remove { getScheduledReportInfoInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getScheduledReportHistoryInfoCompletedEventHandler getScheduledReportHistoryInfoCompleted {
-            add { al += value; }
-            remove { al -= value; }
+            add { getScheduledReportHistoryInfoCompletedHandlers += value; }
+            remove { getScheduledReportHistoryInfoCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getScheduledReportHistoryInfoInSessionCompletedEventHandler getScheduledReportHistoryInfoInSessionCompleted {
-            add { am += value; }
-            remove { am -= value; }
+            add { getScheduledReportHistoryInfoInSessionCompletedHandlers += value; }
+            remove { getScheduledReportHistoryInfoInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event suspendScheduledReportCompletedEventHandler suspendScheduledReportCompleted {
-            add { an += value; }
-            remove { an -= value; }
+            add { suspendScheduledReportCompletedHandlers += value; }
+            remove { suspendScheduledReportCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event suspendScheduledReportInSessionCompletedEventHandler suspendScheduledReportInSessionCompleted {
-            add { ao += value; }
-            remove { ao -= value; }
+            add { suspendScheduledReportInSessionCompletedHandlers += value; }
+            remove { suspendScheduledReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event resumeScheduledReportCompletedEventHandler resumeScheduledReportCompleted {
-            add { ap += value; }
-            remove { ap -= value; }
+            add { resumeScheduledReportCompletedHandlers += value; }
+            remove { resumeScheduledReportCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event resumeScheduledReportInSessionCompletedEventHandler resumeScheduledReportInSessionCompleted {
-            add { aq += value; }
-            remove { aq -= value; }
+            add { resumeScheduledReportInSessionCompletedHandlers += value; }
+            remove { resumeScheduledReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event deleteScheduledReportCompletedEventHandler deleteScheduledReportCompleted {
-            add { ar += value; }
-            remove { ar -= value; }
+            add { deleteScheduledReportCompletedHandlers += value; }
+            remove { deleteScheduledReportCompletedHandlers -= value; }
         }
     }
 }

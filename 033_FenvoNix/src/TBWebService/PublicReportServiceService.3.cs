@@ -3,47 +3,47 @@ namespace FenvoNix.TBWebService {
     using System.Web.Services.Protocols;
     
     public partial class PublicReportServiceService : System.Web.Services.Protocols.SoapHttpClientProtocol {
-        private deleteScheduledReportInSessionCompletedEventHandler at;
-        private deleteScheduledReportHistoryCompletedEventHandler au;
-        private deleteScheduledReportHistoryInSessionCompletedEventHandler av;
-        private createReportInSessionCompletedEventHandler aw;
-        private updateReportDefinitionCompletedEventHandler ax;
-        private updateReportDefinitionInSessionCompletedEventHandler ay;
-        private createReportFolderCompletedEventHandler az;
-        private createReportFolderInSessionCompletedEventHandler ba;
-        private uploadTemplateForReportCompletedEventHandler bb;
-        private uploadTemplateForReportInSessionCompletedEventHandler bc;
-        private removeTemplateForReportCompletedEventHandler bd;
-        private removeTemplateForReportInSessionCompletedEventHandler be;
-        private uploadReportDataChunkCompletedEventHandler bf;
-        private downloadReportDataChunkCompletedEventHandler bg;
-        private uploadReportCompletedEventHandler bh;
-        private uploadReportInSessionCompletedEventHandler bi;
-        private deleteReportInSessionCompletedEventHandler bj;
-        private deleteFolderCompletedEventHandler bk;
-        private deleteFolderInSessionCompletedEventHandler bl;
-        private getTemplateCompletedEventHandler bm;
-        private getReportSampleDataCompletedEventHandler bn;
-        private getReportSampleDataInSessionCompletedEventHandler bo;
-        private getXDOSchemaCompletedEventHandler bp;
-        private getXDOSchemaInSessionCompletedEventHandler bq;
-        private getTemplateInSessionCompletedEventHandler br;
-        private createReportWithDataModelCompletedEventHandler bs;
-        private createReportWithDataModelInSessionCompletedEventHandler bt;
+        private deleteScheduledReportInSessionCompletedEventHandler deleteScheduledReportInSessionCompletedHandlers;
+        private deleteScheduledReportHistoryCompletedEventHandler deleteScheduledReportHistoryCompletedHandlers;
+        private deleteScheduledReportHistoryInSessionCompletedEventHandler deleteScheduledReportHistoryInSessionCompletedHandlers;
+        private createReportInSessionCompletedEventHandler createReportInSessionCompletedHandlers;
+        private updateReportDefinitionCompletedEventHandler updateReportDefinitionCompletedHandlers;
+        private updateReportDefinitionInSessionCompletedEventHandler updateReportDefinitionInSessionCompletedHandlers;
+        private createReportFolderCompletedEventHandler createReportFolderCompletedHandlers;
+        private createReportFolderInSessionCompletedEventHandler createReportFolderInSessionCompletedHandlers;
+        private uploadTemplateForReportCompletedEventHandler uploadTemplateForReportCompletedHandlers;
+        private uploadTemplateForReportInSessionCompletedEventHandler uploadTemplateForReportInSessionCompletedHandlers;
+        private removeTemplateForReportCompletedEventHandler removeTemplateForReportCompletedHandlers;
+        private removeTemplateForReportInSessionCompletedEventHandler removeTemplateForReportInSessionCompletedHandlers;
+        private uploadReportDataChunkCompletedEventHandler uploadReportDataChunkCompletedHandlers;
+        private downloadReportDataChunkCompletedEventHandler downloadReportDataChunkCompletedHandlers;
+        private uploadReportCompletedEventHandler uploadReportCompletedHandlers;
+        private uploadReportInSessionCompletedEventHandler uploadReportInSessionCompletedHandlers;
+        private deleteReportInSessionCompletedEventHandler deleteReportInSessionCompletedHandlers;
+        private deleteFolderCompletedEventHandler deleteFolderCompletedHandlers;
+        private deleteFolderInSessionCompletedEventHandler deleteFolderInSessionCompletedHandlers;
+        private getTemplateCompletedEventHandler getTemplateCompletedHandlers;
+        private getReportSampleDataCompletedEventHandler getReportSampleDataCompletedHandlers;
+        private getReportSampleDataInSessionCompletedEventHandler getReportSampleDataInSessionCompletedHandlers;
+        private getXDOSchemaCompletedEventHandler getXDOSchemaCompletedHandlers;
+        private getXDOSchemaInSessionCompletedEventHandler getXDOSchemaInSessionCompletedHandlers;
+        private getTemplateInSessionCompletedEventHandler getTemplateInSessionCompletedHandlers;
+        private createReportWithDataModelCompletedEventHandler createReportWithDataModelCompletedHandlers;
+        private createReportWithDataModelInSessionCompletedEventHandler createReportWithDataModelInSessionCompletedHandlers;
 
         /// <remarks/>
         public event deleteScheduledReportInSessionCompletedEventHandler deleteScheduledReportInSessionCompleted {
             // Each event's add and remove must name the same member, and no two events may share
             // one. Otherwise unsubscribing would miss the handler, or a handler would be tied to
             // another operation's completion.
-            add { this.at += value; }
-            remove { this.at -= value; }
+            add { this.deleteScheduledReportInSessionCompletedHandlers += value; }
+            remove { this.deleteScheduledReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event deleteScheduledReportHistoryCompletedEventHandler deleteScheduledReportHistoryCompleted {
-            add { this.au += value; }
-            remove { this.au -= value; }
+            add { this.deleteScheduledReportHistoryCompletedHandlers += value; }
+            remove { this.deleteScheduledReportHistoryCompletedHandlers -= value; }
         }
         
         /// <remarks/>
@@ -51,156 +51,156 @@ namespace FenvoNix.TBWebService {
             // The session and non-session variants of an operation use separate members (au here,
             // av for this one). A handler for one variant is never attached to the other, so
             // callers who use both must subscribe to both.
-            add { this.av += value; }
-            remove { this.av -= value; }
+            add { this.deleteScheduledReportHistoryInSessionCompletedHandlers += value; }
+            remove { this.deleteScheduledReportHistoryInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event createReportInSessionCompletedEventHandler createReportInSessionCompleted {
-            add { this.aw += value; }
-            remove { this.aw -= value; }
+            add { this.createReportInSessionCompletedHandlers += value; }
+            remove { this.createReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event updateReportDefinitionCompletedEventHandler updateReportDefinitionCompleted {
-            add { this.ax += value; }
-            remove { this.ax -= value; }
+            add { this.updateReportDefinitionCompletedHandlers += value; }
+            remove { this.updateReportDefinitionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event updateReportDefinitionInSessionCompletedEventHandler updateReportDefinitionInSessionCompleted {
-            add { this.ay += value; }
-            remove { this.ay -= value; }
+            add { this.updateReportDefinitionInSessionCompletedHandlers += value; }
+            remove { this.updateReportDefinitionInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event createReportFolderCompletedEventHandler createReportFolderCompleted {
-            add { this.az += value; }
-            remove { this.az -= value; }
+            add { this.createReportFolderCompletedHandlers += value; }
+            remove { this.createReportFolderCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event createReportFolderInSessionCompletedEventHandler createReportFolderInSessionCompleted {
             // createReportFolderInSessionCompleted continues the member sequence from az to ba. A
             // new event needs a member not already used by any event in this class.
-            add { this.ba += value; }
-            remove { this.ba -= value; }
+            add { this.createReportFolderInSessionCompletedHandlers += value; }
+            remove { this.createReportFolderInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event uploadTemplateForReportCompletedEventHandler uploadTemplateForReportCompleted {
-            add { this.bb += value; }
-            remove { this.bb -= value; }
+            add { this.uploadTemplateForReportCompletedHandlers += value; }
+            remove { this.uploadTemplateForReportCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event uploadTemplateForReportInSessionCompletedEventHandler uploadTemplateForReportInSessionCompleted {
-            add { this.bc += value; }
-            remove { this.bc -= value; }
+            add { this.uploadTemplateForReportInSessionCompletedHandlers += value; }
+            remove { this.uploadTemplateForReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event removeTemplateForReportCompletedEventHandler removeTemplateForReportCompleted {
-            add { this.bd += value; }
-            remove { this.bd -= value; }
+            add { this.removeTemplateForReportCompletedHandlers += value; }
+            remove { this.removeTemplateForReportCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event removeTemplateForReportInSessionCompletedEventHandler removeTemplateForReportInSessionCompleted {
-            add { this.be += value; }
-            remove { this.be -= value; }
+            add { this.removeTemplateForReportInSessionCompletedHandlers += value; }
+            remove { this.removeTemplateForReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event uploadReportDataChunkCompletedEventHandler uploadReportDataChunkCompleted {
-            add { this.bf += value; }
-            remove { this.bf -= value; }
+            add { this.uploadReportDataChunkCompletedHandlers += value; }
+            remove { this.uploadReportDataChunkCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event downloadReportDataChunkCompletedEventHandler downloadReportDataChunkCompleted {
-            add { this.bg += value; }
-            remove { this.bg -= value; }
+            add { this.downloadReportDataChunkCompletedHandlers += value; }
+            remove { this.downloadReportDataChunkCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event uploadReportCompletedEventHandler uploadReportCompleted {
-            add { this.bh += value; }
-            remove { this.bh -= value; }
+            add { this.uploadReportCompletedHandlers += value; }
+            remove { this.uploadReportCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event uploadReportInSessionCompletedEventHandler uploadReportInSessionCompleted {
-            add { this.bi += value; }
-            remove { this.bi -= value; }
+            add { this.uploadReportInSessionCompletedHandlers += value; }
+            remove { this.uploadReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event deleteReportInSessionCompletedEventHandler deleteReportInSessionCompleted {
-            add { this.bj += value; }
-            remove { this.bj -= value; }
+            add { this.deleteReportInSessionCompletedHandlers += value; }
+            remove { this.deleteReportInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event deleteFolderCompletedEventHandler deleteFolderCompleted {
-            add { this.bk += value; }
-            remove { this.bk -= value; }
+            add { this.deleteFolderCompletedHandlers += value; }
+            remove { this.deleteFolderCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event deleteFolderInSessionCompletedEventHandler deleteFolderInSessionCompleted {
-            add { this.bl += value; }
-            remove { this.bl -= value; }
+            add { this.deleteFolderInSessionCompletedHandlers += value; }
+            remove { this.deleteFolderInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getTemplateCompletedEventHandler getTemplateCompleted {
-            add { this.bm += value; }
-            remove { this.bm -= value; }
+            add { this.getTemplateCompletedHandlers += value; }
+            remove { this.getTemplateCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getReportSampleDataCompletedEventHandler getReportSampleDataCompleted {
-            add { this.bn += value; }
-            remove { this.bn -= value; }
+            add { this.getReportSampleDataCompletedHandlers += value; }
+            remove { this.getReportSampleDataCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getReportSampleDataInSessionCompletedEventHandler getReportSampleDataInSessionCompleted {
-            add { this.bo += value; }
-            remove { this.bo -= value; }
+            add { this.getReportSampleDataInSessionCompletedHandlers += value; }
+            remove { this.getReportSampleDataInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getXDOSchemaCompletedEventHandler getXDOSchemaCompleted {
-            add { this.bp += value; }
-            remove { this.bp -= value; }
+            add { this.getXDOSchemaCompletedHandlers += value; }
+            remove { this.getXDOSchemaCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getXDOSchemaInSessionCompletedEventHandler getXDOSchemaInSessionCompleted {
-            add { this.bq += value; }
-            remove { this.bq -= value; }
+            add { this.getXDOSchemaInSessionCompletedHandlers += value; }
+            remove { this.getXDOSchemaInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event getTemplateInSessionCompletedEventHandler getTemplateInSessionCompleted {
-            add { this.br += value; }
-            remove { this.br -= value; }
+            add { this.getTemplateInSessionCompletedHandlers += value; }
+            remove { this.getTemplateInSessionCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event createReportWithDataModelCompletedEventHandler createReportWithDataModelCompleted {
-            add { this.bs += value; }
-            remove { this.bs -= value; }
+            add { this.createReportWithDataModelCompletedHandlers += value; }
+            remove { this.createReportWithDataModelCompletedHandlers -= value; }
         }
         
         /// <remarks/>
         public event createReportWithDataModelInSessionCompletedEventHandler createReportWithDataModelInSessionCompleted {
-            // This is the last event in the sequence, and it reads and writes only bt, like the
+            // This is the last event in the sequence, and it reads and writes only its own field, like the
             // others, which each touch only their own member.
-            add { this.bt += value; }
-            remove { this.bt -= value; }
+            add { this.createReportWithDataModelInSessionCompletedHandlers += value; }
+            remove { this.createReportWithDataModelInSessionCompletedHandlers -= value; }
         }
     }
 }

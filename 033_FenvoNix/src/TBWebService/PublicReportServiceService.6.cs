@@ -58,11 +58,11 @@ namespace FenvoNix.TBWebService {
         /// dropped without notice.
         /// </summary>
         private void OndownloadReportDataChunkOperationCompleted(object arg) {
-            if ((this.bg != null)) {
+            if ((this.downloadReportDataChunkCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
                 // Results, Error, Cancelled and UserState are passed on unchanged, so a handler
                 // has to check Error and Cancelled before it reads the result.
-                this.bg(this, new downloadReportDataChunkCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.downloadReportDataChunkCompletedHandlers(this, new downloadReportDataChunkCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -111,9 +111,9 @@ namespace FenvoNix.TBWebService {
         /// for the upload.
         /// </summary>
         private void OnuploadReportOperationCompleted(object arg) {
-            if ((this.bh != null)) {
+            if ((this.uploadReportCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bh(this, new uploadReportCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.uploadReportCompletedHandlers(this, new uploadReportCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -151,9 +151,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OnuploadReportInSessionOperationCompleted(object arg) {
-            if ((this.bi != null)) {
+            if ((this.uploadReportInSessionCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bi(this, new uploadReportInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.uploadReportInSessionCompletedHandlers(this, new uploadReportInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -190,9 +190,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OndeleteReportInSessionOperationCompleted(object arg) {
-            if ((this.bj != null)) {
+            if ((this.deleteReportInSessionCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bj(this, new deleteReportInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.deleteReportInSessionCompletedHandlers(this, new deleteReportInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -228,9 +228,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OndeleteFolderOperationCompleted(object arg) {
-            if ((this.bk != null)) {
+            if ((this.deleteFolderCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bk(this, new deleteFolderCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.deleteFolderCompletedHandlers(this, new deleteFolderCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -262,9 +262,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OndeleteFolderInSessionOperationCompleted(object arg) {
-            if ((this.bl != null)) {
+            if ((this.deleteFolderInSessionCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bl(this, new deleteFolderInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.deleteFolderInSessionCompletedHandlers(this, new deleteFolderInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -306,9 +306,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OngetTemplateOperationCompleted(object arg) {
-            if ((this.bm != null)) {
+            if ((this.getTemplateCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bm(this, new getTemplateCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.getTemplateCompletedHandlers(this, new getTemplateCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -344,9 +344,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OngetReportSampleDataOperationCompleted(object arg) {
-            if ((this.bn != null)) {
+            if ((this.getReportSampleDataCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bn(this, new getReportSampleDataCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.getReportSampleDataCompletedHandlers(this, new getReportSampleDataCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -380,9 +380,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OngetReportSampleDataInSessionOperationCompleted(object arg) {
-            if ((this.bo != null)) {
+            if ((this.getReportSampleDataInSessionCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bo(this, new getReportSampleDataInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.getReportSampleDataInSessionCompletedHandlers(this, new getReportSampleDataInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -419,9 +419,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OngetXDOSchemaOperationCompleted(object arg) {
-            if ((this.bp != null)) {
+            if ((this.getXDOSchemaCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bp(this, new getXDOSchemaCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.getXDOSchemaCompletedHandlers(this, new getXDOSchemaCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -457,9 +457,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OngetXDOSchemaInSessionOperationCompleted(object arg) {
-            if ((this.bq != null)) {
+            if ((this.getXDOSchemaInSessionCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bq(this, new getXDOSchemaInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.getXDOSchemaInSessionCompletedHandlers(this, new getXDOSchemaInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -498,9 +498,9 @@ namespace FenvoNix.TBWebService {
         }
 
         private void OngetTemplateInSessionOperationCompleted(object arg) {
-            if ((this.br != null)) {
+            if ((this.getTemplateInSessionCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.br(this, new getTemplateInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.getTemplateInSessionCompletedHandlers(this, new getTemplateInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -558,9 +558,9 @@ namespace FenvoNix.TBWebService {
         /// on the server.
         /// </summary>
         private void OncreateReportWithDataModelOperationCompleted(object arg) {
-            if ((this.bs != null)) {
+            if ((this.createReportWithDataModelCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bs(this, new createReportWithDataModelCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.createReportWithDataModelCompletedHandlers(this, new createReportWithDataModelCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -612,9 +612,9 @@ namespace FenvoNix.TBWebService {
         /// caller.
         /// </summary>
         private void OncreateReportWithDataModelInSessionOperationCompleted(object arg) {
-            if ((this.bt != null)) {
+            if ((this.createReportWithDataModelInSessionCompletedHandlers != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bt(this, new createReportWithDataModelInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.createReportWithDataModelInSessionCompletedHandlers(this, new createReportWithDataModelInSessionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
     }
