@@ -759,12 +759,9 @@ namespace TBEditFF
 			{
 				string str = this.getTagStr();
 
-				#region Issue1135
-
 				if(CommonUtil.checkFFTextTooLong(str)){
 					return;
 				}
-				#endregion
 			}
 
 

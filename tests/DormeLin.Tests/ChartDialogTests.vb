@@ -6,7 +6,7 @@ Imports DormeLin
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Job W8 as the user does it in ChartDialog4: drop fields on the slots, pick a type, edit the
+' The chart job as the user does it in ChartDialog4: drop fields on the slots, pick a type, edit the
 ' grid, OK writes chart.xml; the Graph/Gaugeset XML is then reopened in a new dialog (as a
 ' double-click on the chart picture does), which must restore the same settings.
 Public Class ChartDialogTests

@@ -8,7 +8,7 @@ using System.Xml.Linq;
 using Microsoft.Office.Interop.Excel;
 using Xunit;
 
-// E8: the online commands against the report server stand-in, started here on a free loopback port
+// The online commands against the report server stand-in, started here on a free loopback port
 // with its own copy of the sample catalog.
 public partial class ExcelJobTests
 {

@@ -23,7 +23,7 @@ Public Class CrossTabDialogTests
         Return GetType(CrossTabDialog4).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
     End Function
 
-    ' W9 dialog rules: one row level shows the type-3 properties, two the full ones; OK stays disabled
+    ' Dialog rules: one row level shows the type-3 properties, two the full ones; OK stays disabled
     ' until a measure is dropped (SALES onto the preview fills the first); the layout comes back.
     <Fact>
     Public Sub DialogReturnsTheDroppedLayout()

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports Word = Microsoft.Office.Interop.Word
 
-' W25: the Word manager keeps its template map in step with the documents (Word stand-in host).
+' The Word manager keeps its template map in step with the documents (Word stand-in host).
 Public Class DocumentBookkeepingTests
 
     <Fact>

@@ -6,7 +6,7 @@ Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Job W20: the options dialog shows the stored settings, OK stores the edited ones; its
+' The options dialog shows the stored settings, OK stores the edited ones; its
 ' Properties button opens the runtime properties editor, whose Save writes <work>\config\xdo.cfg.
 Public Class OptionDialogTests
 

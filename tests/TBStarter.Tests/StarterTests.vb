@@ -118,7 +118,7 @@ Public Class StarterTests
                End Sub
     End Function
 
-    ' W5: two fields from the data tree, one as a sum, go in one after the other at the selection.
+    ' Two fields from the data tree, one as a sum, go in one after the other at the selection.
     <Fact>
     Public Sub InsertFieldPutsTheChosenFieldsAtTheSelection()
         Dim doc As Object = newDoc("Total: ", 7, 7)
@@ -142,7 +142,7 @@ Public Class StarterTests
         Assert.Equal(7, doc.FormFields(1).Range.Start)
     End Sub
 
-    ' W10: start and end fields around the selected text, with a page break before the end.
+    ' Start and end fields around the selected text, with a page break before the end.
     <Fact>
     Public Sub RepeatingGroupPutsStartAndEndAroundTheSelection()
         Dim doc As Object = newDoc("Row text", 0, 8)
@@ -160,7 +160,7 @@ Public Class StarterTests
         Assert.Equal("Row text", doc.Range(doc.FormFields(1).Range.End, doc.FormFields(2).Range.Start).Text)
     End Sub
 
-    ' W11: a conditional format field goes in at the insertion point.
+    ' A conditional format field goes in at the insertion point.
     <Fact>
     Public Sub ConditionalFormatInsertsTheIfField()
         Dim doc As Object = newDoc("x", 1, 1)
@@ -177,7 +177,7 @@ Public Class StarterTests
         Assert.Equal({"C "}, texts(doc))
     End Sub
 
-    ' W12: a conditional region's start and end fields around the selected text.
+    ' A conditional region's start and end fields around the selected text.
     <Fact>
     Public Sub ConditionalRegionPutsIfAndEndIfAroundTheSelection()
         Dim doc As Object = newDoc("Dept A only", 0, 11)
@@ -195,7 +195,7 @@ Public Class StarterTests
         Assert.Equal("Dept A only", doc.Range(doc.FormFields(1).Range.End, doc.FormFields(2).Range.Start).Text)
     End Sub
 
-    ' W13: every data field, in a loop over the repeating element.
+    ' Every data field, in a loop over the repeating element.
     <Fact>
     Public Sub InsertAllFieldsLaysOutEveryField()
         newDoc("", 0, 0)
@@ -208,7 +208,7 @@ Public Class StarterTests
         Assert.Equal({"<?NAME?>", "<?DEPT?>", "<?AMT?>"}, t.Where(Function(x) x = "<?NAME?>" Or x = "<?DEPT?>" Or x = "<?AMT?>").ToArray())
     End Sub
 
-    ' W21: a plain field opens the field editor; OK writes the new tag back to that field, also
+    ' A plain field opens the field editor; OK writes the new tag back to that field, also
     ' when it stands at the start of the document.
     <Fact>
     Public Sub EditFieldWritesTheEditedTagBack()
@@ -225,7 +225,7 @@ Public Class StarterTests
         Assert.Equal({"<?sum(AMT)?>", "<?NAME?>"}, tags())
     End Sub
 
-    ' W21: EditStarter chooses the editor from the selected field's tag.
+    ' EditStarter chooses the editor from the selected field's tag.
     <Theory>
     <InlineData("<?AMT?>", "", "Form_edit_formfield")>
     <InlineData("<?for-each:ROW?>", "<?end for-each?>", "Form_edit_foreach6")>
@@ -247,7 +247,7 @@ Public Class StarterTests
         Assert.Equal(tag, tags()(0))
     End Sub
 
-    ' W18: the browser lists the fields; a double-click selects one and, through the event the
+    ' The browser lists the fields; a double-click selects one and, through the event the
     ' handler hooks after startModule, opens its editor.
     <Fact>
     Public Sub FieldBrowserListsFieldsAndDoubleClickReachesTheEditor()
@@ -279,7 +279,7 @@ Public Class StarterTests
         End Try
     End Sub
 
-    ' W7: the wizard's pages in turn (layout, loop element, fields); Finish on the fields page builds the table.
+    ' The wizard's pages in turn (layout, loop element, fields); Finish on the fields page builds the table.
     <Fact>
     Public Sub TableWizardBuildsTheTableFromItsPages()
         Dim doc As Object = newDoc("", 0, 0)
@@ -317,7 +317,7 @@ Public Class StarterTests
         Assert.Equal(1, doc.Tables.Count)
     End Sub
 
-    ' W6: ROW with its fields pasted into the template tree; OK builds the table.
+    ' ROW with its fields pasted into the template tree; OK builds the table.
     <Fact>
     Public Sub TableFormBuildsTheTableOnOK()
         Dim doc As Object = newDoc("", 0, 0)
@@ -335,7 +335,7 @@ Public Class StarterTests
         Assert.Equal(1, doc.Tables.Count)
     End Sub
 
-    ' W8: OK in the chart dialog puts a picture whose alternative text holds the chart XML.
+    ' OK in the chart dialog puts a picture whose alternative text holds the chart XML.
     <Fact>
     Public Sub ChartInsertsAPictureCarryingTheChartXml()
         Dim doc As Object = newDoc("", 0, 0)
@@ -356,7 +356,7 @@ Public Class StarterTests
         Assert.Equal(288, CInt(doc.InlineShapes(1).Width))
     End Sub
 
-    ' W9: rows, columns and a measure dropped on the crosstab dialog; OK builds the crosstab.
+    ' Rows, columns and a measure dropped on the crosstab dialog; OK builds the crosstab.
     <Fact>
     Public Sub CrossTabBuildsTheCrosstabOnOK()
         Dim doc As Object = newDoc("", 0, 0)

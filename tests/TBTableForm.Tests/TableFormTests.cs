@@ -26,7 +26,7 @@ namespace TBTableForm.Tests
             return null;
         }
 
-        // W6 dialog rules: the user pastes ROW with its fields into the template, groups it by REGION,
+        // Dialog rules: the user pastes ROW with its fields into the template, groups it by REGION,
         // sorts it descending, forces PRODUCT left-to-right and clicks OK; tw.xml holds those settings.
         [Fact]
         public void OkWritesTheGroupingSortAndDirectionToTableXml()

@@ -26,7 +26,7 @@ namespace TBTableWizard.Tests
             cb.SelectedItem = cb.Items.Cast<object>().First(which);
         }
 
-        // W7 page rules (the grouping and sort pages the starter test passes by): table layout, for-each
+        // Page rules (the grouping and sort pages the starter test passes by): table layout, for-each
         // ROW, all fields, grouped by REGION with a page break, sorted by SALES descending, group values
         // on the left; Finish writes them to tw.xml through Wizard2XML.
         [Fact]

@@ -174,7 +174,7 @@ Public MustInherit Class AddInTestBase
     End Sub
 End Class
 
-' W1-W3, W21, W23-W25: the ribbon, right-click menus and Word events through TBRibbon and the handler.
+' The ribbon, right-click menus and Word events through TBRibbon and the handler.
 Public Class RibbonTests
     Inherits AddInTestBase
 
@@ -290,7 +290,7 @@ Public Class RibbonTests
     End Sub
 End Class
 
-' W22: the online commands against the report server stand-in, started here on a free loopback
+' The online commands against the report server stand-in, started here on a free loopback
 ' port with its own copy of the sample catalog.
 Public Class OnlineTests
     Inherits AddInTestBase
@@ -442,7 +442,7 @@ Public Class OnlineTests
     End Sub
 End Class
 
-' W14, W15 with W17, W19: a template as the add-in writes it (fields kept in document variables, a
+' A template as the add-in writes it (fields kept in document variables, a
 ' header text, a sentence with a field, Insert All Fields' table over the ORDER rows) run by the
 ' ribbon's preview, extract text and validate commands through the engine stand-in.
 Public Class TemplateRunTests

@@ -5,7 +5,7 @@ Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Job W4: XSDStarter.run(xsd, out) writes sample data for the schema; with several roots the
+' XSDStarter.run(xsd, out) writes sample data for the schema; with several roots the
 ' picker asks which one.
 Public Class XsdSampleTests
 

@@ -2,9 +2,9 @@ Imports System.Diagnostics
 Imports System.IO
 Imports Xunit
 
-' P1 (TBAddUser) and P2 (TBChangeUILang) run as a user runs them, each in a child process with
+' TBAddUser and TBChangeUILang run as a user runs them, each in a child process with
 ' its own HOME and MONO_REGISTRY_PATH (a registry store of its own); Driver answers the dialogs.
-' One class: its tests run one after the other (P2's refusal test runs a WINWORD process).
+' One class: its tests run one after the other (TBChangeUILang's refusal test runs a WINWORD process).
 Public Class ProgramTests
 
     Private Shared Function run(ByVal store As String, ByVal ParamArray args As String()) As String
