@@ -225,19 +225,18 @@ namespace TBEditFF {
             if (mDataPath.Length > 0) {
                 XML2Treeview xml2 = new XML2Treeview();
                 xml2.draw(mDataPath, xmlTvw,true);
-                Treeview2Combobox t2c = new Treeview2Combobox();
                 for(int i=0; i<mTm.Count;i++){
                     for (int k = 0; mTm[i].Count > k; k++) {
                         Tag tag = mTm[i, k];
                         try {
-                            TreeNode tn = ((TreeViewCommon)xml2).selectSingleNodeByName(tag.InsideText, (TreeNode)null);
+                            TreeNode tn = xml2.selectSingleNodeByName(tag.InsideText, null);
                             if (tn.Text.Length < 1) {
                                 continue;
                             }
                             if (parentNode.Length < 1) {
                                 parentNode = ((TreeNodeItem)tn.Tag).OriginalFullPath;
                             }
-                            tn = ((TreeViewCommon)xml2).getCommonParentNode(parentNode, ((TreeNodeItem)tn.Tag).OriginalFullPath);
+                            tn = xml2.getCommonParentNode(parentNode, ((TreeNodeItem)tn.Tag).OriginalFullPath);
                             parentNode = ((TreeNodeItem)tn.Tag).OriginalFullPath;
                         }
                         catch {

@@ -841,7 +841,6 @@ namespace TBEditFF
             {
                 TalmeTix.XML2Treeview xml2t = new TalmeTix.XML2Treeview();
                 xml2t.draw(mDataPath, tvw, true);
-                Treeview2Combobox t2c = new Treeview2Combobox();
                 for (int i = 0; i < mTm.Count; i++)
                 {
                     for (int j = 0; mTm[i].Count > j; j++)
