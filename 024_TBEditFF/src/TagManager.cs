@@ -64,21 +64,18 @@ namespace TBEditFF
             string retStr = "";
 
             int findex = 0;
-            int findint = 0;
             Tag temp = null;
             try
             {
                 temp = getEndForEachTag(pForEachFieldIndex, 0);
 
                 findex = temp.FieldIndex;
-                findint = temp.FieldInsideIndex;
                 mEndFieldIndex = findex;
             }
             catch (EndTagNotFoundException)
             {
                 return "";
             }
-            int findint2 = 0;
             foreach (Tag t in this.FieldList[findex])
             {
                 if (t is TagEndForEach && object.ReferenceEquals(t, temp))
@@ -87,7 +84,6 @@ namespace TBEditFF
                     tEFE.IsGroup = mIsGroup;
                 }
                 retStr += t.generate();
-                findint2++;
             }
 
             return retStr;

@@ -138,10 +138,10 @@ namespace TBTableWizard
                 }
             }
             tStr = tStr.Substring(xx);
-            var aaa = tStr.Substring(1, tStr.IndexOf("?") - 1);
-            if (aaa.Length > 0)
+            var operand = tStr.Substring(1, tStr.IndexOf("?") - 1);
+            if (operand.Length > 0)
             {
-                ComboBox_val1.Text = aaa;
+                ComboBox_val1.Text = operand;
             }
         }
 
