@@ -89,24 +89,17 @@ namespace SELNORIAUnitTest
         private List<string> getFileLineList(string file)
         {
             List<string> list = new List<string>();
-            try
+            // A missing or unreadable file raises an error to the caller, so a
+            // missing first file fails the comparison.
+            FileStream fs = new FileStream(file, FileMode.Open);
+            StreamReader sr = new StreamReader(fs);
+            string line;
+            while ((line = sr.ReadLine()) != null)
             {
-                // A missing or unreadable file raises an error to the caller, so a
-                // missing first file fails the comparison.
-                FileStream fs = new FileStream(file, FileMode.Open);
-                StreamReader sr = new StreamReader(fs);
-                string line;
-                while ((line = sr.ReadLine()) != null)
-                {
-                    list.Add(line);
-                }
-                sr.Close();
-                fs.Close();
+                list.Add(line);
             }
-            catch
-            {
-                throw;
-            }
+            sr.Close();
+            fs.Close();
             return list;
         }
     }
