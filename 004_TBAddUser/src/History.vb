@@ -54,16 +54,24 @@ Module History
         ' Define a list of strings.
         Dim Lst As New List(Of String)
         ' The whole file is read first because the same file is then overwritten.
-        Dim sr As System.IO.StreamReader
+        Dim sr As System.IO.StreamReader = Nothing
+
+        ' Nothing to remove when no history line was ever written
+        If Not System.IO.File.Exists(_TBFilePath) Then Exit Sub
 
         ' Read contents
-        sr = New System.IO.StreamReader(_TBFilePath)
+        Try
+            sr = New System.IO.StreamReader(_TBFilePath)
 
-        Do Until sr.EndOfStream
-            Lst.Add(sr.ReadLine())
-        Loop
-
-        sr.Close()
+            Do Until sr.EndOfStream
+                Lst.Add(sr.ReadLine())
+            Loop
+        Catch ex As Exception
+            Logger.Write(ex.Message)
+            Exit Sub
+        Finally
+            If sr IsNot Nothing Then sr.Close()
+        End Try
 
         Try
             ' Open file to rewrite (ignore pFilePath)
