@@ -67,9 +67,9 @@ Public Class TBRegistry
             Dim val As String
             Dim passed As Boolean = True
             Try
-                ' CreateSubKey opens HKLM for writing and creates the key if absent. If that is
-                ' refused, the exception is logged and the defaults below are used.
-                lmkey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(TBSUBKEY)
+                ' OpenSubKey opens HKLM read-only. If the key is absent or cannot be read, the
+                ' exception is logged and the defaults below are used.
+                lmkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(TBSUBKEY)
                 props = lmkey.GetValueNames
                 For Each prop In props
                     val = lmkey.GetValue(prop)
@@ -133,9 +133,8 @@ Public Class TBRegistry
     Sub deleteUserRegistries()
         Try
             ' The Word key goes first, taking Properties, TB_WORK_DIR and CREATION_STATUS with it.
-            ' DeleteSubKeyTree throws if the key is absent, and then the Analyzer key is left in
-            ' place.
-            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(TBSUBKEY2)
+            ' If the Word key is absent it is skipped, and the Analyzer key is still removed.
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(TBSUBKEY2, False)
             Logger.Write("Registry deleted: " + TBSUBKEY2)
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(TBSUBKEY)
             Logger.Write("Registry deleted: " + TBSUBKEY)
