@@ -56,7 +56,7 @@ Public Class BV2XML
             parseNode(node1, Nothing)
             _newDoc.Save(_outFile)
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
