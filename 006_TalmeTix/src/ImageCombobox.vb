@@ -23,17 +23,21 @@ Public Class iComboBox
         e.DrawFocusRectangle()
         Dim BoundsForItem As New Rectangle
         BoundsForItem = e.Bounds
-        Dim Stringa As String = CStr(Me.Items.Item(e.Index))
+        Dim Stringa As String = If(e.Index >= 0, CStr(Me.Items.Item(e.Index)), String.Empty)
         Try
             ' Item i is drawn as image i. Text is drawn only when the list has no images or Draw
             ' throws, for example when there are fewer images than items.
             If ListaImg1.Images.Count = 0 Then
-                e.Graphics.DrawString(Stringa, e.Font, New SolidBrush(e.ForeColor), BoundsForItem.Left, BoundsForItem.Top)
+                Using TextBrush As New SolidBrush(e.ForeColor)
+                    e.Graphics.DrawString(Stringa, e.Font, TextBrush, BoundsForItem.Left, BoundsForItem.Top)
+                End Using
             Else
                 ListaImg1.Draw(e.Graphics, BoundsForItem.Left, BoundsForItem.Top, e.Index)
             End If
         Catch ex As Exception
-            e.Graphics.DrawString(Stringa, e.Font, New SolidBrush(e.ForeColor), BoundsForItem.Left, BoundsForItem.Top)
+            Using TextBrush As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(Stringa, e.Font, TextBrush, BoundsForItem.Left, BoundsForItem.Top)
+            End Using
         End Try
         MyBase.OnDrawItem((e))
     End Sub
