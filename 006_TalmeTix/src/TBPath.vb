@@ -79,7 +79,7 @@ Public Class TBPath
             rkClass = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(TBSubKey, _
                 Microsoft.Win32.RegistryKeyPermissionCheck.Default, _
                 System.Security.AccessControl.RegistryRights.ExecuteKey)
-            getTBWork = rkClass.GetValue("TB_WORK_DIR")
+            getTBWork = rkClass.GetValue("TB_WORK_DIR", Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData))
             rkClass.Close()
             Return getTBWork
         Catch exp As Exception
