@@ -1,7 +1,5 @@
 Public Class TBhtml
 
-    Private Const debugPath As String = "D:\belnemex\VBNetApplications\crosstab"
-
     Private Const OUTFILE As String = "out.html"
     Private Const LOADINGFILE As String = "loading.html"
     Private Const BLANKFILE As String = "blank.html"
@@ -19,12 +17,14 @@ Public Class TBhtml
     End Function
 
     Public Function getLoadingFilePath() As String
-        Return debugPath & "\" & "html\" & LOADINGFILE
+        Dim mPath As New TBPath
+        Return mPath.getHTMLPath & "\" & LOADINGFILE
     End Function
 
     Public Function getBlankFilePath() As String
         ' blank.htmlは必要
-        Return debugPath & "\" & "html\" & BLANKFILE
+        Dim mPath As New TBPath
+        Return mPath.getHTMLPath & "\" & BLANKFILE
     End Function
 
     ''' <summary>
