@@ -66,6 +66,7 @@ Public Class XML2Treeview
     Public Sub draw(pFilePath As String, pTvw As TreeView, Optional bvflg As Boolean = True)
         Me.setTreeView(pTvw)
 
+        _doc = New XmlDocument
         _doc.Load(pFilePath)
 
         If _bvFile.Length > 0 And System.IO.File.Exists(_bvFile) Then
@@ -85,8 +86,7 @@ Public Class XML2Treeview
         parseNode(xtnode, vtParent)
         mTvw.ExpandAll()
         redrawTree(bvflg)
-        ' _doc is set to Nothing here and never recreated, so each instance draws one file; a
-        ' second draw has no document to load into.
+        ' _doc is set to Nothing here and created again at the start of the next draw.
         _doc = Nothing
         _bvDoc = Nothing
         _bvList.Clear()
