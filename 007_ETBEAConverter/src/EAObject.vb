@@ -63,7 +63,7 @@ Public Class EAObject
             Dim endFE As String = "</xsl:for-each>"
             eeo.setCell("", startFE, endFE)
         Catch ex As Exception
-
+            log("EAObject putForeach: " & ex.Message)
         End Try
 
     End Sub
