@@ -247,8 +247,9 @@ Public Class Report
         Dim aFormat As FenvoNix.BipPublicSC.OutputFormatItem
 
         reportTemplates.Clear()
-        ' With no template items the list stays empty, and selectedTemplateIndex and
-        ' selectedOutputFormat keep their earlier values.
+        selectedTemplateIndex = -1
+        ' With no template items the list stays empty, no template is selected, and
+        ' selectedOutputFormat keeps its earlier value.
         If rt.templateitems.Count <= 0 Then
             Return
         End If
