@@ -59,13 +59,16 @@ Public Class ReportResourceUploader
     Public Sub uploadNewResourceFromFile(ByVal newResourceFileName As String, ByVal filePath As String)
         Dim myTmpFilePath As String
         Dim resourceContents As Byte()
+        Dim tmpCopied As Boolean = False
         On Error GoTo EH
         ' The bytes are read from a copy. Replace changes every ".xls" in the path,
         ' case-sensitively; for example, "C:\r\book.xlsx" becomes "C:\r\book.tmpx". CopyFile fails
         ' if the target file already exists.
         myTmpFilePath = Replace(filePath, ".xls", ".tmp")
+        If myTmpFilePath = filePath Then myTmpFilePath = filePath & ".tmp"
         TelvaNia.Logger.log("tmp file path is: " & myTmpFilePath)
         My.Computer.FileSystem.CopyFile(filePath, myTmpFilePath)
+        tmpCopied = True
         resourceContents = My.Computer.FileSystem.ReadAllBytes(myTmpFilePath)
         uploadNewResource(newResourceFileName, resourceContents)
         My.Computer.FileSystem.DeleteFile(myTmpFilePath)
@@ -73,6 +76,14 @@ Public Class ReportResourceUploader
 EH:
         TelvaNia.Logger.log("Upload New Resource from file error: " & Err.Description)
         TelvaNia.Logger.logError(Err)
+        If tmpCopied Then deleteTmpFile(myTmpFilePath)
+    End Sub
+    Private Sub deleteTmpFile(ByVal tmpFilePath As String)
+        Try
+            My.Computer.FileSystem.DeleteFile(tmpFilePath)
+        Catch ex As Exception
+            TelvaNia.Logger.log("tmp file delete error: " & ex.Message)
+        End Try
     End Sub
     Public Sub uploadNewResource(ByVal newResourceFileName As String, ByVal resourceContents As Byte())
         Dim requestString As String
