@@ -44,6 +44,7 @@ Public Class Tvw2DataXml
     '外部入り口
     Public Sub getDataXML(ByVal pTvw As TreeView, ByVal pFilePath As String)
         _Tvw = pTvw
+        _PathArr.Clear()
         ' The repeat count is fixed from the tree before any copies exist.
         setDefaultRepeat()
 
