@@ -7,7 +7,7 @@ Public Class XSDStarter
 
 
     Public Sub run(ByVal pFromFilePath As String, ByVal pToFilePath As String)
-        ' Any exception ends the run silently, with no message.
+        ' Any exception ends the run and its message is shown to the user.
         Try
             Dim tbProp As New TalmeTix.TBProperty
             Dim tran As TelvaNia.FileTranslationAgent
@@ -46,7 +46,7 @@ Public Class XSDStarter
             v2Xml.getDataXML(vtvw.TreeView1, pToFilePath)
 
         Catch ex As Exception
-
+            MessageBox.Show("Data XML was not created: " & ex.Message)
         End Try
 
     End Sub
