@@ -24,7 +24,7 @@ Public Class AllFields
 
     Public Overrides Function startModule() As Integer
 
-        ' Any exception in these steps is caught and dropped, so a failure shows no message and no
+        ' Any exception in these steps is passed on to the caller, and no
         ' tables are created after that point.
         Try
             'IMPORTANT
@@ -63,7 +63,7 @@ Public Class AllFields
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 End Class
