@@ -155,7 +155,7 @@ Public Class Chart
         Dim str As String
         Try
             ' The text is returned only if it parses as XML, otherwise "" is returned.
-            xmlDOC.LoadXml(altTxt)
+            xmlDOC.LoadXml(combstr)
             str = altTxt
         Catch ex As Exception
             str = ""
@@ -213,7 +213,7 @@ Public Class Chart
         End If
         wordApp.Selection.TypeBackspace()
         Dim buf As String = chartPath.OuterXml
-        buf.Replace(ControlChars.Tab, "")
+        buf = buf.Replace(ControlChars.Tab, "")
         chartStr = rr & vbCrLf & buf
         ' When this check passes, the definition is stored in a document variable and the
         ' alternative text holds "ref:" plus the returned value, which getChartXMLFromImage2String
