@@ -33,7 +33,7 @@ Public Class CreateTables
             lTableGenerator.saveXSLT20Property()
             lTableGenerator.CreateTables()
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 End Class
