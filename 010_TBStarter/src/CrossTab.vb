@@ -115,12 +115,19 @@ Public Class CrossTab
 
                 Catch exception As TBRTFTemplate.TBCodeTooLongException
                     MsgBox(lTranslator.GetTranslation("message3"), , "Template Builder for Word")
+                    Return ERROREND
 
                 Catch ex As Exception
+                    MsgBox(ex.Message, , "Template Builder for Word")
+                    Return ERROREND
                 End Try
+            Else
+                Return CLICKEDCANCEL
             End If
+            Return CLICKEDOK
         Catch ex As Exception
-
+            MsgBox(ex.Message, , "Template Builder for Word")
+            Return ERROREND
         End Try
 
 
