@@ -95,7 +95,7 @@ Public Class EditConditionalSection
 
             End If
         Catch ex As Exception
-
+            Return ERROREND
         End Try
     End Function
 End Class
