@@ -145,6 +145,7 @@ Public Class EditForEach
             MsgBox(errmsg, MsgBoxStyle.OkOnly, "Template Builder for Word")
             Throw New TBEditFF.EndTagNotFoundException
         Catch ex As Exception
+            Return ERROREND
         End Try
     End Function
 End Class
