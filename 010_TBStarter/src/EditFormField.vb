@@ -5,7 +5,7 @@
 Public Class EditFormField
     Inherits TBWordObjectsStart
     ''' <summary>
-    ''' Return codes: -1 when no form field is selected, 0 for OK, 1 for Cancel, 2 when the
+    ''' Return codes: -1 when no form field is selected or the edit fails, 0 for OK, 1 for Cancel, 2 when the
     ''' dialog's Original button was used.
     ''' </summary>
     Private Const ERROREND As Integer = -1
@@ -102,6 +102,7 @@ Public Class EditFormField
                 Return CLICKEDCANCEL
             End If
         Catch ex As Exception
+            Return ERROREND
         End Try
     End Function
 End Class
