@@ -81,12 +81,13 @@ Public Class EditRunningTotal
                 ' Marks the document modified so Word asks to save it.
                 doc.Saved = False
             Else
-                ' Returns 2 when Original was clicked and 1 on a plain cancel. Success and
-                ' swallowed exceptions return 0.
+                ' Returns 2 when Original was clicked and 1 on a plain cancel. Success returns 0
+                ' and an exception returns -1.
                 If runddlg.OriginalClicked Then Return CLICKEDORIGINAL
                 Return CLICKEDCANCEL
             End If
         Catch ex As Exception
+            Return ERROREND
         End Try
     End Function
 
