@@ -78,12 +78,15 @@ Public Class EditStarter
                 Return eff.startModule()
             Catch ex1 As EndTagNotFoundException 'B508
                 eff = New SimpleForm             'B508
+                eff.setDataPath(mDataFilePath)
                 Return eff.startModule()         'B508
             Catch ex As Exception    'B508
+                Return ERROREND
             Finally                  'B508
                 eff = Nothing        'B508
             End Try                  'B508
         Catch ex As Exception   'B508
+            Return ERROREND
         End Try
     End Function
 
