@@ -23,7 +23,7 @@ Public Class FieldBrowser
     End Sub
 
     Public Overloads Overrides Function startModule() As Integer
-        ' Any exception is swallowed, and since nothing is returned explicitly the function always
+        ' Any exception is shown in a message box, and since nothing is returned explicitly the function always
         ' yields 0.
         Try
             Dim tbpro As New TBProperty
@@ -43,6 +43,7 @@ Public Class FieldBrowser
             ' _FBObject is set only after showDlg returns without throwing.
             _FBObject = fbObject
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Function
 
