@@ -19,7 +19,7 @@ Public Class FieldCreater
     End Sub
 
     ''' <summary>
-    ''' Returns 0 on every path, including when an exception is swallowed.
+    ''' Returns 0 on every path, including when an exception is caught and shown.
     ''' </summary>
     Public Overloads Overrides Function startModule() As Integer
         Try
@@ -47,7 +47,7 @@ Public Class FieldCreater
             creater.setup() 'B001
             creater.showDlg()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Function
 
