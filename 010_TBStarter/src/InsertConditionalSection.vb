@@ -52,11 +52,12 @@ Public Class InsertConditionalSection
                 saveXSLT20Property()
                 doc.Saved = False
             Else
-                ' Cancel returns 1. Success and swallowed exceptions return 0.
+                ' Cancel returns 1. Success returns 0 and exceptions return -1.
                 Return CLICKEDCANCEL
             End If
 
         Catch ex As Exception
+            Return ERROREND
         End Try
     End Function
 
