@@ -106,6 +106,7 @@ Public Class InsertForEach
             Return CLICKEDCANCEL
 
         Catch ex As Exception
+            Return ERROREND
         End Try
     End Function
 
