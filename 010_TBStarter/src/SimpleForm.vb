@@ -103,6 +103,7 @@ Public Class SimpleForm
                 End If
             End If
         Catch ex As Exception
+            Return ERROREND
         End Try
     End Function
 
