@@ -89,7 +89,12 @@ Partial Public Class TableWizard
             End If
 
             start()
+            If _br = BResult.R_FINISH Then
+                Return CLICKEDOK
+            End If
+            Return CLICKEDCANCEL
         Catch ex As Exception
+            Return ERROREND
         End Try
     End Function
 
