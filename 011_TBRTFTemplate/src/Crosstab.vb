@@ -727,7 +727,9 @@ Public Class Crosstab
                 tRange = putFFr(tRange, "G", tForStr)
                 tMeasureCode = "$G" & tII & "[" & tForStrParent & "]/" & mMeasure
                 tMeasureTag = getMeasureTag(tMeasureCode)
-                tRange = putFFr(tRange, "999", tMeasureTag, True)
+                If mRowSubTotalFlg Or tII = rowItemNum Then
+                    tRange = putFFr(tRange, "999", tMeasureTag, True)
+                End If
             Next tII
 
             Return
