@@ -153,6 +153,8 @@ Public Class Crosstab2
     '---------------------------------------------------------
     Public Sub create(Optional ByVal pPreviewFlg As Boolean = False)
 
+        mPreview_flg = pPreviewFlg
+
         ' This must be set before getRowNum and getColNum, because multi-measure adds a header
         ' row. Only this line assigns True, so the flag stays True for the rest of the object's
         ' life.
@@ -1147,7 +1149,7 @@ LOOPSKIPS:
 
         If _IsMultiMeasure Then
             tSelection.MoveRight(Unit:=1, _
-                        Count:=measureItemNum, _
+                        Count:=measureItemNum - 1, _
                         Extend:=1)
             lBool = True
 
