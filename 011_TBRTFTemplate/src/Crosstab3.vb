@@ -395,9 +395,9 @@ Public Class Crosstab3 : Inherits Crosstab2
         iStartPos = _ColHeaderEndCell + mTColNum
         For i = 1 To Me.rowItemNum
             iBasePos = iStartPos + (Me.mTColNum * (i - 1))
-            ' Without row subtotals no level gets total cells. Without column subtotals only the
-            ' deepest level gets them.
-            If Not mRowSubTotalFlg Then Continue For
+            ' Without row subtotals or without column subtotals only the deepest level gets
+            ' total cells.
+            If Not mRowSubTotalFlg And i <> Me.rowItemNum Then Continue For
             If Not mColSubTotalFlg And i <> Me.rowItemNum Then Continue For
 
             For j = measureItemNum To 1 Step -1
