@@ -526,9 +526,9 @@ Public Class TBWordObjects
 				
 				
 				newArr(i) = ffSB.ToString
-				' A reference number is recorded only when the field holds exactly one tag, which
-				' must be the reference.
-				If refFound AndAlso tmgr.Item(i).Count = 1 Then
+				' A reference number is recorded whenever the field holds a reference; the first
+				' reference found is used.
+				If refFound Then
 					'update the refnumber in the _Listff array
 					Dim fstruct As FFStructure = _Listff(i)
 					fstruct.tagString = refStr
@@ -613,7 +613,7 @@ Public Class TBWordObjects
 			Dim isLinked As Boolean = False
 				
 			'check if it is a original worsvariable - if isLinked =True
-			If ffindex >= 0 And ffindex <= _Listff.Count Then
+			If ffindex >= 0 And ffindex < _Listff.Count Then
 				Dim selFF As FFStructure = _Listff.Item(ffindex)
 				If selFF.refNumber > -1 Then
 					Dim subcount As Integer = 0
@@ -702,8 +702,9 @@ Public Class TBWordObjects
 			Dim showvar As Boolean = getWVMosdestatus(tagstr)
 			
 			If showvar Then
-				ff_tagString = "<?ref:" & setWordVariable(ffindex, tagstr) & "?>"
-				If ff_tagString.Length < 1 Then Exit Sub
+				Dim wvName As String = setWordVariable(ffindex, tagstr)
+				If wvName.Length < 1 And tagstr <> "" Then Exit Sub
+				ff_tagString = "<?ref:" & wvName & "?>"
 				' An empty tag clears the status text instead of writing an empty reference.
 				If tagstr = "" Then ff_tagString = ""
 			Else
@@ -740,8 +741,9 @@ Public Class TBWordObjects
 				' Loads the existing variable numbers first, so getNewRefName does not pick a
 				' number already used in the document.
 				If Not _WVdone Then getFormFieldValueArr()
-				ff_tagString = "<?ref:" & setWordVariable(tagstr) & "?>"
-				If ff_tagString.Length < 1 Then Return Nothing
+				Dim wvName As String = setWordVariable(tagstr)
+				If wvName.Length < 1 Then Return Nothing
+				ff_tagString = "<?ref:" & wvName & "?>"
 			Else
 				'if the tagstr length is more than 135 then first 135 is save as statustext - the rest is help text save as tooltip
 				If tagstr.Length > 135 Then
