@@ -77,7 +77,7 @@ Public Class TableGenerator
     Public Const ATTR_BREAK_SECTION As String = "section"
     Public Const VALUE_ATTR_XSL As String = "xslstr"
     Public Const VALUE_ATTR_DIRECTION As String = "direction"
-    Public Const ATTR_RTL As String = "rtf"
+    Public Const ATTR_RTL As String = "rtl"
     Public Const ATTR_LTR As String = "ltr"
     Public Const ATTR_DEFAULT As String = "default"
     Public Const VALUE_LABEL As String = "label"
@@ -348,9 +348,10 @@ Public Class TableGenerator
     ''' colour cycle, heading counter and group count are reset once per run, not per table.
     ''' </summary>
     Public Sub CreateTables()
+        Dim wdShowHiddenText As Boolean? = Nothing
         Try
             'Tables テーブル単位に表示する
-            Dim wdShowHiddenText As Boolean = wordApp.ActiveWindow.View.ShowHiddenText
+            wdShowHiddenText = wordApp.ActiveWindow.View.ShowHiddenText
             wordApp.ActiveWindow.View.ShowHiddenText = True
             Dim Node As Xml.XmlNode
             _colorNum = NOCOLOR
@@ -372,12 +373,16 @@ Public Class TableGenerator
                 Next key
                 tSelection.TypeParagraph()
             Next Node
-            wordApp.ActiveWindow.View.ShowHiddenText = wdShowHiddenText
+            wordApp.ActiveWindow.View.ShowHiddenText = wdShowHiddenText.Value
         Catch ex As TooManyColumnsException
             Dim MSG129 As String = mUIxliffClass.GetTranslation(key:="message21")
             showError(MSG129)
         Catch ex As Exception
-            Exit Sub
+            showError(ex.Message)
+        Finally
+            If wdShowHiddenText.HasValue Then
+                wordApp.ActiveWindow.View.ShowHiddenText = wdShowHiddenText.Value
+            End If
         End Try
     End Sub
 
@@ -817,6 +822,7 @@ Public Class TableGenerator
             selRange = wordApp.Selection.Range
 
         Catch ex As Exception
+            Throw
         End Try
         Return ff.Range
     End Function
