@@ -315,12 +315,11 @@ ErrorHandle:
         Dim serverInfo As Dictionary(Of String, String)
         Dim serverKeys() As String = getReportServerKeys()
 
-        If serverKeys IsNot Nothing Then
-            ' An empty key array makes this index -1 and throws. An unreadable entry leaves
-            ' serverInfo Nothing.
+        If serverKeys IsNot Nothing AndAlso serverKeys.Length > 0 Then
+            ' An empty key array or an unreadable entry gives an empty string.
             reportserver = serverKeys(serverKeys.Length - 1) 'Only use the last registered report server
             serverInfo = Me.getReportServerInfo(reportserver)
-            reportserverProtocol = serverInfo("Protocol")
+            If serverInfo IsNot Nothing Then reportserverProtocol = serverInfo("Protocol") Else reportserverProtocol = ""
         Else
             reportserverProtocol = ""
         End If
@@ -334,12 +333,12 @@ ErrorHandle:
         Dim serverInfo As Dictionary(Of String, String)
 
         Dim serverKeys() As String = getReportServerKeys()
-        If serverKeys IsNot Nothing Then
+        If serverKeys IsNot Nothing AndAlso serverKeys.Length > 0 Then
             ' Uses the last name in the array GetSubKeyNames returns. The same empty-array and
             ' Nothing cases apply as for the protocol.
             reportserver = serverKeys(serverKeys.Length - 1) 'Only use the last registered report server
             serverInfo = Me.getReportServerInfo(reportserver)
-            reportserverName = serverInfo("Host")
+            If serverInfo IsNot Nothing Then reportserverName = serverInfo("Host") Else reportserverName = ""
         Else
             reportserverName = ""
         End If
@@ -352,12 +351,12 @@ ErrorHandle:
         Dim serverInfo As Dictionary(Of String, String)
         Dim serverKeys() As String = getReportServerKeys()
 
-        If serverKeys IsNot Nothing Then
+        If serverKeys IsNot Nothing AndAlso serverKeys.Length > 0 Then
             ' Uses the last name in the array GetSubKeyNames returns. The same empty-array and
             ' Nothing cases apply as for the protocol.
             reportserver = serverKeys(serverKeys.Length - 1) 'Only use the last registered report server
             serverInfo = Me.getReportServerInfo(reportserver)
-            reportserverPort = serverInfo("Port")
+            If serverInfo IsNot Nothing Then reportserverPort = serverInfo("Port") Else reportserverPort = ""
         Else
             reportserverPort = ""
         End If
@@ -459,6 +458,7 @@ ErrorHandle:
                 Dim msgPass As String
                 'Check WWW-Authenticate for NTLM
                 authenticateHeader = ex.Response.Headers.Get("WWW-Authenticate")
+                ex.Response.Close()
                 ' In VB a Nothing string equals "", so a missing header is caught by the first
                 ' test and Equals is never called on Nothing.
                 If authenticateHeader = "" OrElse authenticateHeader.Equals(String.Empty) Then
