@@ -285,8 +285,9 @@ Public Class CodeCompressor
                 Exit For
             End If
 
-            ' Only a one-character delimiter can match a single character here.
-            If currBase64 = base64LineDelimiter Then
+            ' A line delimiter of any length is skipped as a whole.
+            If base64LineDelimiter.Length > 0 AndAlso String.CompareOrdinal(base64Encoded, index, base64LineDelimiter, 0, base64LineDelimiter.Length) = 0 Then
+                index += base64LineDelimiter.Length - 1
                 Continue For
             End If
 
