@@ -107,4 +107,12 @@ Public Class Logger
     Private Sub SetTopmostToolStripMenuItem_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetTopmostToolStripMenuItem.CheckStateChanged
         Me.TopMost = SetTopmostToolStripMenuItem.Checked
     End Sub
+
+    Private Sub Logger_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        ' The close button only hides the window, so the shared instance stays usable.
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
+    End Sub
 End Class
