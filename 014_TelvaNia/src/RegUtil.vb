@@ -80,6 +80,9 @@ Public Class RegUtil
 errHandler:
         Logger.log("RegUtil getSubKey Error for path '" & fullPath & "': " & Err.Description)
         Logger.logError(Err)
+        If temListKey IsNot Nothing Then
+            temListKey.Close()
+        End If
         Exit Function
 
     End Function
