@@ -62,9 +62,9 @@ Public Class ProxySettings
 
             Dim delemiterStr As String = ";"
             Dim delemiter As Char() = delemiterStr.ToCharArray()
-            ' A trailing or doubled ";" yields an empty entry, which is still passed to toRegex
-            ' and added to the list.
-            Dim tmp As String() = proxyNonHosts.Split(delemiter)
+            ' A trailing or doubled ";" would yield an empty entry; such entries are dropped
+            ' by the split.
+            Dim tmp As String() = proxyNonHosts.Split(delemiter, StringSplitOptions.RemoveEmptyEntries)
 
             Dim nonhostStr As String
             For Each nonhostStr In tmp
