@@ -48,16 +48,26 @@ Public Class CrossTabPreviewTemplate
             End Try
 
             'create the path
-            wordApp = GetObject(, "Word.Application")
+            Dim startedWord As Boolean = False
+            Try
+                wordApp = GetObject(, "Word.Application")
+            Catch ex As Exception
+                wordApp = CreateObject("Word.Application")
+                startedWord = True
+            End Try
             wordDoc = wordApp.Documents.Add
-            wordDoc.SaveAs(FileName:=tmpFile, fileformat:=rtfFormat)
-            ' The document is closed so that Crosstab3 can open the same file next.
-            wordDoc.close()
-            wordDoc = Nothing
+            Try
+                wordDoc.SaveAs(FileName:=tmpFile, fileformat:=rtfFormat)
+            Finally
+                ' The document is closed so that Crosstab3 can open the same file next.
+                wordDoc.close()
+                wordDoc = Nothing
+                If startedWord Then wordApp.Quit()
+            End Try
             'end create the path
 
         Catch ex As Exception
-            Throw New Exception()
+            Throw New Exception(ex.Message, ex)
         End Try
 
         'file empty, so now its possible to open the template
@@ -119,7 +129,7 @@ Public Class CrossTabPreviewTemplate
             ' Rethrown as its own type so that callers can tell it apart from other failures.
             Throw New TBRTFTemplate.TBCodeTooLongException("")
         Catch ex As Exception
-            Throw New Exception()
+            Throw New Exception(ex.Message, ex)
         Finally
             ' Runs after both success and failure, so ColoseObjects is always called once T1
             ' exists.
