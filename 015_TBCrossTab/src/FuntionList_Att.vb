@@ -19,6 +19,7 @@ Public Class TBCategoryAttribute
     Protected Overrides Function GetLocalizedString(ByVal value As String) As String
 
         Dim t1 As String = _pt.getTrs(value)
+        If String.IsNullOrEmpty(t1) OrElse t1.Contains(".") Then Return value
         Return t1
 
     End Function
