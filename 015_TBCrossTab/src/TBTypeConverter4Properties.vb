@@ -166,7 +166,9 @@ Public Class FontList
         ' retrieve the list of font families
         For Each tmpFF In fonts.Families
             colValues.Add(tmpFF.Name)
+            tmpFF.Dispose()
         Next
+        fonts.Dispose()
 
         pl = colValues.ToArray
 
