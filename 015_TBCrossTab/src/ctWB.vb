@@ -108,7 +108,7 @@ Public Class ctWB
                 If .Panel_measure2.Controls.Count > 0 Then
                     If .Panel_measure3.Controls.Count > 0 Then
                         If .Panel_measure4.Controls.Count > 0 Then
-                            .Panel_measure4.Controls.RemoveAt(0)
+                            .Panel_measure4.Controls(0).Dispose()
                         End If
                         .Panel_measure4.Controls.Add(.getNewItem(node))
                     Else
