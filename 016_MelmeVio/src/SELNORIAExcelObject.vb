@@ -87,14 +87,18 @@ Public Class SELNORIAExcelObject
 
 
             Dim defrange As String = ef.value.Substring(ef.value.IndexOf("!") + 1).Replace("$", "")
+            ' Later steps use ActiveSheet, so the field's sheet must be active first.
+            Try
+                _excelapp.Worksheets(sn).Activate()
+            Catch ex As Exception
+
+            End Try
             Try
                 Dim tagrow As String = ef.tagrow.ToString
                 ' Shifting up keeps the field rows contiguous, because readers stop at the first
                 ' blank. Every tagrow below this one is now one too high until the fields are read
                 ' again.
                 _metadatasheet.Range("A" & tagrow & ":C" & tagrow).Delete(xlShiftUp)
-                ' Later steps use ActiveSheet, so the field's sheet must be active first.
-                _excelapp.Worksheets(sn).Activate()
             Catch ex As Exception
 
             End Try
@@ -150,7 +154,7 @@ Public Class SELNORIAExcelObject
             For Each el In ellist
                 ' Only names with the group prefix count as groups.
                 If el.name.StartsWith(PREGROUP) = True Then
-                    If checkCellInside(el.value, cellvalue) = True Then Return True
+                    If el.value.Contains(":") AndAlso checkCellInside(el.value, cellvalue) = True Then Return True
                 End If
             Next
 
@@ -271,10 +275,10 @@ Public Class SELNORIAExcelObject
                 el.row = _excelapp.ActiveWorkbook.Names.Item(i).RefersToRange.Row
                 el.column = _excelapp.ActiveWorkbook.Names.Item(i).RefersToRange.Column
                 Dim defrange As String = el.value.Substring(el.value.IndexOf("!") + 1).Replace("$", "")
-                ' Addresses are compared without "$" and without the sheet, so "=Sheet1!$B$2"
-                ' matches a selection of B2 on any sheet. _activecell keeps the last match.
+                ' Addresses are compared without "$", and the name's sheet must be the active
+                ' sheet. _activecell keeps the last match.
                 Dim selrange As String = _excelapp.Selection.Address.Replace("$", "")
-                If defrange = selrange Then
+                If defrange = selrange AndAlso _excelapp.ActiveWorkbook.Names.Item(i).RefersToRange.Worksheet.Name = _excelapp.ActiveSheet.Name Then
                     el.isActive = True
                     _activecell = el
                 End If
