@@ -129,6 +129,12 @@ Public Class FormOption
             Me.RadioButton_org.Checked = True
         End If
 
+        If tbProperty.ChangeDisplay Then
+            Me.RadioButton_name_report.Checked = True
+        Else
+            Me.RadioButton_original_xml_name.Checked = True
+        End If
+
 
         setPreviewLang2()
     End Sub
