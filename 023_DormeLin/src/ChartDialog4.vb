@@ -788,6 +788,7 @@ Public Class ChartDialog4
                             handleMeasures(pn.Name, getNewItem(_copiedNode))
                             Exit For
                         Else
+                            pn.Controls.Clear()
                             pn.Controls.Add(getNewItem(_copiedNode))
                         End If
                     End If
@@ -1293,6 +1294,7 @@ Public Class ChartDialog4
                             System.Windows.Forms.MessageBox.Show(mMes2, "Template Builder for Word", Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning)
                             Return ""
                         End If
+                        _isGaugeAdvanced = False
                     Else
                         _isGaugeAdvanced = True
                     End If
