@@ -394,6 +394,9 @@ Public Class TBCategoryAttribute
     Protected Overrides Function GetLocalizedString(ByVal value As String) As String
         Dim tryStr As String
         tryStr = _pt.getTrs(value)
+        If tryStr = "" Then
+            Return value
+        End If
         Return tryStr
     End Function
 End Class
