@@ -938,9 +938,11 @@ Public Class ChartXMLParser
 			For Each node In NodeList
 				If _stocktype.Length > 0 Then
 					If _stocktype = "STOCK_HILO_CLOSE" Or _stocktype = "STOCK_HILO_CLOSE_VOLUME" Then
+						If i + 1 > (MeasureArr.Length - 1) Then Exit For
 						mMeasureArr(i + 1) = getSingleMeasure(node)
 					ElseIf _stocktype = "STOCK_CANDLE" Or _stocktype = "STOCK_CANDLE_VOLUME" Then
 						If i >= 1 Then
+							If i + 2 > (MeasureArr.Length - 1) Then Exit For
 							mMeasureArr(i + 2) = getSingleMeasure(node)
 						Else
 							mMeasureArr(i) = getSingleMeasure(node)
