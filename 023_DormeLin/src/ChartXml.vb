@@ -309,7 +309,7 @@ Public Class ChartXML
         Dim ss As String = mCp.Title
         If ss.Length > 0 Then mTitle = ss
         If mTitle.Length > 0 Then
-            Return "<Title text=""" + mTitle + """ visible=""true"" horizontalAlignment=""CENTER""" + s1
+            Return "<Title text=""" + System.Security.SecurityElement.Escape(mTitle) + """ visible=""true"" horizontalAlignment=""CENTER""" + s1
         End If
 
         Return ""
@@ -824,6 +824,7 @@ Public Class ChartXML
         If pGrouping = True Then
             Return "{" + getXDOGroupCountStr(mNodeName, mDimension1) + "*" + mMeasureCnt.ToString + "}"
         Else
+            If mIsOnGrouping Then Return "{count(current-group())*" + mMeasureCnt.ToString + "}"
             Return "{count(.//" + mNodeName + ")*" + mMeasureCnt.ToString + "}"
         End If
     End Function
@@ -874,6 +875,7 @@ Public Class ChartXML
             Case ChartType.cNO_DM_MULTI_MEASURES
                 If mGType = GraphType.TYPE_SCATTER Then
                     s = "{count(.//" + mNodeName + ")}"
+                    If mIsOnGrouping Then s = "{count(current-group())}"
                 Else
                     s = CType(mMeasureMaxIndex + 1, String)
                 End If
@@ -1731,7 +1733,7 @@ Public Class ChartXML
                 vName = "X1Title"
             End If
 
-            sName = "<" + vName + " text=""" + ss + """ visible=""true"" "
+            sName = "<" + vName + " text=""" + System.Security.SecurityElement.Escape(ss) + """ visible=""true"" "
             If s.Length > 0 Then
                 sName = sName + ">" + ControlChars.CrLf + s + ControlChars.CrLf + "</" + vName + ">"
             Else
@@ -1755,7 +1757,7 @@ Public Class ChartXML
         s = getFontTag(mCp.YAxisTitleFontName, mCp.YAxisTitleFontSize, mCp.YAxisTitleFontBold, mCp.YAxisTitleFontItalic, mCp.YAxisTitleFontUnderline, mCp.YAxisTitleFontColor)
 
         If sName.Length > 0 Then
-            Dim s2 As String = "<Y1Title text=""" + sName + """ visible=""true"" "
+            Dim s2 As String = "<Y1Title text=""" + System.Security.SecurityElement.Escape(sName) + """ visible=""true"" "
             If s.Length > 0 Then
                 s2 = s2 + ">" + ControlChars.CrLf + s + ControlChars.CrLf + "</Y1Title>"
             Else
@@ -1780,7 +1782,7 @@ Public Class ChartXML
         s = getFontTag(mCp.Y2AxisTitleFontName, mCp.Y2AxisTitleFontSize, mCp.Y2AxisTitleFontBold, mCp.Y2AxisTitleFontItalic, mCp.Y2AxisTitleFontUnderline, mCp.Y2AxisTitleFontColor)
 
         If sName.Length > 0 Then
-            Dim s2 As String = "<Y2Title text=""" + sName + """ visible=""true"" "
+            Dim s2 As String = "<Y2Title text=""" + System.Security.SecurityElement.Escape(sName) + """ visible=""true"" "
             If s.Length > 0 Then
                 s2 = s2 + ">" + ControlChars.CrLf + s + ControlChars.CrLf + "</Y2Title>"
             Else
