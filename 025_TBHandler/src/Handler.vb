@@ -318,10 +318,11 @@ Public Class Handler
                     about.setTranslator(_translator)
                     about.showDlg()
             End Select
-            ' Any exception from the whole dispatch ends here silently, including this call when
+            ' Any exception from the whole dispatch is reported here, including this call when
             ' no window is active.
             _wordapp.ActiveWindow.SetFocus()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -360,7 +361,7 @@ Public Class Handler
 
             Return tbfilename
         Catch ex1 As Exception
-
+            MessageBox.Show(ex1.Message)
         End Try
         Return ""
     End Function
