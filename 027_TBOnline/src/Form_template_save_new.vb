@@ -37,7 +37,9 @@ Public Class Form_template_save_new
             _templatename = ""
             Exit Sub
         End If
-        mLocale = mLanglist(ComboBox_locale.SelectedIndex)
+        If ComboBox_locale.SelectedIndex >= 0 Then
+            mLocale = mLanglist(ComboBox_locale.SelectedIndex)
+        End If
 
         Me.Hide()
 
