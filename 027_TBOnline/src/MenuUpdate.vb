@@ -216,7 +216,7 @@ Partial Public Class MenuUpdate
             Exit Sub
         End If
         changeEnabled(getXMLPMenuSecondPop("XMLP_ONLINE", "tb_o_browser1"), False)
-        changeEnabled(getXMLPMenuThirdPop("XMLP_ONLINE", "data", "tb_o_savedata1"), False)
+        changeEnabled(getXMLPMenuThirdPop("XMLP_ONLINE", "tb_t_data", "tb_o_savedata1"), False)
     End Sub
 
     Public Sub initializeMenuTemplate()
