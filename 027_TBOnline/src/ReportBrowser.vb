@@ -12,7 +12,7 @@ Public Class ReportBrowser
     ''' </summary>
     Public Sub showBrowser(ByVal plogin As LoginInfo, ByVal pappInfo As ApplicationInfo, ByVal ptranslator As XliffTranslator)
         Try
-            Dim brons As New SollaNor.ReportBrowserForm
+            Using brons As New SollaNor.ReportBrowserForm
             Dim gateway As Object
             gateway = plogin.gatewayproxy
             If plogin.isNTLM Then
@@ -49,6 +49,7 @@ Public Class ReportBrowser
                 mSelTemplateName = ""
             End If
             mSelTemplateLocale = brons.getSelectedTemplateLocale()
+            End Using
         Catch ex As Exception
             Logger.log(ex.Message)
         End Try
@@ -83,7 +84,7 @@ Public Class ReportBrowser
     ''' "/Sales/Invoice.xdo" gives "Invoice".
     ''' </summary>
     Public Function getReportName() As String
-        If mREPORTPATH.Length < 1 Then
+        If mREPORTPATH Is Nothing OrElse mREPORTPATH.Length < 1 Then
             Return ""
         End If
         Dim st_tempstr As String = mREPORTPATH
