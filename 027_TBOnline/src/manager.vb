@@ -656,6 +656,9 @@ Partial Public Class Manager
             frmName.setTranslator(_tbtranslator)
             frmName.ShowDialog()
             mSaveNew_Label = frmName.getTemplateName
+            Dim NewLocaleStr As String = frmName.getLocale()
+            ' The locale is read before the form is disposed.
+            frmName.Dispose()
             ' An empty name means the dialog was cancelled.
             If mSaveNew_Label.Length = 0 Then Exit Sub
 
@@ -689,9 +692,6 @@ Partial Public Class Manager
             End If
             Me.mSaveNew_FileName = _app.ActiveDocument.Name
             IO.File.Copy(_app.ActiveDocument.FullName, tmppath)
-            Dim NewLocaleStr As String = frmName.getLocale()
-            ' The locale is read before the form is disposed.
-            frmName.Dispose()
             Logger.log("Module_starter On_Menu_Template_Save_New mSaveNew_Label: " & mSaveNew_Label)
             Logger.log("Module_starter On_Menu_Template_Save_New mSaveNew_FileName: " & mSaveNew_FileName)
             Logger.log("Module_starter On_Menu_Template_Save_New newLocaleStr: " & NewLocaleStr)
@@ -770,7 +770,7 @@ Partial Public Class Manager
     'If this document is closed, let CTM_Remove do the task
     Private Sub _app_DocumentBeforeClose(ByVal Doc As Microsoft.Office.Interop.Word.Document, ByRef Cancel As Boolean) Handles _app.DocumentBeforeClose
         Logger.log("Manager _app_DocumentBeforeClose ", "blue")
-        documentBeforeClose()
+        If checkLoggedIn() Then cTm.remove(Doc.FullName)
     End Sub
 
     'If this document is saved
