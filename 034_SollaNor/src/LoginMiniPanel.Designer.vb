@@ -192,7 +192,7 @@ Partial Class LoginMiniPanel
         Me.Label_saver_sample.Name = "Label_saver_sample"
         Me.Label_saver_sample.Size = New System.Drawing.Size(322, 66)
         Me.Label_saver_sample.TabIndex = 27
-        Me.Label_saver_sample.Text = "Must be the URL to BI Publisher Server\ne.g. http://<host>:<port>/xmlpserver"
+        Me.Label_saver_sample.Text = "Must be the URL to BI Publisher Server" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "e.g. http://<host>:<port>/xmlpserver"
         '
         'LoginMiniPanel
         '
