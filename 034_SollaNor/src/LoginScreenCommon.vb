@@ -337,6 +337,16 @@ ErrorHandler2:
     Public Sub guestLogin() Implements LoginPanelListener.guestLogin
         username = "guest"
         password = ""
+        If serverLocation Is Nothing Then
+            Dim lmp As Object
+            If isRTL Then
+                lmp = getControl("LoginMiniPanelRTL1")
+            Else
+                lmp = getControl("LoginMiniPanel1")
+            End If
+            Dim serverComboBox As ComboBox = lmp.getServerLocations()
+            serverLocation = serverComboBox.Text.Trim
+        End If
         userValidated = validateLogin()
         If userValidated = True Then
             getLoginForm.Hide()
@@ -359,7 +369,7 @@ ErrorHandler2:
         ' In NTLM mode only the server message is shown. The user and password messages are
         ' skipped because setReportServerWebDir supplies the credentials.
         If IsConfigNTLM Then
-            If (errorCode = ERROR_LOGIN_NO_RS) Then
+            If (Len(Trim(reportServerLocations)) = 0) Then
                 msgReturned = MsgBox(server_msg1 & vbCrLf & server_msg2)
                 Return
             End If
