@@ -429,7 +429,7 @@ ErrorHandler:
         Dim reportName As String = ""
         Try
 
-            Dim fbv As FolderBrowserView2 = New FolderBrowserView2
+            Using fbv As FolderBrowserView2 = New FolderBrowserView2
             fbv.setAppInfo(Me.appInfo)
             fbv.setGatewayProxy(Me.gatewayProxy)
             fbv.setUsername(Me.username)
@@ -452,6 +452,7 @@ ErrorHandler:
             ' Disposing the parent form ends the dialog. The host reads the new report path from
             ' getSelectedReportPath.
             Me.ParentForm.Dispose()
+            End Using
 
         Catch exp As Exception
             Logger.log("ReportBrowserView createReferencedReport2: " + exp.Message)
@@ -469,7 +470,7 @@ ErrorHandler:
             ByVal referencedReportPath As String) As String
         Dim report As String
 
-        Dim fbv As FolderBrowserView = New FolderBrowserView
+        Using fbv As FolderBrowserView = New FolderBrowserView
         fbv.setAppInfo(Me.appInfo)
         fbv.setGatewayProxy(Me.gatewayProxy)
         fbv.setUsername(Me.username)
@@ -481,6 +482,7 @@ ErrorHandler:
 
         report =
                 fbv.createReferencedReport(reportName, referencedReportPath, Me.connectionKey, Me.folderNavigationClass)
+        End Using
         Return report
 
     End Function
@@ -967,6 +969,7 @@ ErrorHandler:
             cpform.loadConnections()
             cpform.ShowDialog()
             catalogConnection = cpform.getSelectedConnectionKey()
+            cpform.Dispose()
             ' In VB, comparing a String to Nothing with = is the same as comparing it to "". An
             ' empty pick keeps the previous connectionKey.
             If Not (catalogConnection = Nothing Or catalogConnection = "") Then
