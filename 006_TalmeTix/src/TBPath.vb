@@ -102,7 +102,7 @@ Public Class TBPath
             rkClass = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(TBSubKey, _
                 Microsoft.Win32.RegistryKeyPermissionCheck.Default, _
                 System.Security.AccessControl.RegistryRights.ExecuteKey)
-            getSELNORIAWork = rkClass.GetValue("SELNORIA_WORK_DIR")
+            getSELNORIAWork = rkClass.GetValue("SELNORIA_WORK_DIR", Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData))
             rkClass.Close()
             Return getSELNORIAWork
         Catch exp As Exception
