@@ -795,6 +795,8 @@ Public Class Manager4SELNORIA
             f.ShowDialog()
 
             mSaveNew_Label = f.getTemplateName
+            Dim newLocaleStr As String = f.getLocale()
+            f.Dispose()
 
             If mSaveNew_Label.Length = 0 Then
                 Exit Sub
@@ -834,8 +836,6 @@ Public Class Manager4SELNORIA
             System.IO.File.Copy(_app.ActiveWorkbook.FullName, tmpFilePath)
 
 
-            Dim newLocaleStr As String = f.getLocale()
-            f.Dispose()
             Logger.log("Module_starter On_Menu_Template_Save_New mSaveNew_Label: " & mSaveNew_Label)
             Logger.log("Module_starter On_Menu_Template_Save_New mSaveNew_FileName: " & mSaveNew_FileName)
             Logger.log("Module_starter On_Menu_Template_Save_New newLocaleStr: " & newLocaleStr)
@@ -1179,7 +1179,7 @@ Public Class Manager4SELNORIA
 
     Private Sub _app_WorkbookBeforeClose(ByVal Wb As Microsoft.Office.Interop.Excel.Workbook, ByRef Cancel As Boolean) Handles _app.WorkbookBeforeClose
         Logger.log("Manager4SELNORIA _app_WorkbookBeforeClose ", "blue")
-        documentBeforeClose()
+        If checkLoggedIn() Then cTm.remove(Wb.FullName)
     End Sub
 
     ''' <summary>
