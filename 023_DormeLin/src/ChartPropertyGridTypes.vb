@@ -596,7 +596,9 @@ Public Class FontList
         Dim font As System.Drawing.FontFamily
         For Each font In installedFontCollection.Families
             FontList.Add(font.Name)
+            font.Dispose()
         Next
+        installedFontCollection.Dispose()
         fontArray = FontList.ToArray()
 
         Return New TypeConverter.StandardValuesCollection(fontArray)
