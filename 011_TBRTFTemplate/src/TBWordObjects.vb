@@ -695,7 +695,7 @@ Public Class TBWordObjects
 	End Function
 	
 	Public Sub updateFFTagOnly(ByVal ffindex As Integer, ByVal tagstr As String)
-		If ffindex < 0 Or ffindex > aRange.FormFields.Count Then Exit Sub
+		If ffindex < 0 Or ffindex >= aRange.FormFields.Count Then Exit Sub
 		Try
 			Dim ff_tagString = tagstr
 			Dim ff_helpString As String = ""
