@@ -513,8 +513,8 @@ namespace TBTableWizard
                 } else {
                     c = this.listBox_right.ForeColor;
                 }
-                Brush b = new SolidBrush( c );
-                e.Graphics.DrawString(this.listBox_right.Items[e.Index].ToString(), e.Font, b, new RectangleF(e.Bounds.X + 16, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height));
+                using (Brush b = new SolidBrush( c ))
+                    e.Graphics.DrawString(this.listBox_right.Items[e.Index].ToString(), e.Font, b, new RectangleF(e.Bounds.X + 16, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height));
                 // フォーカスの状態によって、
                 e.DrawFocusRectangle();
             } catch ( Exception) {
@@ -571,8 +571,8 @@ namespace TBTableWizard
                 } else {
                     c = this.listBox_left.ForeColor;
                 }
-                Brush b = new SolidBrush( c );
-                e.Graphics.DrawString(this.listBox_left.Items[e.Index].ToString(), e.Font, b, new RectangleF(e.Bounds.X + 16, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height));
+                using (Brush b = new SolidBrush( c ))
+                    e.Graphics.DrawString(this.listBox_left.Items[e.Index].ToString(), e.Font, b, new RectangleF(e.Bounds.X + 16, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height));
                 // フォーカスの状態によって、
                 e.DrawFocusRectangle();
             } catch ( Exception) {
