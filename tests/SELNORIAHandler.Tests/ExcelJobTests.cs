@@ -252,6 +252,10 @@ public partial class ExcelJobTests : IDisposable
     public void OptionsAreSavedToTheUserProperties()
     {
         _excel.Workbooks.Add();
+        // a display mode saved before stays: the dialog keeps its radios hidden
+        TalmeTix.TBProperty saved = new TalmeTix.TBProperty();
+        saved.ChangeDisplay = true;
+        saved.save();
         Run(() => _handler.runSELNORIA("tb_op_options"), Dialog<SELNORIAOptionDialog.FormOption>(d =>
         {
             ((TextBox)Friend(d, "TextBox_parameter")).Text = "-Xmx256M";
@@ -261,6 +265,7 @@ public partial class ExcelJobTests : IDisposable
         TalmeTix.TBProperty p = new TalmeTix.TBProperty();
         Assert.Equal("-Xmx256M", p.JavaParameter);
         Assert.False(p.BvDefault);
+        Assert.True(p.ChangeDisplay);
     }
 
     [Fact]

@@ -13,8 +13,10 @@ Public Class CrosstabTranslationTests
     ' Outline layout: one row per column level and row level plus the total row; one column per row
     ' level, per measure and the total. The crosstab field carries rows, columns with their sort
     ' option, measure and aggregation.
-    <Fact>
-    Public Sub Crosstab3BuildsOutlineTable()
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub Crosstab3BuildsOutlineTable(ByVal rowSubTotal As Boolean)
         Dim doc As Object = W.NewDoc()
         Dim c As New TBRTFTemplate.Crosstab3()
         c.setColItems(New String() {"YEAR"})
@@ -24,6 +26,8 @@ Public Class CrosstabTranslationTests
         c.setCalc(TBRTFTemplate.CROSSTAB_CALC_INDEX.COUNT)
         c.ColTotal = True
         c.RowTotal = True
+        c.RowSubTotal = rowSubTotal
+        c.RowStyle = TBRTFTemplate.CROSSTAB_ROW_STYLE.OUTLINE
         c.SortCol1 = TBRTFTemplate.CROSSTAB_SORT_OPTION_INDEX.DESCENDING_NUMBER
         c.create(False)
         Assert.Equal(1, doc.Tables.Count)
@@ -33,6 +37,9 @@ Public Class CrosstabTranslationTests
         Assert.Matches("^<\?crosstab:c\d+;""//ROW"";""REGION,PRODUCT"";""YEAR\{,o=d,t=n\}"";""SALES"";""count""\?>$", t(0))
         Assert.Equal("<?horizontal-break-table:2?>", t(1))
         Assert.Contains("<?for-each:.//R2?>", t)
+        ' the total figure stands in the subtotal row, the total row and the total column: there
+        ' on both row levels with row subtotals, on the inner one without
+        Assert.Equal(If(rowSubTotal, 4, 3), t.Count(Function(x) x = "<?./T1?>"))
     End Sub
 
     ' Body text, the header and the footer are translated from the XLIFF; the form field stays, and

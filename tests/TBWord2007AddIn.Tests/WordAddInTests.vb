@@ -388,7 +388,10 @@ Public Class OnlineTests
 
     <Fact>
     Public Sub PublishUploadsTheChangedTemplate()
+        ' a document with text stays open beside the template, then closes behind it
+        app.Selection.TypeText("Notes")
         openTemplate()
+        app.Documents(1).Close()
         app.Selection.TypeText("Published text")
         run(Sub() ribbon.RunTB(New Ctl("tb_o_publish_template")), message())
         Assert.Contains("Published text", File.ReadAllText(Path.Combine(_catalog, "Samples", "Invoice.xdo", "Invoice_en-US.rtf")))
