@@ -6,7 +6,7 @@ Imports TBFieldCreater
 Imports Word = Microsoft.Office.Interop.Word
 
 
-'B413 Running Totals New Class
+'Running Totals New Class
 
 ''' <summary>
 ''' Edits a running total field, writing the dialog's display text, format and tag back to the
@@ -28,10 +28,10 @@ Public Class EditRunningTotal
             Dim selectionStr As String
             Dim formatText As String
             selectOne()
-            Dim aryFormField As String() = getFormFieldValueArr(True) 'B508
+            Dim aryFormField As String() = getFormFieldValueArr(True)
             ' -1 means no form field index was found, and the method returns before any dialog
             ' opens.
-            If _selIndex = -1 Then Return -1 'B508
+            If _selIndex = ERROREND Then Return ERROREND
 
             Dim l10n As New TelvaNia.XliffTranslator
             Dim transAgent As New TelvaNia.FileTranslationAgent

@@ -26,14 +26,14 @@ Public Class EditStarter
     End Sub
     Public Overloads Overrides Function startModule() As Integer
         Try
-            selectOne() 'B001
-            Dim aryFormField As String() = getFormFieldValueArr(True) 'B508
+            selectOne()
+            Dim aryFormField As String() = getFormFieldValueArr(True)
             ' -1 means no form field index was found, so the method returns before reading the
             ' selection.
-            If _selIndex = -1 Then Return -1 'B508
+            If _selIndex = ERROREND Then Return ERROREND
             Dim ExportCodes As Object
             ' 70 is Word's text input form field type; any other type keeps SimpleForm.
-            ExportCodes = wordApp.Selection.FormFields.Item(1).Type 'B001 method is removed in word 2013 B508 to B001
+            ExportCodes = wordApp.Selection.FormFields.Item(1).Type 'method is removed in word 2013
             Dim Str As String
 
             Str = aryFormField(_selIndex)
@@ -68,7 +68,7 @@ Public Class EditStarter
 
             ElseIf (checkForSimpleForm(Str)) Then
                 eff = New SimpleForm
-            ElseIf InStr(Str, "<?") > 0 Then 'B508
+            ElseIf InStr(Str, "<?") > 0 Then
                 eff = New EditFormField
             Else
                 eff = New SimpleForm
@@ -76,16 +76,16 @@ Public Class EditStarter
             eff.setDataPath(mDataFilePath)
             Try
                 Return eff.startModule()
-            Catch ex1 As EndTagNotFoundException 'B508
-                eff = New SimpleForm             'B508
+            Catch ex1 As EndTagNotFoundException
+                eff = New SimpleForm
                 eff.setDataPath(mDataFilePath)
-                Return eff.startModule()         'B508
-            Catch ex As Exception    'B508
+                Return eff.startModule()
+            Catch ex As Exception
                 Return ERROREND
-            Finally                  'B508
-                eff = Nothing        'B508
-            End Try                  'B508
-        Catch ex As Exception   'B508
+            Finally
+                eff = Nothing
+            End Try
+        Catch ex As Exception
             Return ERROREND
         End Try
     End Function
@@ -137,7 +137,7 @@ Public Class EditStarter
     ''' Example: "&lt;?xdoxslt:set_variable($_XDOCTX, 'rtSum', xdoxslt:get_variable($_XDOCTX,
     ''' 'rtSum') + AMT)?&gt;" matches. The two rt names are not required to be equal.
     ''' </summary>
-    Function isRunningTotal(ByVal code As String) 'Added in B413
+    Function isRunningTotal(ByVal code As String)
         Dim found As Boolean
         ' Only spaces are stripped, so the pattern needs no whitespace tokens. Tabs or line breaks
         ' would still stop a match.

@@ -9,7 +9,7 @@ Public Class FieldCreater
     Inherits TBWordObjectsStart
     Dim mDataFilePath As String = ""
     Dim _bvFile As String = ""
-    Dim _bvDebug As String = "C:\out.xml" 'B001
+    Dim _bvDebug As String = "C:\out.xml"
     Public Overrides Sub setbvFile(pPath As String)
         _bvFile = pPath
     End Sub
@@ -33,7 +33,7 @@ Public Class FieldCreater
             creater.setDataPath(mDataFilePath)
             ' When the file at _bvDebug exists, it replaces the path given to setbvFile, after a
             ' message box names it.
-            If System.IO.File.Exists(_bvDebug) Then 'B001
+            If System.IO.File.Exists(_bvDebug) Then
                 MessageBox.Show(_bvDebug & "for BV debug")
                 _bvFile = _bvDebug
             End If
@@ -44,7 +44,7 @@ Public Class FieldCreater
             creater.isBvDefault = tbpro.BvDefault
             ' setup is called after bvFile, isDisplayReport and isBvDefault are assigned, and
             ' before showDlg.
-            creater.setup() 'B001
+            creater.setup()
             creater.showDlg()
         Catch ex As Exception
             MessageBox.Show(ex.Message)

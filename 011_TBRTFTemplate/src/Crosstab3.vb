@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports System.Text
 Public Class Crosstab3 : Inherits Crosstab2
 
-    Public Property RowStyle() As CROSSTAB_ROW_STYLE 'SHELL-210
+    Public Property RowStyle() As CROSSTAB_ROW_STYLE
         Get
             Return _row_style
         End Get
@@ -18,9 +18,9 @@ Public Class Crosstab3 : Inherits Crosstab2
         MyBase.New()
     End Sub
 
-    Protected Sub create_outline() '''SHELL-210
+    Protected Sub create_outline()
         mTRowNum = getRowNum_outline()
-        mTColNum = getColNum_outline() 'SHELL-211
+        mTColNum = getColNum_outline()
         setColHeaderEndCell()
         createTable()
         createColHeaders_outline() 'OUTLINE
@@ -34,7 +34,7 @@ Public Class Crosstab3 : Inherits Crosstab2
         createDataField_outline() 'OUTLINE
         createSubTotalArea()
         ' With a single row level, getBorderBlockString would build an empty test.
-        If rowItemNum > 1 Then putBorderBlock() 'SHELL-212
+        If rowItemNum > 1 Then putBorderBlock()
         eraceBorders_outline() 'OUTLINE
         ' Merges change the cell count of a row and shift every later cell index, so every
         ' index-based write and border change has to come before this point.
@@ -60,17 +60,17 @@ Public Class Crosstab3 : Inherits Crosstab2
         mTColNum = getColNum()
         setColHeaderEndCell()
         createTable()
-        createColHeaders() 'SHELL-99
-        If _IsMultiMeasure Then createMultiMeasureColHeaders() 'SHELL-108
+        createColHeaders()
+        If _IsMultiMeasure Then createMultiMeasureColHeaders()
         createRowHeaders()
         putHorizontalBreak()
-        If mRowTotalFlg Then createTotalCol() 'SHELL-101
-        If mColTotalFlg Then createTotalRow() 'SHELL-102
+        If mRowTotalFlg Then createTotalCol()
+        If mColTotalFlg Then createTotalRow()
         createDataField()
-        eraceBorders() 'SHELL-104
-        If mColSubTotalFlg Then mergeRowHeaders() 'SHELL-103 'SHELL-109
-        mergeColHeaders() 'SHELL-105
-        If mRowTotalFlg Then mergeTotalColHeaders() 'SHELL-106
+        eraceBorders()
+        If mColSubTotalFlg Then mergeRowHeaders()
+        mergeColHeaders()
+        If mRowTotalFlg Then mergeTotalColHeaders()
 
     End Sub
     'OUTLINE row style version of getColNum
@@ -78,7 +78,7 @@ Public Class Crosstab3 : Inherits Crosstab2
         ' One column per row level, plus measureItemNum data columns and another measureItemNum
         ' for row totals. With 2 row levels, 3 measures and totals, that makes 8.
         getColNum_outline = rowItemNum + measureItemNum
-        If mRowTotalFlg Then getColNum_outline = getColNum_outline + Me.measureItemNum 'SHELL-177
+        If mRowTotalFlg Then getColNum_outline = getColNum_outline + Me.measureItemNum
     End Function
     'OUTLINE
     Private Function getRowNum_outline() As Integer
@@ -285,7 +285,6 @@ Public Class Crosstab3 : Inherits Crosstab2
     End Sub
 
     '--------------------------------------------
-    'SHELL-212
     Protected Sub putBorderBlock()
         Dim tStr As String = getBorderBlockString
         Dim j, iTargetCell As Integer
@@ -296,7 +295,6 @@ Public Class Crosstab3 : Inherits Crosstab2
             tRange = putFFr(tRange, "B", tStr)
         Next
     End Sub
-    'SHELL-212
     Protected Function getBorderBlockString() As String
         Dim i As Integer
         Dim FF As New System.Text.StringBuilder
@@ -328,7 +326,7 @@ Public Class Crosstab3 : Inherits Crosstab2
             For i = 1 To rowItemNum
                 iTargetPos = iBasePos + i
                 With mTbl.Range.Cells.Item(iTargetPos)
-                    If j <= iColNum And i < rowItemNum Then 'SHELL-160
+                    If j <= iColNum And i < rowItemNum Then
                         ' -4 is the right border, and line style 0 is none.
                         .Borders.Item(-4).LineStyle = 0
                     End If

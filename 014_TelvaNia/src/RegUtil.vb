@@ -116,13 +116,13 @@ errHandler:
                 wordDocKey.DeleteValue("BrowserFlags")
             End If
 
-            'move edit flags to settings so we can revert later (if it is there). (Bug 16957666)
+            'move edit flags to settings so we can revert later (if it is there).
             If Array.IndexOf(wordDocKey.GetValueNames(), "EditFlags") <> -1 Then
                 Dim EditFlagsValue As Object = wordDocKey.GetValue("EditFlags")
                 settings.Add("EditFlags", EditFlagsValue)
             End If
 
-            'Set the value of EditFlags to 0x10000 as this is the fix (Bug 16957666)
+            'Set the value of EditFlags to 0x10000 as this is the fix
             wordDocKey.SetValue("EditFlags", 65536, RegistryValueKind.DWord)
 
             'close the wordDocKey
@@ -144,7 +144,7 @@ errHandler:
             'Use the Registry class to obtain the copy of HKEY_CLASSES_ROOT
             Dim wordDocKey As RegistryKey = getSubKey(Registry.ClassesRoot, "\Word.Document.8", True)
 
-            'restore previous editflags (Bug 16957666)
+            'restore previous editflags
             If settings.ContainsKey("EditFlags") Then
                 ' EditFlags is written back only if it existed originally. Otherwise the value set
                 ' by fixIERegistrySettings stays.
@@ -153,7 +153,7 @@ errHandler:
                 wordDocKey.SetValue("EditFlags", editFlagsValue)
             End If
 
-            'restore previous browserflags (Bug 16957666)
+            'restore previous browserflags
             If settings.ContainsKey("BrowserFlags") Then
                 Dim browserFlagsValue As Object = settings.Item("BrowserFlags")
                 wordDocKey.SetValue("BrowserFlags", browserFlagsValue)
