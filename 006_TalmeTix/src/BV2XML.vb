@@ -49,15 +49,11 @@ Public Class BV2XML
 
     Public Sub create()
 
-        Try
-            ' Only the children of "output" are walked, so the first mapped node beneath it
-            ' becomes the new document's root.
-            Dim node1 As XmlNode = _orgDoc.SelectSingleNode("/output")
-            parseNode(node1, Nothing)
-            _newDoc.Save(_outFile)
-        Catch ex As Exception
-            Throw
-        End Try
+        ' Only the children of "output" are walked, so the first mapped node beneath it
+        ' becomes the new document's root.
+        Dim node1 As XmlNode = _orgDoc.SelectSingleNode("/output")
+        parseNode(node1, Nothing)
+        _newDoc.Save(_outFile)
 
     End Sub
 

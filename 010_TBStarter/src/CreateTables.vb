@@ -28,12 +28,8 @@ Public Class CreateTables
         lTableGenerator.TableHeaderColor = lTPProp.TableHeaderColor
         lTableGenerator.FontHidden = lTPProp.Hidden
         lTableGenerator.setDomDoc(lDomDoc)
-        Try
-            ' The XSLT 2.0 property is saved first, so if it throws, no tables are created.
-            lTableGenerator.saveXSLT20Property()
-            lTableGenerator.CreateTables()
-        Catch ex As Exception
-            Throw
-        End Try
+        ' The XSLT 2.0 property is saved first, so if it throws, no tables are created.
+        lTableGenerator.saveXSLT20Property()
+        lTableGenerator.CreateTables()
     End Function
 End Class

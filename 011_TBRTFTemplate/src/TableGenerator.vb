@@ -777,53 +777,49 @@ Public Class TableGenerator
     Public Function putFFwithColor(ByVal pType As FORMTYPE, ByVal pFormat As String, _
         ByVal tagText As String, ByVal defText As String, ByVal pColor As Long, _
         Optional ByVal pHidden As Boolean = False) As Object
-        Try
-            Dim aTagText As String
-            ' Only the first ATMARK is replaced. Example: "AATTMMAARRKKid" becomes "./@id" in the
-            ' tag and "id" in the default text.
-            aTagText = repStr(tagText, "AATTMMAARRKK", "./@")
-            defText = repStr(defText, "AATTMMAARRKK", "")
-            selRange = wordApp.Selection.Range
-            ff = addFF(selRange, aTagText)
-            If ff Is Nothing Then
-                Return Nothing
-            End If
+        Dim aTagText As String
+        ' Only the first ATMARK is replaced. Example: "AATTMMAARRKKid" becomes "./@id" in the
+        ' tag and "id" in the default text.
+        aTagText = repStr(tagText, "AATTMMAARRKK", "./@")
+        defText = repStr(defText, "AATTMMAARRKK", "")
+        selRange = wordApp.Selection.Range
+        ff = addFF(selRange, aTagText)
+        If ff Is Nothing Then
+            Return Nothing
+        End If
 
-            Dim tsize As Single = tSelection.Font.Size
+        Dim tsize As Single = tSelection.Font.Size
 
-            ' The enum value is passed unchanged as the Word text form field type, so reordering
-            ' FORMTYPE changes the field type.
-            Dim numLabel As Integer = pType
-            With ff.TextInput
-                .EditType(Type:=numLabel, Default:=defText, Format:=pFormat)
-                .Width = 0
-            End With
+        ' The enum value is passed unchanged as the Word text form field type, so reordering
+        ' FORMTYPE changes the field type.
+        Dim numLabel As Integer = pType
+        With ff.TextInput
+            .EditType(Type:=numLabel, Default:=defText, Format:=pFormat)
+            .Width = 0
+        End With
 
-            aRange = ff.RANGE
-            ' Colour 0 means automatic. Other colours are only recorded here and applied by
-            ' CreateTables after the whole top-level table is built.
-            If pColor = NOCOLOR Then
-                aRange.Font.color = wdColorAutomatic
-            Else
-                _ffColor.Add(aRange, pColor)
-            End If
-            aRange.Font.Hidden = False
-            ' A field is hidden only when the caller asks for it and FontHidden is on. Loop and
-            ' end fields ask, value fields do not.
-            If pHidden And mFont_Hidden_flg Then
-                aRange.Font.Hidden = True
-            End If
-            Dim strLen As Integer = ff.Result.Length
-            'text selection should be available
-            tSelection.SetRange(ff.Range.End, ff.Range.End)
-            tSelection.Range.Font.Color = wdColorAutomatic
+        aRange = ff.RANGE
+        ' Colour 0 means automatic. Other colours are only recorded here and applied by
+        ' CreateTables after the whole top-level table is built.
+        If pColor = NOCOLOR Then
+            aRange.Font.color = wdColorAutomatic
+        Else
+            _ffColor.Add(aRange, pColor)
+        End If
+        aRange.Font.Hidden = False
+        ' A field is hidden only when the caller asks for it and FontHidden is on. Loop and
+        ' end fields ask, value fields do not.
+        If pHidden And mFont_Hidden_flg Then
+            aRange.Font.Hidden = True
+        End If
+        Dim strLen As Integer = ff.Result.Length
+        'text selection should be available
+        tSelection.SetRange(ff.Range.End, ff.Range.End)
+        tSelection.Range.Font.Color = wdColorAutomatic
 
 
-            selRange = wordApp.Selection.Range
+        selRange = wordApp.Selection.Range
 
-        Catch ex As Exception
-            Throw
-        End Try
         Return ff.Range
     End Function
 
