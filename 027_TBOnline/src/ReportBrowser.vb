@@ -13,42 +13,42 @@ Public Class ReportBrowser
     Public Sub showBrowser(ByVal plogin As LoginInfo, ByVal pappInfo As ApplicationInfo, ByVal ptranslator As XliffTranslator)
         Try
             Using brons As New SollaNor.ReportBrowserForm
-            Dim gateway As Object
-            gateway = plogin.gatewayproxy
-            If plogin.isNTLM Then
-                gateway.setNTLM()
-            End If
-            Logger.log("ReportBrowser showBrowser1")
-            brons.setAppInfo(pappInfo)
-            Logger.log("ReportBrowser showBrowser2")
-            brons.removeTilesSupport()
-            brons.setGatewayProxy(gateway)
-            Logger.log("ReportBrowser showBrowser3")
-            brons.setUsername(plogin.user)
-            Logger.log("ReportBrowser showBrowser4")
-            brons.setPassword(plogin.password)
-            Logger.log("ReportBrowser showBrowser5")
-            brons.setReportServerWebDir(plogin.webdir)
-            Logger.log("ReportBrowser showBrowser6")
-            brons.setTranslator(ptranslator)
-            Logger.log("ReportBrowser showBrowser7")
-            ' Kept after the setters so the tree is loaded with the gateway, credentials, web
-            ' directory and translator already in place.
-            brons.refreshDirectoryTree()
-            Logger.log("ReportBrowser showBrowser8")
-            Logger.log("ReportBrowser showBrowser9")
-            brons.ShowDialog()
-            ' Read only after the modal dialog closes; path and template name are stored as ""
-            ' rather than Nothing.
-            mREPORTPATH = brons.getSelectedReportPath()
-            If mREPORTPATH Is Nothing Then
-                mREPORTPATH = ""
-            End If
-            mSelTemplateName = brons.getReportInspectionTarget()
-            If mSelTemplateName Is Nothing Then
-                mSelTemplateName = ""
-            End If
-            mSelTemplateLocale = brons.getSelectedTemplateLocale()
+                Dim gateway As Object
+                gateway = plogin.gatewayproxy
+                If plogin.isNTLM Then
+                    gateway.setNTLM()
+                End If
+                Logger.log("ReportBrowser showBrowser1")
+                brons.setAppInfo(pappInfo)
+                Logger.log("ReportBrowser showBrowser2")
+                brons.removeTilesSupport()
+                brons.setGatewayProxy(gateway)
+                Logger.log("ReportBrowser showBrowser3")
+                brons.setUsername(plogin.user)
+                Logger.log("ReportBrowser showBrowser4")
+                brons.setPassword(plogin.password)
+                Logger.log("ReportBrowser showBrowser5")
+                brons.setReportServerWebDir(plogin.webdir)
+                Logger.log("ReportBrowser showBrowser6")
+                brons.setTranslator(ptranslator)
+                Logger.log("ReportBrowser showBrowser7")
+                ' Kept after the setters so the tree is loaded with the gateway, credentials, web
+                ' directory and translator already in place.
+                brons.refreshDirectoryTree()
+                Logger.log("ReportBrowser showBrowser8")
+                Logger.log("ReportBrowser showBrowser9")
+                brons.ShowDialog()
+                ' Read only after the modal dialog closes; path and template name are stored as ""
+                ' rather than Nothing.
+                mREPORTPATH = brons.getSelectedReportPath()
+                If mREPORTPATH Is Nothing Then
+                    mREPORTPATH = ""
+                End If
+                mSelTemplateName = brons.getReportInspectionTarget()
+                If mSelTemplateName Is Nothing Then
+                    mSelTemplateName = ""
+                End If
+                mSelTemplateLocale = brons.getSelectedTemplateLocale()
             End Using
         Catch ex As Exception
             Logger.log(ex.Message)

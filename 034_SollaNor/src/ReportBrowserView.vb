@@ -430,28 +430,28 @@ ErrorHandler:
         Try
 
             Using fbv As FolderBrowserView2 = New FolderBrowserView2
-            fbv.setAppInfo(Me.appInfo)
-            fbv.setGatewayProxy(Me.gatewayProxy)
-            fbv.setUsername(Me.username)
-            fbv.setPassword(Me.password)
-            fbv.setReportServerWebDir(Me.reportServerWebDir)
-            fbv.setTranslator(Me.cachedTranslator)
-            fbv.refreshDirectoryTree()
-            fbv.setImageList(Me.SmallFolderImages)
-            fbv.ShowDialog()
-            ' Any result other than OK returns "" and leaves selectedReportPath unchanged.
-            If Not (fbv.DialogResult = System.Windows.Forms.DialogResult.OK) Then
-                Return ""
-            End If
-            ' selectedReportPath must hold the datamodel path set by
-            ' listView1_SelectedIndexChanged.
-            reportName = fbv.createReferencedReport(Me.selectedReportPath)
-            Me.selectedReportPath = reportName
-            fbv.Dispose()
-            Me.RestoreWordAppState()
-            ' Disposing the parent form ends the dialog. The host reads the new report path from
-            ' getSelectedReportPath.
-            Me.ParentForm.Dispose()
+                fbv.setAppInfo(Me.appInfo)
+                fbv.setGatewayProxy(Me.gatewayProxy)
+                fbv.setUsername(Me.username)
+                fbv.setPassword(Me.password)
+                fbv.setReportServerWebDir(Me.reportServerWebDir)
+                fbv.setTranslator(Me.cachedTranslator)
+                fbv.refreshDirectoryTree()
+                fbv.setImageList(Me.SmallFolderImages)
+                fbv.ShowDialog()
+                ' Any result other than OK returns "" and leaves selectedReportPath unchanged.
+                If Not (fbv.DialogResult = System.Windows.Forms.DialogResult.OK) Then
+                    Return ""
+                End If
+                ' selectedReportPath must hold the datamodel path set by
+                ' listView1_SelectedIndexChanged.
+                reportName = fbv.createReferencedReport(Me.selectedReportPath)
+                Me.selectedReportPath = reportName
+                fbv.Dispose()
+                Me.RestoreWordAppState()
+                ' Disposing the parent form ends the dialog. The host reads the new report path from
+                ' getSelectedReportPath.
+                Me.ParentForm.Dispose()
             End Using
 
         Catch exp As Exception
@@ -471,17 +471,17 @@ ErrorHandler:
         Dim report As String
 
         Using fbv As FolderBrowserView = New FolderBrowserView
-        fbv.setAppInfo(Me.appInfo)
-        fbv.setGatewayProxy(Me.gatewayProxy)
-        fbv.setUsername(Me.username)
-        fbv.setPassword(Me.password)
-        fbv.setReportServerWebDir(Me.reportServerWebDir)
-        fbv.setTranslator(Me.cachedTranslator)
-        fbv.refreshDirectoryTree()
-        fbv.ShowDialog()
+            fbv.setAppInfo(Me.appInfo)
+            fbv.setGatewayProxy(Me.gatewayProxy)
+            fbv.setUsername(Me.username)
+            fbv.setPassword(Me.password)
+            fbv.setReportServerWebDir(Me.reportServerWebDir)
+            fbv.setTranslator(Me.cachedTranslator)
+            fbv.refreshDirectoryTree()
+            fbv.ShowDialog()
 
-        report =
-                fbv.createReferencedReport(reportName, referencedReportPath, Me.connectionKey, Me.folderNavigationClass)
+            report =
+                    fbv.createReferencedReport(reportName, referencedReportPath, Me.connectionKey, Me.folderNavigationClass)
         End Using
         Return report
 
