@@ -206,18 +206,7 @@ ErrorHandler:
 
         Logger.log("rs key length is: " & a.Length)
 
-        ' Kept as Object so getServerLocations is bound at run time for either panel type.
-        Dim lmp As Object
-
-
-        If isRTL Then
-            lmp = getControl("LoginMiniPanelRTL1")
-        Else
-            lmp = getControl("LoginMiniPanel1")
-        End If
-
-
-        Dim serverComboBox As ComboBox = lmp.getServerLocations()
+        Dim serverComboBox As ComboBox = getServerLocations()
 
         For Each rsKey As String In a
             Logger.log("rsKey is: '" & rsKey & "'")
@@ -240,6 +229,20 @@ ErrorHandler:
         Return Nothing
 
     End Function
+    ''' <summary>
+    ''' The server box of the login panel shown for the translator's direction.
+    ''' </summary>
+    Private Function getServerLocations() As ComboBox
+        ' Kept as Object so getServerLocations is bound at run time for either panel type.
+        Dim lmp As Object
+        If isRTL Then
+            lmp = getControl("LoginMiniPanelRTL1")
+        Else
+            lmp = getControl("LoginMiniPanel1")
+        End If
+        Return lmp.getServerLocations()
+    End Function
+
     Public Function getProdName() As String
         Dim result As String
         result = Me.prodName
@@ -338,14 +341,7 @@ ErrorHandler2:
         username = "guest"
         password = ""
         If serverLocation Is Nothing Then
-            Dim lmp As Object
-            If isRTL Then
-                lmp = getControl("LoginMiniPanelRTL1")
-            Else
-                lmp = getControl("LoginMiniPanel1")
-            End If
-            Dim serverComboBox As ComboBox = lmp.getServerLocations()
-            serverLocation = serverComboBox.Text.Trim
+            serverLocation = getServerLocations().Text.Trim
         End If
         userValidated = validateLogin()
         If userValidated = True Then
