@@ -373,7 +373,6 @@ Public Class TableGenerator
                 Next key
                 tSelection.TypeParagraph()
             Next Node
-            wordApp.ActiveWindow.View.ShowHiddenText = wdShowHiddenText.Value
         Catch ex As TooManyColumnsException
             Dim MSG129 As String = mUIxliffClass.GetTranslation(key:="message21")
             showError(MSG129)
