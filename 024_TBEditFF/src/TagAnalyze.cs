@@ -308,15 +308,15 @@ namespace TBEditFF
         protected void parse()
         {
             string s = mInsideStr;
-            s.Replace(" ", "");
             // Everything after the first ":" is the condition, and the text between "if" and ":"
-            // is the scope, such as "@row".
+            // is the scope, such as "@row". Spaces are removed from the scope only, so a quoted
+            // value in the condition keeps its own.
             if (s.StartsWith(IFS))
             {            
                 mConditionStr = s.Substring(s.IndexOf(":") + 1);
                 // This assumes a ":" follows "if". Without one the length goes negative and
                 // Substring throws.
-                string s1 = s.Substring(IFS.Length, s.IndexOf(":") - IFS.Length);
+                string s1 = s.Substring(IFS.Length, s.IndexOf(":") - IFS.Length).Replace(" ", "");
                 checkAtDefinition(s1);
                 mIsSet = true;
                 checkCondtion(mConditionStr);

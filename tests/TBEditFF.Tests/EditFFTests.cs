@@ -67,6 +67,8 @@ public class EditFFTests
         // A line break between tags is text, not a tag end; spaces in an attribute tag are ignored.
         Assert.Equal(new[] { "TagNormal", "TagAttribute" }, tm[5].Select(t => t.GetType().Name));
         Assert.Equal("<?attribute@incontext:color;'red'?>", tm[5, 1].generate());
+        // Spaces around an if tag's scope are dropped; those inside a quoted value stay.
+        Assert.Equal("<?if@row:NAME='New York'?>", new TagManager(new[] { "<?if @row:NAME='New York'?>" })[0, 0].generate());
     }
 
     [Fact]
