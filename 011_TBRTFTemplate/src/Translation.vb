@@ -363,6 +363,9 @@ Public Class Translation
         ReDim xFooter(nodes.Count)
 
         For Each n In nodes
+            ' A missing element leaves its value empty, not the previous unit's, and a unit with no
+            ' target is not translated.
+            source = "" : target = Nothing : tokenstr = ""
             source = n.SelectSingleNode("./source").InnerText
             target = n.SelectSingleNode("./target").InnerText
             tokenstr = n.SelectSingleNode("note").InnerText
@@ -370,7 +373,7 @@ Public Class Translation
             source = source.Replace("[&0]", "")
             target = target.Replace("[&0]", "")
 
-            If source <> "" Then
+            If source <> "" And target IsNot Nothing Then
 
                 If InStr(source, "[&") > 0 Then
                     If Microsoft.VisualBasic.Left(tokenstr, 20) = "Text located: header" Then 'Header Footer
@@ -546,9 +549,9 @@ Public Class Translation
                         Exit Do
                     End If
 
-                    ' Text that overlaps an already translated range or a body form field is
-                    ' skipped.
-                    If checkRanges(vrange.start, vrange.end) = False Then
+                    ' Text that overlaps an already translated range of this story is skipped.
+                    ' Body form fields count positions in the body, so they are not compared.
+                    If checkChangedRange(vrange.start, vrange.end) = False Then
                         cEnd = vrange.end
                         vrange.text = newValue
                         setFontName(vrange)

@@ -54,13 +54,15 @@ Public Class CrosstabTranslationTests
         Dim ff As Object = doc.FormFields.Add(r, 70)
         ff.TextInput.EditType(Type:=0, Default:="TOTAL")
         ff.StatusText = "<?TOTAL?>"
-        doc.Sections(1).Headers(1).Range.Text = "Page header"
+        ' The header's text ends where the body's field stands: positions of two stories.
+        doc.Sections(1).Headers(1).Range.Text = "Page header for all orders"
         doc.Sections(1).Footers(1).Range.Text = "Confidential"
         Dim xlf As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".xlf")
         File.WriteAllText(xlf, "<xliff><file target-language=""fr-FR""><body>" &
             "<trans-unit id=""1""><source>Hello world</source><target>Bonjour le monde</target><note>Text located: body</note></trans-unit>" &
+            "<trans-unit id=""5""><source>Hello again</source><note>Text located: body</note></trans-unit>" &
             "<trans-unit id=""2""><source>Total: [&amp;1] items</source><target>Total : [&amp;1] articles</target><note>Text located: body; token &amp;1: TOTAL</note></trans-unit>" &
-            "<trans-unit id=""3""><source>Page header</source><target>En-tete</target><note>Text located: header</note></trans-unit>" &
+            "<trans-unit id=""3""><source>Page header for all orders</source><target>En-tete</target><note>Text located: header</note></trans-unit>" &
             "<trans-unit id=""4""><source>Confidential</source><target>Confidentiel</target><note>Text located: footer</note></trans-unit>" &
             "</body></file></xliff>")
         Dim tr As New TBRTFTemplate.Translation()
@@ -70,7 +72,8 @@ Public Class CrosstabTranslationTests
         Assert.StartsWith("Bonjour le monde" & vbCr, body)
         ' the paragraph holding the field is found too (the code trims the text pieces around it)
         Assert.Matches("\rTotal :\s*TOTAL\s*articles\r", body)
-        ' the typed placeholder, made a field while translating, is text again
+        ' the typed placeholder, made a field while translating, is text again; a unit with no target
+        ' leaves its text as it is
         Assert.Contains(vbCr & "Hello again <?NAME?>", body)
         Assert.Equal(1, doc.FormFields.Count)
         Assert.Equal("<?TOTAL?>", doc.FormFields(1).StatusText)
