@@ -6,7 +6,7 @@ Public Class CorporateFooter
         InitializeComponent()
     End Sub
     Public Sub setTranslator(ByVal translator As XliffTranslator) Implements Translatable.setTranslator
-        Me.label1.Text = ""
+        Me.label1.Text = translator.GetTranslation("copyright")
         ' Both branches assign, so a later translator switch also restores left-to-right layout.
         If translator.isRTL Then
             Me.RightToLeft = Windows.Forms.RightToLeft.Yes

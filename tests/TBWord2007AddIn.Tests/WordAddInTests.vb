@@ -368,7 +368,14 @@ Public Class OnlineTests
 
     <Fact>
     Public Sub LogOnEnablesTheOnlineCommandsAndLogOffDisablesThem()
-        run(Sub() ribbon.RunTB(New Ctl("tb_o_login")), login("admin"), dialog(Of SollaNor.ReportBrowserForm)(Sub(d) d.Close()))
+        Dim footer As String = ""
+        run(Sub() ribbon.RunTB(New Ctl("tb_o_login")),
+            Function(f)
+                If TypeOf f Is SollaNor.LoginScreen Then footer = CType(fld(fld(f, "CorporateFooter1"), "label1"), Label).Text
+                Return login("admin")(f)
+            End Function, dialog(Of SollaNor.ReportBrowserForm)(Sub(d) d.Close()))
+        ' the translated footer shows the copyright notice
+        Assert.NotEqual("", footer)
         Assert.Equal(1, handler.onlineStatus)
         Assert.True(enabled("tb_o_logout") And enabled("tb_o_browser"))
         Assert.False(enabled("tb_o_login") Or enabled("tb_o_savedata"))
