@@ -292,7 +292,7 @@ Public Class Manager4SELNORIA
     ''' Handles a save after Excel has finished it. WorkbookBeforeSave only records the old path and
     ''' raises _Save_flg, and InCaseFileSaved calls this later. If a Save As changed the path and
     ''' the old file is no longer open, the mapping moves to the new path. It keeps the report path,
-    ''' template name and locale but gets a new index.
+    ''' template name and locale but gets a new index. A workbook with no mapping has none to move.
     ''' </summary>
     Public Sub documentAfterSave()
         Logger.log("documentAfterSave start", "blue")
@@ -304,7 +304,7 @@ Public Class Manager4SELNORIA
         ' Both operands of And are evaluated, so mBeforeDocumentPath must already be non-null
         ' here. documentBeforeSave sets it whenever _Save_flg is raised, and _Save_flg is what
         ' leads here.
-        If Not mBeforeDocumentPath = _app.ActiveWorkbook.FullName And mBeforeDocumentPath.Length > 0 Then
+        If Not mBeforeDocumentPath = _app.ActiveWorkbook.FullName And mBeforeDocumentPath.Length > 0 And cTm.IsFileExists(mBeforeDocumentPath) Then
             Dim localestr, pReportPath, pTemplateName As String
             Dim tif As Template_info
             ' The old path is still open, so nothing moved. Returning here also leaves
@@ -727,6 +727,8 @@ Public Class Manager4SELNORIA
             If Not saveAsExcel() Then
                 Exit Sub
             End If
+            ' A save under a new .xls name moves the mapping to it before the lookups below.
+            InCaseFileSaved()
 
 
             If System.IO.File.Exists(tmpFilePath) Then
@@ -922,7 +924,8 @@ Public Class Manager4SELNORIA
 
             datapath = ri.datafilepath
 
-            System.IO.File.Copy(datapath, fpath)
+            ' The dialog has already asked before an existing file is replaced.
+            System.IO.File.Copy(datapath, fpath, True)
 
 
             MessageBox.Show(_tbtranslator.GetTranslation("message15"))

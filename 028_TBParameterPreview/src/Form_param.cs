@@ -518,10 +518,10 @@ namespace TBParameterPreview
                                 }
                             }
                             // When no option matches the stored value, restoring stops for every
-                            // later parameter, and those keep the defaults from the rebuild. An
-                            // empty stored value makes the index throw on each item, so it stops
-                            // restoring too.
-                            brk = f;
+                            // later parameter, and those keep the defaults from the rebuild. A
+                            // blank pick stores no value; the rebuilt list is blank too, and
+                            // restoring goes on with the next parameter.
+                            brk = f && pi.lovl.Count > 0;
                         }
                         Logger.log("ComboBox end");
                     }

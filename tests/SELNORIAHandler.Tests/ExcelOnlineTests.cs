@@ -121,10 +121,18 @@ public partial class ExcelJobTests
     public void PublishUploadsTheChangedWorkbook()
     {
         OpenTemplate();
+        Workbook template = _excel.ActiveWorkbook;
+        // a workbook with no template saved under a new name, then the template active again
+        _excel.Workbooks.Add().SaveAs(Path.Combine(_dir, "Other.xlsx"));
+        template.Activate();
         Sheet.Range("A1").Value = "Client";
         List<string> seen = new List<string>();
         Run(() => _handler.runSELNORIA("tb_o_publish_template"), Message(seen));
         Assert.Contains("Sales", seen.Single());
+        // saved in another format: Publish asks, and saves it as .xls again before the upload
+        template.SaveAs(Path.ChangeExtension(template.FullName, ".xlsx"));
+        Run(() => _handler.runSELNORIA("tb_o_publish_template"), Message(seen), Message(seen));
+        Assert.Contains("Sales", seen.Last());
         Assert.Contains(">Client<", File.ReadAllText(Path.Combine(_catalog, "Samples", "Sales.xdo", "Sales_en-US.xls")));
     }
 
@@ -151,7 +159,14 @@ public partial class ExcelJobTests
         OpenTemplate();
         Run(() => _handler.runSELNORIA("tb_o_preview"), Dialog<TBParameterPreview.Form_param>(d =>
         {
-            ComboBox region = ((Control)Member(d, "panel_param")).Controls.OfType<ComboBox>().Single(c => c.Name == "REGION");
+            Control panel = (Control)Member(d, "panel_param");
+            // with the region left blank, a customer unticked stays so when the lists are rebuilt
+            CheckedListBox customers = panel.Controls.OfType<CheckedListBox>().Single(c => c.Name == "CUSTOMER");
+            int acme = customers.Items.Cast<object>().ToList().FindIndex(i => i.ToString() == "Acme");
+            customers.SetItemChecked(acme, false);
+            customers.SelectedIndex = acme;
+            Assert.False(panel.Controls.OfType<CheckedListBox>().Single(c => c.Name == "CUSTOMER").GetItemChecked(acme));
+            ComboBox region = panel.Controls.OfType<ComboBox>().Single(c => c.Name == "REGION");
             region.SelectedIndex = region.Items.Cast<object>().ToList().FindIndex(i => i.ToString() == "West");
             ((Button)Member(d, "button_submit")).PerformClick();
             d.Close();
