@@ -22,8 +22,9 @@ Module MSInstaller
             ' For C:\pkg\a.msi this gives: msiexec.exe /quiet /package "C:\pkg\a.msi".
             Dim msiexec As String = "msiexec.exe /quiet /package """ + pPath + """"
             Logger.Write("cmd: " + msiexec)
-            ' Shell returns without waiting for msiexec; /quiet shows no installer UI.
-            Shell(msiexec)
+            ' Shell waits for msiexec to finish, so the caller may delete the package afterwards;
+            ' /quiet shows no installer UI.
+            Shell(msiexec, AppWinStyle.MinimizedFocus, True)
         Catch ex As Exception
             Logger.Write(ex.Message)
         End Try
