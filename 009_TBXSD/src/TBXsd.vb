@@ -118,6 +118,8 @@ Public Class TBXsd
         If _Tvw.Nodes("TOPKEY").Nodes.Count <= 1 Then Exit Function
         _rootCombo = pCombo
         _rootCombo.Items.Clear()
+        _Roots.Clear()
+        _ListboxIndexCnt = 0
         Dim node As TreeNode
         For Each node In _Tvw.Nodes("TOPKEY").Nodes
             addRoot(node)
