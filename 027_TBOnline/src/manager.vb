@@ -600,6 +600,8 @@ Partial Public Class Manager
             If Not saveAsRTF() Then
                 Exit Sub
             End If
+            ' A save under a new .rtf name moves the mapping to it before the lookup below.
+            InCaseFileSaved()
             ' The upload reads a copy in the work directory, taken after saveAsRTF, so it includes
             ' the latest edits.
             If IO.File.Exists(templatepath) Then

@@ -401,7 +401,13 @@ Public Class OnlineTests
         app.Documents(1).Close()
         app.Selection.TypeText("Published text")
         run(Sub() ribbon.RunTB(New Ctl("tb_o_publish_template")), message())
-        Assert.Contains("Published text", File.ReadAllText(Path.Combine(_catalog, "Samples", "Invoice.xdo", "Invoice_en-US.rtf")))
+        ' saved in another format: Publish asks, and saves it as RTF again before the upload
+        app.ActiveDocument.SaveAs(FileName:=Path.ChangeExtension(app.ActiveDocument.FullName, ".docx"))
+        app.Selection.TypeText(" again")
+        Dim seen As New List(Of String)
+        run(Sub() ribbon.RunTB(New Ctl("tb_o_publish_template")), message(), message(seen))
+        Assert.Contains("Invoice", seen.Single())
+        Assert.Contains("Published text again", File.ReadAllText(Path.Combine(_catalog, "Samples", "Invoice.xdo", "Invoice_en-US.rtf")))
     End Sub
 
     <Fact>
